@@ -1,0 +1,81 @@
+using System;
+using System.ComponentModel;
+using System.Runtime.InteropServices;              // used for ProgIdAttribute
+using System.Windows.Forms;
+
+
+namespace Elnerex.MmExcelExportAddIn
+{
+    /// <summary>
+    /// This class, ExceExportAddInUtilities, contains a collection of helper methods
+    /// for locating images, showing error messages and building the add-in's registry key.
+    /// </summary>
+    internal static class ExceExportAddInUtilities
+    {
+        /// <summary>
+        /// This function returns the fullpath image file name given the
+        /// file name. The images are expected to live in "sys" in the same
+        /// directory as this add-in's assembly. The function always returns the
+        /// path of the image even if it doesn't exist.
+        /// </summary>
+        /// <param name="fileName">Name of the image file to find.</param>
+        /// <returns>The full path of the image.</returns>
+        internal static string ImagePath(string fileName)
+        {
+            // Find the pathname for the DLL
+            System.Reflection.Assembly thisA = System.Reflection.Assembly.GetExecutingAssembly();
+
+            // Pick apart strings to build path
+            String imagesPath     = thisA.Location;
+            
+            imagesPath            = System.IO.Path.GetDirectoryName(imagesPath);
+            imagesPath            = System.IO.Path.Combine(imagesPath, "sys");
+
+            imagesPath            = System.IO.Path.Combine(imagesPath, fileName);
+
+            return imagesPath;
+        }
+
+
+        /// <summary>
+        /// This function displays a message box with title, caption and OK button.
+        /// </summary>
+        /// <param name="se">The <see cref="System.Exception"/> thrown.</param>
+        /// <param name="caption">The caption of the message box.</param>
+        internal static void HandleError(System.Exception se, String caption)
+        {      
+            MessageBoxOptions mbOptions = new MessageBoxOptions();
+            MessageBox.Show(null, se.Message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand,
+                MessageBoxDefaultButton.Button1, mbOptions);
+        }
+
+        internal static string GetProgramId(bool includeVersion)
+        {
+            AttributeCollection attributes  = TypeDescriptor.GetAttributes(typeof(ExcelExportAddIn));
+            ProgIdAttribute progIdAttr      = (ProgIdAttribute)attributes[typeof(ProgIdAttribute)];
+
+            if (includeVersion)
+            {
+                return progIdAttr.Value;
+            }
+
+            string revisedStr   = progIdAttr.Value;
+
+            int versionStart    = progIdAttr.Value.LastIndexOf('.');
+
+            if (versionStart > 0)
+            {
+                revisedStr  = progIdAttr.Value.Substring(0, versionStart);
+            }
+
+            return revisedStr;
+        }
+
+        internal static string GetAddInRegistryKey()
+        {
+            string strVersion   = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Major.ToString();
+
+            return @"Software\Elnerex\MindManager\" + strVersion + @"\AddIns\" + GetProgramId(true);
+        }
+    }
+}

@@ -1,0 +1,7 @@
+namespace Elnerex.Wildcat.RestClient
+{
+	public interface IWildcatGroupAclData : IWildcatAclData
+	{
+    	string AclGroupName { get; }
+	}
+}
