@@ -1,0 +1,15 @@
+using System;
+
+namespace Elnerex.IO.Hash
+{
+	unsafe public partial class Murmur2HashUnsafe
+	{
+		public byte[] ComputeHash(byte[] key)
+		{
+			fixed(byte* ptr = key)
+			{
+				return BitConverter.GetBytes(Hash(ptr, key.Length, 3941543435U));
+			}
+		}
+	} //end class definition
+} //end namespace
