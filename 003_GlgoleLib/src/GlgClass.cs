@@ -11,6 +11,150 @@ namespace GlgoleLib {
     [ComImport()]
     public class GlgClass : _DGlg, Glg, _DGlgEvents_Event {
         
+        [DispId(1)]
+        public virtual extern bool SelectEnabled { get; set; }
+        
+        [DispId(2)]
+        public virtual extern bool InputEnabled { get; set; }
+        
+        [DispId(3)]
+        public virtual extern bool SupressErrors { get; set; }
+        
+        [DispId(4)]
+        public virtual extern int UpdatePeriod { get; set; }
+        
+        [DispId(5)]
+        public virtual extern bool TraceEnabled { get; set; }
+        
+        [DispId(6)]
+        public virtual extern bool UseOpenGL { get; set; }
+        
+        [DispId(7)]
+        public virtual extern bool UseMapURL { get; set; }
+        
+        [DispId(8)]
+        public virtual extern bool AlarmsEnabled { get; set; }
+        
+        [DispId(9)]
+        public virtual extern string DrawingFile { get; set; }
+        
+        [DispId(10)]
+        public virtual extern string HProperty0 { get; set; }
+        
+        [DispId(11)]
+        public virtual extern string HProperty1 { get; set; }
+        
+        [DispId(12)]
+        public virtual extern string HProperty2 { get; set; }
+        
+        [DispId(13)]
+        public virtual extern string HProperty3 { get; set; }
+        
+        [DispId(14)]
+        public virtual extern string HProperty4 { get; set; }
+        
+        [DispId(15)]
+        public virtual extern string VProperty0 { get; set; }
+        
+        [DispId(16)]
+        public virtual extern string VProperty1 { get; set; }
+        
+        [DispId(17)]
+        public virtual extern string VProperty2 { get; set; }
+        
+        [DispId(18)]
+        public virtual extern string VProperty3 { get; set; }
+        
+        [DispId(19)]
+        public virtual extern string VProperty4 { get; set; }
+        
+        [DispId(20)]
+        public virtual extern string DLinkName0 { get; set; }
+        
+        [DispId(21)]
+        public virtual extern string DLinkName1 { get; set; }
+        
+        [DispId(22)]
+        public virtual extern string DLinkName2 { get; set; }
+        
+        [DispId(23)]
+        public virtual extern string DLinkName3 { get; set; }
+        
+        [DispId(24)]
+        public virtual extern string DLinkName4 { get; set; }
+        
+        [DispId(25)]
+        public virtual extern double DLinkValue0 { get; set; }
+        
+        [DispId(26)]
+        public virtual extern double DLinkValue1 { get; set; }
+        
+        [DispId(27)]
+        public virtual extern double DLinkValue2 { get; set; }
+        
+        [DispId(28)]
+        public virtual extern double DLinkValue3 { get; set; }
+        
+        [DispId(29)]
+        public virtual extern double DLinkValue4 { get; set; }
+        
+        [DispId(30)]
+        public virtual extern string SLinkName0 { get; set; }
+        
+        [DispId(31)]
+        public virtual extern string SLinkName1 { get; set; }
+        
+        [DispId(32)]
+        public virtual extern string SLinkName2 { get; set; }
+        
+        [DispId(33)]
+        public virtual extern string SLinkName3 { get; set; }
+        
+        [DispId(34)]
+        public virtual extern string SLinkName4 { get; set; }
+        
+        [DispId(35)]
+        public virtual extern string SLinkValue0 { get; set; }
+        
+        [DispId(36)]
+        public virtual extern string SLinkValue1 { get; set; }
+        
+        [DispId(37)]
+        public virtual extern string SLinkValue2 { get; set; }
+        
+        [DispId(38)]
+        public virtual extern string SLinkValue3 { get; set; }
+        
+        [DispId(39)]
+        public virtual extern string SLinkValue4 { get; set; }
+        
+        [DispId(40)]
+        public virtual extern string GLinkName { get; set; }
+        
+        [DispId(41)]
+        public virtual extern double GLinkValueX { get; set; }
+        
+        [DispId(42)]
+        public virtual extern double GLinkValueY { get; set; }
+        
+        [DispId(43)]
+        public virtual extern double GLinkValueZ { get; set; }
+        
+        [DispId(44)]
+        public virtual extern string PrintFile { get; set; }
+        
+        [DispId(45)]
+        public virtual extern string DrawingImageFile { get; set; }
+        
+        [DispId(46)]
+        public virtual extern string DrawingURL { get; set; }
+        
+        [DispId(47)]
+        public virtual extern string DataURL { get; set; }
+        
+        [DispId(48)]
+        public virtual extern string SetupDataURL { get; set; }
+        
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(49)]
         public virtual extern double GetDResource([MarshalAs(UnmanagedType.BStr)] string resource_name);

@@ -10,6 +10,102 @@ namespace GlgoleLib
     [TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface _DGlg
     {
+        [DispId(1)]
+        bool SelectEnabled { get; set; }
+        [DispId(2)]
+        bool InputEnabled { get; set; }
+        [DispId(3)]
+        bool SupressErrors { get; set; }
+        [DispId(4)]
+        int UpdatePeriod { get; set; }
+        [DispId(5)]
+        bool TraceEnabled { get; set; }
+        [DispId(6)]
+        bool UseOpenGL { get; set; }
+        [DispId(7)]
+        bool UseMapURL { get; set; }
+        [DispId(8)]
+        bool AlarmsEnabled { get; set; }
+        [DispId(9)]
+        string DrawingFile { get; set; }
+        [DispId(10)]
+        string HProperty0 { get; set; }
+        [DispId(11)]
+        string HProperty1 { get; set; }
+        [DispId(12)]
+        string HProperty2 { get; set; }
+        [DispId(13)]
+        string HProperty3 { get; set; }
+        [DispId(14)]
+        string HProperty4 { get; set; }
+        [DispId(15)]
+        string VProperty0 { get; set; }
+        [DispId(16)]
+        string VProperty1 { get; set; }
+        [DispId(17)]
+        string VProperty2 { get; set; }
+        [DispId(18)]
+        string VProperty3 { get; set; }
+        [DispId(19)]
+        string VProperty4 { get; set; }
+        [DispId(20)]
+        string DLinkName0 { get; set; }
+        [DispId(21)]
+        string DLinkName1 { get; set; }
+        [DispId(22)]
+        string DLinkName2 { get; set; }
+        [DispId(23)]
+        string DLinkName3 { get; set; }
+        [DispId(24)]
+        string DLinkName4 { get; set; }
+        [DispId(25)]
+        double DLinkValue0 { get; set; }
+        [DispId(26)]
+        double DLinkValue1 { get; set; }
+        [DispId(27)]
+        double DLinkValue2 { get; set; }
+        [DispId(28)]
+        double DLinkValue3 { get; set; }
+        [DispId(29)]
+        double DLinkValue4 { get; set; }
+        [DispId(30)]
+        string SLinkName0 { get; set; }
+        [DispId(31)]
+        string SLinkName1 { get; set; }
+        [DispId(32)]
+        string SLinkName2 { get; set; }
+        [DispId(33)]
+        string SLinkName3 { get; set; }
+        [DispId(34)]
+        string SLinkName4 { get; set; }
+        [DispId(35)]
+        string SLinkValue0 { get; set; }
+        [DispId(36)]
+        string SLinkValue1 { get; set; }
+        [DispId(37)]
+        string SLinkValue2 { get; set; }
+        [DispId(38)]
+        string SLinkValue3 { get; set; }
+        [DispId(39)]
+        string SLinkValue4 { get; set; }
+        [DispId(40)]
+        string GLinkName { get; set; }
+        [DispId(41)]
+        double GLinkValueX { get; set; }
+        [DispId(42)]
+        double GLinkValueY { get; set; }
+        [DispId(43)]
+        double GLinkValueZ { get; set; }
+        [DispId(44)]
+        string PrintFile { get; set; }
+        [DispId(45)]
+        string DrawingImageFile { get; set; }
+        [DispId(46)]
+        string DrawingURL { get; set; }
+        [DispId(47)]
+        string DataURL { get; set; }
+        [DispId(48)]
+        string SetupDataURL { get; set; }
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(0x31)]
         double GetDResource([MarshalAs(UnmanagedType.BStr)] string resource_name);

@@ -9,12 +9,12 @@ namespace GlgoleLib {
     public interface _DGlgEvents_Event {
     }
     
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
-    [Guid("51355695-3873-11cf-BA3F-94DE505063C0")]
-    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface _DGlgEvents {
+    // The provider that _DGlgEvents_Event's ComEventInterface names: the runtime makes one from the control
+    // object when a caller hooks an event of that interface. That interface declares no events, so there is
+    // nothing to connect.
+    internal sealed class _DGlgEvents_EventProvider : _DGlgEvents_Event {
         
-        [DispId(-552)]
-        void AboutBox();
+        public _DGlgEvents_EventProvider(object control) {
+        }
     }
 }

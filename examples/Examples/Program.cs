@@ -11,6 +11,7 @@ namespace Examples
             { "hash", HashExample.Run },
             { "log", LogExample.Run },
             { "usagelog", UsageLogExample.Run },
+            { "glg", GlgExample.Run },
         };
 
         static int Main(string[] args)
