@@ -12,6 +12,7 @@ namespace Examples
             { "log", LogExample.Run },
             { "usagelog", UsageLogExample.Run },
             { "glg", GlgExample.Run },
+            { "swf2pdf", Swf2PdfExample.Run },
         };
 
         static int Main(string[] args)
