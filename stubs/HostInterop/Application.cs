@@ -68,6 +68,7 @@ namespace Elnerex.MindManager.Interop
         public MapParts MapParts { get; } = new MapParts();
         public ControlStripTypeRegistry ControlStripTypeRegistry { get; } = new ControlStripTypeRegistry();
         public CustomMdiWindows CustomMdiWindows { get; } = new CustomMdiWindows();
+        public ExportFilters ExportFilters { get; } = new ExportFilters();
 
         public void SetPath(MmDirectory directory, string path) => paths[directory] = path;
         public string GetPath(MmDirectory directory) => paths[directory];
@@ -397,4 +398,41 @@ namespace Elnerex.MindManager.Interop
 
     /// <summary>The host's own extra windows; this stand-in has none.</summary>
     public class CustomMdiWindows : HostCollection<object> { }
+
+    public class ExportFilters : HostCollection<ExportFilter>
+    {
+        /// <summary>Adds a filter for files with the extension; the same add-in and extension give the same filter back.</summary>
+        public ExportFilter Add(string progId, string extension, string description)
+        {
+            foreach (ExportFilter filter in Items)
+                if (filter.ProgId == progId && filter.Extension == extension) return filter;
+            var added = new ExportFilter(progId, extension, description);
+            Items.Add(added);
+            return added;
+        }
+    }
+
+    public delegate void ExportEventHandler(Document document, string filePath, out bool isSucceeded);
+
+    /// <summary>A file type the host can save a map as, written by an add-in.</summary>
+    public class ExportFilter
+    {
+        internal ExportFilter(string progId, string extension, string description)
+        {
+            ProgId = progId; Extension = extension; Description = description;
+        }
+
+        public string ProgId { get; }
+        public string Extension { get; }
+        public string Description { get; }
+        public event ExportEventHandler Export;
+
+        /// <summary>Has the add-in save the document to the file; returns whether it did.</summary>
+        public bool Run(Document document, string filePath)
+        {
+            bool isSucceeded = false;
+            Export?.Invoke(document, filePath, out isSucceeded);
+            return isSucceeded;
+        }
+    }
 }

@@ -175,6 +175,8 @@ namespace Elnerex.MindManager.Interop
         public string Resources { get; set; } = "";
         public string Categories { get; set; } = "";
 
+        public bool Milestone { get; set; }
+        public double EffortInHours { get; set; }
         public bool PriorityReadOnly { get; set; }
         public bool CompleteReadOnly { get; set; }
         public bool StartDateReadOnly { get; set; }
@@ -195,7 +197,7 @@ namespace Elnerex.MindManager.Interop
 
         public bool IsEmpty => Priority == MmTaskPriority.mmTaskPriorityNone && Complete < 0
             && StartDate == default(DateTime) && DueDate == default(DateTime) && DurationInHours == 0
-            && Resources.Length == 0 && Categories.Length == 0;
+            && Resources.Length == 0 && Categories.Length == 0 && !Milestone && EffortInHours == 0;
     }
 
     public class Icon

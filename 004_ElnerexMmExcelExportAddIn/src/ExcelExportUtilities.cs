@@ -7,10 +7,10 @@ using System.Windows.Forms;
 namespace Elnerex.MmExcelExportAddIn
 {
     /// <summary>
-    /// This class, ExceExportAddInUtilities, contains a collection of helper methods
+    /// This class, ExcelExportUtilities, contains a collection of helper methods
     /// for locating images, showing error messages and building the add-in's registry key.
     /// </summary>
-    internal static class ExceExportAddInUtilities
+    internal static class ExcelExportUtilities
     {
         /// <summary>
         /// This function returns the fullpath image file name given the
@@ -47,6 +47,38 @@ namespace Elnerex.MmExcelExportAddIn
             MessageBoxOptions mbOptions = new MessageBoxOptions();
             MessageBox.Show(null, se.Message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand,
                 MessageBoxDefaultButton.Button1, mbOptions);
+        }
+
+        /// <summary>
+        /// This function asks the user, in a save-file dialog, for the name of a file with the given
+        /// extension. The active document's name is offered first.
+        /// </summary>
+        /// <returns>True if the user chose a file.</returns>
+        internal static bool GetFilePath(bool overwritePrompt, Elnerex.MindManager.Interop.Application application,
+            string fileExtension, out string filePath)
+        {
+            filePath    = String.Empty;
+
+            using (SaveFileDialog dialog = new SaveFileDialog())
+            {
+                dialog.OverwritePrompt  = overwritePrompt;
+                dialog.DefaultExt       = fileExtension;
+                dialog.Filter           = String.Format(MmExcelExportAddIn.FileDialogFilter, fileExtension);
+
+                if (application.ActiveDocument != null)
+                {
+                    dialog.FileName     = System.IO.Path.ChangeExtension(application.ActiveDocument.Name, fileExtension);
+                }
+
+                if (dialog.ShowDialog() != DialogResult.OK)
+                {
+                    return false;
+                }
+
+                filePath    = dialog.FileName;
+            }
+
+            return true;
         }
 
         internal static string GetProgramId(bool includeVersion)
