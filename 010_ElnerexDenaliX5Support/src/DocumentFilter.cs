@@ -1,6 +1,9 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Imaging;
 using System.IO;
+using System.Text;
 using System.Xml;
 
 namespace Elnerex.Denali.X5Support {
@@ -212,6 +215,43 @@ namespace Elnerex.Denali.X5Support {
             }
 
             return elements;
+        }
+
+        /// <summary>
+        /// Gets the name of the binary that the data names, if the binaries hold one by that name.
+        /// </summary>
+        protected string GetBinaryFileName(byte[] data) {
+            if (Binaries != null) {
+                string fileName = Encoding.UTF8.GetString(data);
+                if (Binaries.ContainsKey(fileName)) {
+                    return fileName;
+                }
+            }
+
+            return null;
+        }
+
+        /// <summary>
+        /// Re-encodes an image as PNG. Data that is no image, or a PNG already, stays as it is.
+        /// </summary>
+        protected static byte[] ConvertToPng(byte[] data) {
+            try {
+                using (MemoryStream imageStream = new MemoryStream(data)) {
+                    using (Image image = Image.FromStream(imageStream)) {
+                        if (image.RawFormat.Equals(ImageFormat.Png)) {
+                            return data;
+                        }
+
+                        using (MemoryStream pngStream = new MemoryStream()) {
+                            image.Save(pngStream, ImageFormat.Png);
+                            return pngStream.ToArray();
+                        }
+                    }
+                }
+            }
+            catch (ArgumentException) {
+                return data;
+            }
         }
 
         #endregion

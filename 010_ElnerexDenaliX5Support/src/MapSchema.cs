@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Xml;
 
 namespace Elnerex.Denali.X5Support {
     internal class MapSchema {
@@ -80,7 +81,23 @@ namespace Elnerex.Denali.X5Support {
                 resourceStream.Read(resourceBytes, 0, resourceBytes.Length);
             }
 
-            return resourceBytes;
+            return RemoveDocumentation(resourceBytes);
+        }
+
+        /// <summary>
+        /// Copies a schema without its documentation, through MapSchemaWriterFilter.
+        /// </summary>
+        private static byte[] RemoveDocumentation(byte[] schemaBytes) {
+            using (MemoryStream stream = new MemoryStream()) {
+                using (XmlReader reader = XmlReader.Create(new MemoryStream(schemaBytes))) {
+                    using (XmlWriter writer = XmlWriter.Create(stream)) {
+                        MapSchemaWriterFilter filter = new MapSchemaWriterFilter(reader, writer);
+                        filter.Filter();
+                    }
+                }
+
+                return stream.ToArray();
+            }
         }
 
         #endregion

@@ -11,8 +11,10 @@ namespace Examples
             { "hash", HashExample.Run },
             { "log", LogExample.Run },
             { "usagelog", UsageLogExample.Run },
+            { "wildcat", WildcatExample.Run },
             { "glg", GlgExample.Run },
             { "swf2pdf", Swf2PdfExample.Run },
+            { "x5", X5Example.Run },
         };
 
         static int Main(string[] args)
