@@ -11,7 +11,6 @@ namespace Examples
             { "hash", HashExample.Run },
             { "log", LogExample.Run },
             { "usagelog", UsageLogExample.Run },
-            { "wildcat", WildcatExample.Run },
             { "glg", GlgExample.Run },
             { "swf2pdf", Swf2PdfExample.Run },
             { "x5", X5Example.Run },
