@@ -135,11 +135,11 @@ namespace Elnerex.MindManager.Interop
     /// <summary>The named attributes of one namespace; a missing one reads as "".</summary>
     public class CustomAttributes
     {
-        internal readonly Dictionary<string, string> Values = new Dictionary<string, string>();
-        public bool HasAttribute(string name) => Values.ContainsKey(name);
-        public string GetAttributeValue(string name) => Values.TryGetValue(name, out string value) ? value : "";
-        public void SetAttributeValue(string name, string value) => Values[name] = value ?? "";
-        public void DeleteAttribute(string name) => Values.Remove(name);
+        public IDictionary<string, string> Values { get; } = new SortedDictionary<string, string>();
+        public bool HasAttribute(string strName) => Values.ContainsKey(strName);
+        public string GetAttributeValue(string strName) => Values.TryGetValue(strName, out string value) ? value : "";
+        public void SetAttributeValue(string strName, string strValue) => Values[strName] = strValue ?? "";
+        public void DeleteAttribute(string strName) => Values.Remove(strName);
         public void DeleteAll() => Values.Clear();
     }
 

@@ -38,7 +38,7 @@ namespace Elnerex.MindManager.Interop
         public string TopicLabel { get; set; } = "";
         public Color TextColor { get; } = new ColorClass();
         public Color FillColor { get; } = new ColorClass();
-        public Font Font { get; } = new Font();
+        public TopicFont Font { get; } = new TopicFont();
         public Frame Frame { get; } = new Frame();
         public Hyperlink Hyperlink { get; } = new Hyperlink();
         public BusinessTopic BusinessTopic { get; }
@@ -92,7 +92,8 @@ namespace Elnerex.MindManager.Interop
         public TextLabels TextLabels() => new TextLabels(this);
 
         public CustomAttributes Attributes(string ns) => AttributeStore.Get(ns);
-        public bool HasAttributesNamespace(string ns) => AttributeStore.Contains(ns);
+        public bool HasAttributesNamespace(string Name) => AttributeStore.Contains(Name);
+        public IDictionary<string, CustomAttributes> AttributeNamespaces => AttributeStore.Namespaces;
 
         public bool ContainsControlStripType(string uri) => ControlStripTypes.Contains(uri);
 
@@ -242,6 +243,7 @@ namespace Elnerex.MindManager.Interop
         }
 
         public bool HasStockIcon(MmStockIcon icon) => topic.UserIconList.Exists(i => i.Type == MmIconType.mmIconStock && i.StockIcon == icon);
+        public bool ContainsStockIcon(MmStockIcon icon) => HasStockIcon(icon);
         public bool HasCustomIcon(string signature) => topic.UserIconList.Exists(i => i.CustomIconSignature == signature);
         public bool ContainsCustomIcon(string signature) => HasCustomIcon(signature);
 
@@ -335,7 +337,8 @@ namespace Elnerex.MindManager.Interop
     /// <summary>A colour an add-in makes itself.</summary>
     public class ColorClass : Color { }
 
-    public class Font
+    /// <summary>A topic's font (named so as not to hide System.Drawing.Font from the add-ins).</summary>
+    public class TopicFont
     {
         private MmAttributeFlags set;
         private bool bold, italic, underline, strikethrough;
