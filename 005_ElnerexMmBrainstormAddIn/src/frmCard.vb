@@ -90,9 +90,11 @@ Public Class frmCard
         Me.cboCardType.Text = mform.cboCardType.Text
     End Sub
 
+    ''' <summary>
+    ''' Turns the first card of the main form's current selection, so the window opens face up.
+    ''' </summary>
     Public Sub SetStartCard()
-
-
+        mform.CardNext(False)
     End Sub
 
     ''' <summary>
