@@ -30,7 +30,13 @@ namespace MmHost
             }
             host = new Application((MmEdition)Enum.Parse(typeof(MmEdition), args[0], true));
             MapFile.Load(host, args[2]);
-            addIn = (IDTExtensibility2)Activator.CreateInstance(FindAddIn(args[1]));
+            Type type = FindAddIn(args[1]);
+            if (type == null)
+            {
+                Console.Error.WriteLine("no add-in with the ProgId " + args[1] + " beside MmHost.exe");
+                return 2;
+            }
+            addIn = (IDTExtensibility2)Activator.CreateInstance(type);
             Array custom = new object[0];
             addIn.OnConnection(host, ext_ConnectMode.ext_cm_Startup, null, ref custom);
             addIn.OnStartupComplete(ref custom);
@@ -55,7 +61,7 @@ namespace MmHost
                     && t.GetCustomAttributes(typeof(ProgIdAttribute), false).Cast<ProgIdAttribute>().Any(a => a.Value == progId));
                 if (found != null) return found;
             }
-            throw new ArgumentException("no add-in with the ProgId " + progId);
+            return null;
         }
 
         static void ReadInput()
