@@ -343,6 +343,8 @@ namespace Elnerex.MindManager.Interop
                 control.Dock = System.Windows.Forms.DockStyle.Fill;
                 frame.Controls.Add(control);
                 control.Visible = true;
+                // Held in the frame, a form gets a new window; the pane reports that one.
+                content = control.Handle.ToInt32();
             }
         }
 
