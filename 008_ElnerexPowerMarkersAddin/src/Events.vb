@@ -16,16 +16,16 @@ Friend Module Events
 
 #Region "Events"
 
-	Private WithEvents m_EventIdle As MindManager.Event
+	Private WithEvents m_EventIdle As MindManager.Interop.Event
 	Private o_IdleTransaction As clsTransactionWrapper
-	Private WithEvents m_EventDocActivated As MindManager.Event
-	Private WithEvents m_EventDocClosing As MindManager.Event
-	Private WithEvents m_EventSelectionChanged As MindManager.Event
-	Private WithEvents m_EventBeforeObjectModified As MindManager.Event
-	Private WithEvents m_EventAfterObjectModified As MindManager.Event
-	Private WithEvents m_EventObjectAdded As MindManager.Event
-	Private WithEvents m_EventObjectDeleted As MindManager.Event
-	Private WithEvents m_EventMarkerPaneRefreshed As MindManager.Event
+	Private WithEvents m_EventDocActivated As MindManager.Interop.Event
+	Private WithEvents m_EventDocClosing As MindManager.Interop.Event
+	Private WithEvents m_EventSelectionChanged As MindManager.Interop.Event
+	Private WithEvents m_EventBeforeObjectModified As MindManager.Interop.Event
+	Private WithEvents m_EventAfterObjectModified As MindManager.Interop.Event
+	Private WithEvents m_EventObjectAdded As MindManager.Interop.Event
+	Private WithEvents m_EventObjectDeleted As MindManager.Interop.Event
+	Private WithEvents m_EventMarkerPaneRefreshed As MindManager.Interop.Event
 
 	''' <summary>
 	''' These are the change kinds passed to NotifyTopicChange and NotifyObjectChange.
@@ -166,7 +166,7 @@ Friend Module Events
 	''' <summary>
 	''' ByRef clears the caller's module field, not just a local copy.
 	''' </summary>
-	Private Sub p_DestroyEvent(ByRef m_Event As MindManager.Event)
+	Private Sub p_DestroyEvent(ByRef m_Event As MindManager.Interop.Event)
 		If (m_Event IsNot Nothing) Then
 			m_Event.Enabled = False
 			m_Event = Nothing
@@ -318,7 +318,7 @@ Friend Module Events
 
 	Friend Sub p_EventDocActivated_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventDocActivated.Fire
@@ -445,7 +445,7 @@ Friend Module Events
 
 	Friend Sub p_EventDocClosing_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventDocClosing.Fire
@@ -491,7 +491,7 @@ Friend Module Events
 
 	Friend Sub m_EventIdle_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventIdle.Fire
@@ -558,9 +558,9 @@ Friend Module Events
 
 		Try
 			With m_MindManager
-				For Each o_RibbonTab As MindManager.RibbonTab In .Ribbon.Tabs
+				For Each o_RibbonTab As MindManager.Interop.RibbonTab In .Ribbon.Tabs
 					i_ItemsCount = i_ItemsCount + 1
-					For Each o_RibbonGroup As MindManager.RibbonGroup In o_RibbonTab.Groups
+					For Each o_RibbonGroup As MindManager.Interop.RibbonGroup In o_RibbonTab.Groups
 						i_ItemsCount = i_ItemsCount + 1
 
 						i_ItemsCount = i_ItemsCount + o_RibbonGroup.GroupControls.Count
@@ -596,7 +596,7 @@ Friend Module Events
 
 	Friend Sub m_EventObjectAdded_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventObjectAdded.Fire
@@ -612,7 +612,7 @@ Friend Module Events
 			End If
 
 			' The event is registered for after-time only. This check ignores any other timing.
-			If (time = MindManager.MmEventTime.mmEventTimeAfter) Then
+			If (time = MindManager.Interop.MmEventTime.mmEventTimeAfter) Then
 
 				Dim o_DocObj As DocumentObject
 				Dim b_Modified As Boolean
@@ -622,30 +622,30 @@ Friend Module Events
 
 				If (o_DocObj IsNot Nothing) Then
 					Select Case o_DocObj.Type
-						Case MindManager.MmDocumentObjectType.mmDocumentObjectBoundary
+						Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectBoundary
 							i = i + 1
 							m_Topic(i) = CType(CType(pSource, Boundary).Topic, Topic)
 							b_Modified = True
 
-						Case MindManager.MmDocumentObjectType.mmDocumentObjectRelationship
+						Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectRelationship
 							Dim m_Relationship As Relationship = CType(pSource, Relationship)
 							b_Modified = True
 
-							If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.MmDocumentObjectType.mmDocumentObjectTopic) Then
+							If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 								i = i + 1
-								m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Topic)
+								m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Interop.Topic)
 							End If
 
-							If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.MmDocumentObjectType.mmDocumentObjectTopic) Then
+							If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 								i = i + 1
-								m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Topic)
+								m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Interop.Topic)
 							End If
 
 							m_Relationship = Nothing
 
-						Case MindManager.MmDocumentObjectType.mmDocumentObjectTopic
+						Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic
 							i = i + 1
-							m_Topic(i) = CType(pSource, MindManager.Topic)
+							m_Topic(i) = CType(pSource, MindManager.Interop.Topic)
 
 					End Select
 
@@ -692,7 +692,7 @@ Friend Module Events
 
 	Friend Sub m_EventObjectDeleted_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventObjectDeleted.Fire
@@ -704,7 +704,7 @@ Friend Module Events
 
 			' The delete event is registered for before-time. At that point the object and its
 			' document are still reachable.
-			If (time = MindManager.MmEventTime.mmEventTimeBefore) Then
+			If (time = MindManager.Interop.MmEventTime.mmEventTimeBefore) Then
 				' Deleting an object switches off the before-modified event, and only the
 				' after-modified handler turns it back on, when its source touched at least one
 				' topic. A delete therefore suppresses before-modified notifications until the
@@ -719,10 +719,10 @@ Friend Module Events
 						Select Case o_DocObj.Type
 							' Boundaries and relationships are reported as objects. Topics are
 							' reported through the topic path.
-							Case MindManager.MmDocumentObjectType.mmDocumentObjectBoundary, MindManager.MmDocumentObjectType.mmDocumentObjectRelationship
+							Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectBoundary, MindManager.Interop.MmDocumentObjectType.mmDocumentObjectRelationship
 								o_Maps.Map(o_DocObj.Document).NotifyObjectChange(o_DocObj, enumTopicChangeNotifications.tce_Deleted)
 
-							Case MindManager.MmDocumentObjectType.mmDocumentObjectTopic
+							Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic
 								Dim m_Topic As Topic = CType(pSource, Topic)
 								o_Maps.Map(m_Topic.Document).NotifyTopicChange(m_Topic, enumTopicChangeNotifications.tce_Deleted)
 								m_Topic = Nothing
@@ -751,7 +751,7 @@ Friend Module Events
 
 	Friend Sub m_EventBeforeObjectModified_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventBeforeObjectModified.Fire
@@ -771,24 +771,24 @@ Friend Module Events
 				Select Case m_DocObj.Type
 					' Boundaries are not handled here. Only relationships, through their connected
 					' topics, and topics themselves produce notifications.
-					Case MindManager.MmDocumentObjectType.mmDocumentObjectRelationship
+					Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectRelationship
 						Dim m_Relationship As Relationship = CType(pSource, Relationship)
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
-							m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Topic)
+							m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Interop.Topic)
 						End If
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
-							m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Topic)
+							m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Interop.Topic)
 						End If
 
 						m_Relationship = Nothing
 
-					Case MindManager.MmDocumentObjectType.mmDocumentObjectTopic
+					Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic
 						i = i + 1
-						m_Topic(i) = CType(pSource, MindManager.Topic)
+						m_Topic(i) = CType(pSource, MindManager.Interop.Topic)
 
 				End Select
 
@@ -815,7 +815,7 @@ Friend Module Events
 			Else
 				' When the source is not a document object, pExtra may carry a marker group. That
 				' case is only traced.
-				Dim o_MapMarkerGroup As MindManager.MapMarkerGroup = Nothing
+				Dim o_MapMarkerGroup As MindManager.Interop.MapMarkerGroup = Nothing
 
 				If (f_ObjectToMapMarkerGroup(pExtra, o_MapMarkerGroup) = True) Then
 					p_Trace(clsTracePane.enumTraceLevel.trl_Debug, "Map Marker Group " & o_MapMarkerGroup.Name & " before-modification event fired")
@@ -835,7 +835,7 @@ Friend Module Events
 
 	Friend Sub m_EventAfterObjectModified_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventAfterObjectModified.Fire
@@ -852,24 +852,24 @@ Friend Module Events
 
 			If (m_DocObj IsNot Nothing) Then
 				Select Case m_DocObj.Type
-					Case MindManager.MmDocumentObjectType.mmDocumentObjectRelationship
+					Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectRelationship
 						Dim m_Relationship As Relationship = CType(pSource, Relationship)
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
-							m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Topic)
+							m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Interop.Topic)
 						End If
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
-							m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Topic)
+							m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Interop.Topic)
 						End If
 
 						m_Relationship = Nothing
 
-					Case MindManager.MmDocumentObjectType.mmDocumentObjectTopic
+					Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic
 						i = i + 1
-						m_Topic(i) = CType(pSource, MindManager.Topic)
+						m_Topic(i) = CType(pSource, MindManager.Interop.Topic)
 
 				End Select
 
@@ -919,7 +919,7 @@ Friend Module Events
 	''' </summary>
 	Private Sub m_EventSelectionChanged_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventSelectionChanged.Fire
@@ -947,7 +947,7 @@ Friend Module Events
 
 	Private Sub m_EventMarkerPaneRefreshed_Fire(
 		ByVal eventFlag As Integer,
-		ByVal time As MindManager.MmEventTime,
+		ByVal time As MindManager.Interop.MmEventTime,
 		ByVal pSource As Object,
 		ByRef pExtra As Object
 	) Handles m_EventMarkerPaneRefreshed.Fire

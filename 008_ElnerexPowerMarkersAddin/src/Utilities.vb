@@ -28,6 +28,7 @@ Module Utilities
    'DEBUG OR TEMPORARY FLAGS ----------------------------------------------------
    '
    Friend Const N_NoIndex As Integer = -9999                'Marks non-indexed lists and view-configurations.
+   Friend Const wt_WorkPatches As Integer = 0               'Work patches in place, one bit each (none).
    Friend Const B_EnhancedOrphanHandling As Boolean = True  'ControlStripTypes vs OrphanedWBT -- ENABLED.
    Friend Const B_NewMapIndexingPermitted As Boolean = True 'Editing non-indexed maps -- ENABLED.
    Friend o_Options As clsOptions
@@ -1610,7 +1611,10 @@ Module Utilities
    Friend Sub p_ReselectActiveDocument()
 
       If f_IsDocumentActive() Then
-         SetFocus(m_MindManager.ActiveDocument.Window.hWnd)
+         Try
+            SetFocus(m_MindManager.ActiveDocument.Window.hWnd)
+         Catch e_Ex As TypeLoadException          'No user32 (under Mono): focus stays where it is.
+         End Try
       End If
 
    End Sub
@@ -1795,7 +1799,7 @@ Module Utilities
    End Function
    '
    'Set tooltip text.
-   Friend Sub p_SetToolTip(ByVal o_Tip As ToolTip, ByVal o_Control As Control, ByVal s_Text As String)
+   Friend Sub p_SetToolTip(ByVal o_Tip As ToolTip, ByVal o_Control As Windows.Forms.Control, ByVal s_Text As String)
       '
       With o_Tip
          .SetToolTip(o_Control, f_ToolTipText(s_Text))   'Convert from resource code to text.

@@ -15,7 +15,7 @@ Friend Class clsIntList
       If o_Group IsNot Nothing Then
          ' The single-choice flag and behaviour come from the group. Without a group, the list
          ' combines values and is not single-choice.
-         b__IsMutex = o_Group(False)
+         b__IsMutex = o_Group.IsMutex(False)
          e__Behaviour = o_Group.Behaviour
       End If
    End Sub

@@ -191,7 +191,7 @@ Friend Class clsMap
         With o__TreeView
             .Visible = False
             .BorderStyle = BorderStyle.FixedSingle
-            .BackColor = Color.White
+            .BackColor = Drawing.Color.White
             .Margin = New Padding(3)
             .ItemHeight = 19
             .ShowLines = True
@@ -1274,6 +1274,20 @@ Friend Class clsMap
     End Sub
 
     ''' <summary>
+    ''' Runs on every idle pass once the host's UI is ready (Events.vb). While a pass is under way
+    ''' the Stepper takes its next batch of steps. An idle map does nothing.
+    ''' </summary>
+    Friend Sub Idle()
+        '
+        If b__IsValidMap AndAlso e__IndexingStatus <> enumIndexingStatus.ixs_Idle Then
+            '
+            Stepper.RunDeltaBatch(Stepper.ProgressBar)
+            '
+        End If
+        '
+    End Sub
+
+    ''' <summary>
     ''' The order is deliberate. The hot list is cleared, empty nodes are shown, groups are
     ''' reloaded, the stale flag is reset, and only then is compatibility checked against the fresh
     ''' groups and the control strip URIs reset.
@@ -2256,7 +2270,7 @@ Friend Class clsMap
             End If
             'Set the font and color to distinguish a group header
             o_GroupNode.NodeFont = New Font("Arial", 9, FontStyle.Bold)
-            o_GroupNode.ForeColor = Color.FromArgb(255, 60, 91, 208)
+            o_GroupNode.ForeColor = Drawing.Color.FromArgb(255, 60, 91, 208)
         End If
         '
         Return b_Success
@@ -2383,7 +2397,7 @@ Friend Class clsMap
                                                                 o_Bmp) Then
                         ' The modified image is stored under the base key plus the marker's value,
                         ' so differently modified copies of one icon get different keys.
-                        s_ImageKey = s_ImageKey & o__SessionMarkerSet(i_GroupIndex).Marker(i_MarkerIndex)(False)
+                        s_ImageKey = s_ImageKey & o__SessionMarkerSet(i_GroupIndex).Marker(i_MarkerIndex).Signature(False)
                         o__TreeView.ImageList.Images.Add(s_ImageKey, o_Bmp)
                         o_MarkerNode.ImageKey = s_ImageKey
                         o_MarkerNode.SelectedImageKey = s_ImageKey
@@ -2633,7 +2647,7 @@ Friend Class clsMap
                     If i_MarkerIndex >= 0 And i_MarkerIndex < _
                         o__SessionMarkerSet(i_GroupIndex).Count Then
                         s_NoteKey = s_NoteKey & _
-                                o__SessionMarkerSet(i_GroupIndex).Marker(i_MarkerIndex)(True)
+                                o__SessionMarkerSet(i_GroupIndex).Marker(i_MarkerIndex).Signature(True)
                     Else
                         ' Out-of-range indices still produce a key, ending in "?", so callers get
                         ' a key that matches no normally built node rather than an exception.

@@ -400,7 +400,7 @@ Friend Class clsMapMarkerSet
                                         "")
                                     Me.b__SyncMarkerSetStatusActive = True
                                 ElseIf (Not (.RawName(False) = .RawName(True))) _
-                                Or (Not (.Mutex(False) = .Mutex(True))) Then
+                                Or (Not (.IsMutex(False) = .IsMutex(True))) Then
                                     ' Checks for renamed groups: we cannot effectively track renamed
                                     ' groups, so we treat them as deleted and created.
                                     .IsDeleted = True
@@ -1188,7 +1188,7 @@ Friend Class clsMapMarkerSet
                                 o_NewTopic, _
                                 Me.Groups(Iz).Type, _
                                 Me.Groups(Iz).Name, _
-                                Me.Groups(Iz).Mutex, _
+                                Me.Groups(Iz).IsMutex, _
                                 Me.Groups(Iz).Behaviour, _
                                 True)
 
@@ -1420,7 +1420,7 @@ Friend Class clsMapMarkerSet
     As Boolean
         ' Enumerates marker signature list and removes markers. If b_Abandoned specified,
         ' it only removes markers from abandoned groups (marker sigs with exclamation marks).
-        Dim o_Groups As clsIntList = New clsIntList()
+        Dim o_Groups As clsIntList = New clsIntList(Nothing, Nothing)
         Dim o_Marker As clsMarker = Nothing
         Dim b_Retval As Boolean = False
 
@@ -1506,7 +1506,7 @@ Friend Class clsMapMarkerSet
                     enumManagedBehaviour.mgb_Averaging
                         ' In a mutex group, any exherited entry suppresses local ones. Otherwise
                         ' only the first local entry is considered.
-                        If Me.Groups(Iz).Mutex Then
+                        If Me.Groups(Iz).IsMutex Then
                             If Not o_Exherited.Item(Iz).IsEmpty Then
                                 ' Mutex group: if there are exherited non-filtered auto
                                 ' markers, they are hot.

@@ -24,7 +24,7 @@ Friend Class clsMarker
         ' Type, mutex flag and parent signature are copied from the group once, so all markers
         ' of a group share them. Load needs these fields set before it runs.
         e__Type = o__MarkerGroup.Type
-        b__IsMutex = o__MarkerGroup.Item
+        b__IsMutex = o__MarkerGroup.IsMutex
         s__ParentSig = o__MarkerGroup.Signature
 
         ' load with the input data

@@ -472,7 +472,7 @@ Friend Class clsMarkerGroup
 
                     If Not b Then
                         For i = 0 To o__MapMarkerSet.Count - 1
-                            o_MarkerSet = o__MapMarkerSet.Item(i)
+                            o_MarkerSet = o__MapMarkerSet(i)
                             If o_MarkerSet.Type = o_MarkerGroup Then
                                 For j = 0 To o_MarkerSet.Count - 1
                                     If o_MarkerSet.Marker(j).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_DynamicUser Then
@@ -1120,7 +1120,7 @@ Friend Class clsMarkerGroup
             ' carries, not the inherited one. Permission needs that index to be in the current
             ' list and the signature list not to hold that marker yet. The index is passed
             ' ByVal, so the caller's value is unchanged.
-            f_ContinuePermission = o_Current.Item(i__Index).Contains(i_MarkerIndex) And Not o_SigList.ContainsMarker(o__Markers(i_MarkerIndex)(True), False, True)
+            f_ContinuePermission = o_Current.Item(i__Index).Contains(i_MarkerIndex) And Not o_SigList.ContainsMarker(o__Markers(i_MarkerIndex).Signature(True), False, True)
         End If
 
         If f_ContinuePermission Then

@@ -301,7 +301,7 @@ Friend Class clsSignatureList
 
             Dim b_Reinstate As Boolean
 
-            Events.p_SuspendTopicEvents(x_Reinstate:=b_Reinstate)
+            Events.p_SuspendTopicEvents(b_Events:=b_Reinstate)
 
             Try
                 If Me.s__TopicSig.Length > 0 Then

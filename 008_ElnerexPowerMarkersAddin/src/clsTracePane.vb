@@ -427,7 +427,7 @@ Friend Class clsTracePane
             Case enumTraceReports.trr_WatchMapUpdates
                 WatchFlag(enumWatchFlags.twf_MapUpdates) = Not WatchFlag(enumWatchFlags.twf_MapUpdates)
             Case enumTraceReports.trr_ReportMaps
-                p_Trace(i_TraceLevel, o_Maps.Dump)
+                p_Trace(i_TraceLevel, o_Maps.Dump("", True))
             Case enumTraceReports.trr_ReportMapMarkerSet
                 If o_Maps.HasValidMap Then
                     'just in case
@@ -435,7 +435,7 @@ Friend Class clsTracePane
                         o_Maps.ActiveMap.SessionMarkerSet.LoadGroups()
                     End If
                     p_Trace(i_TraceLevel, f_Format("%n%%1%%n%%2%%n%%1%", _
-                        "------------------------", o_Maps.ActiveMap.SessionMarkerSet.Dump))
+                        "------------------------", o_Maps.ActiveMap.SessionMarkerSet.Dump("", True)))
                     p_Trace(i_TraceLevel, o_Maps.ActiveMap.SessionMarkerSet.Check)
                 Else
                     p_Trace(i_TraceLevel, "No document open")
@@ -495,19 +495,19 @@ Friend Class clsTracePane
                 End If
             Case enumTraceReports.trr_ReportCustomIcons
                 If o_Maps.HasValidMap Then
-                    p_Trace(i_TraceLevel, o_Maps.ActiveMap.CustomIcons.Dump)
+                    p_Trace(i_TraceLevel, o_Maps.ActiveMap.CustomIcons.Dump("", True))
                 End If
             Case enumTraceReports.trr_ReportHotList
                 If o_Maps.HasValidMap Then
-                    p_Trace(i_TraceLevel, o_Maps.ActiveMap.HotList.Dump)
+                    p_Trace(i_TraceLevel, o_Maps.ActiveMap.HotList.Dump("", True))
                 End If
             Case enumTraceReports.trr_ReportTreeView
                 If Not o_HotListPane Is Nothing Then
-                    p_Trace(i_TraceLevel, o_HotListPane.Dump)
+                    p_Trace(i_TraceLevel, o_HotListPane.Dump("", True))
                 End If
             Case enumTraceReports.trr_ReportOptions
                 If Not o_Options Is Nothing Then
-                    p_Trace(i_TraceLevel, o_Options.Dump("Option settings"))
+                    p_Trace(i_TraceLevel, o_Options.Dump("Option settings", True))
                 End If
             Case enumTraceReports.trr_ReportLicense
                 If Not o_Options Is Nothing Then
@@ -543,7 +543,7 @@ Friend Class clsTracePane
                         ' Only a topic as the primary object is reported.
                         If .Selection.Count > 0 AndAlso .Selection.PrimaryObject.Type = _
                                 Elnerex.MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTypeTopic Then
-                            Dim o_TopicWrapper As New clsTopicWrapper(.Selection.PrimaryTopic)
+                            Dim o_TopicWrapper As New clsTopicWrapper(.Selection.PrimaryTopic, o_Maps.HideCompleted)
                             p_Trace(i_TraceLevel, o_TopicWrapper.Dump)
                             o_TopicWrapper = Nothing
                         End If

@@ -27,7 +27,7 @@ Friend Class frmHotList
             .tsbtnCopy.ToolTipText = f_ToolTipText(f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_Copy_Tip, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%"), False)
             .tsbtnCopy.Visible = False
             .lblListEmpty.Text = f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_ListEmpty, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
-            .lblListEmpty.BackColor = Color.White
+            .lblListEmpty.BackColor = Drawing.Color.White
 
         End With
 

@@ -28,14 +28,21 @@ Friend Class frmTrace
         .CboLevel.Items.Add(Utilities.f_CleanEnumName(clsTracePane.enumTraceLevel.trl_Events.ToString))
         ' The items above are added in the same order as the trace levels, so the level value
         ' doubles as the list index. Reordering them would select the wrong entry.
-        .CboLevel.SelectedIndex = Utilities.o_Trace.Support_Level
+        .CboLevel.SelectedIndex = Utilities.o_Trace.Level
         ' Sending commands is only possible at Debug level or higher, because each word is
         ' reported at Debug level.
-        .TxtCommand.Enabled = Utilities.o_Trace.Support_Level >= clsTracePane.enumTraceLevel.trl_Debug
-        .BtnCommand.Enabled = Utilities.o_Trace.Support_Level >= clsTracePane.enumTraceLevel.trl_Debug
+        .TxtCommand.Enabled = Utilities.o_Trace.Level >= clsTracePane.enumTraceLevel.trl_Debug
+        .BtnCommand.Enabled = Utilities.o_Trace.Level >= clsTracePane.enumTraceLevel.trl_Debug
       End If
 
     End With
+  End Sub
+
+  Private Sub CboLevel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboLevel.SelectedIndexChanged
+    ' The list index is the level value (see p_Load).
+    If Not Utilities.o_Trace Is Nothing AndAlso CboLevel.SelectedIndex >= 0 Then
+      Utilities.o_Trace.Level = CType(CboLevel.SelectedIndex, clsTracePane.enumTraceLevel)
+    End If
   End Sub
 
   Private Sub BtnCopy_Click _
