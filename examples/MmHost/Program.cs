@@ -114,13 +114,18 @@ namespace MmHost
                     case "print":
                         MapFile.Print(document, Console.Out);
                         break;
+                    case "export":
+                        string extension = Path.GetExtension(words[1]).TrimStart('.');
+                        ExportFilter filter = host.ExportFilters.Cast<ExportFilter>().First(f => f.Extension == extension);
+                        Console.WriteLine(filter.Run(document, words[1]) ? "exported " + words[1] : "export failed");
+                        break;
                     case "quit":
                         Array custom = new object[0];
                         addIn.OnBeginShutdown(ref custom);
                         addIn.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, ref custom);
                         break;
                     default:
-                        Console.WriteLine("commands | click N|NAME | select [N...] | fire doc|ui FLAG [topic] | print | quit");
+                        Console.WriteLine("commands | click N|NAME | select [N...] | fire doc|ui FLAG [topic] | print | export FILE | quit");
                         break;
                 }
             }
