@@ -350,7 +350,13 @@ namespace Elnerex.MindManager.Interop
 
         public int Width { get => frame.Width; set => frame.Width = value; }
         public bool Visible { get => frame.Visible; set => frame.Visible = value; }
-        public void Close() => frame.Close();
+
+        /// <summary>Closes the window; the add-in's control is taken out first, so it stays the add-in's.</summary>
+        public void Close()
+        {
+            frame.Controls.Clear();
+            frame.Close();
+        }
     }
 
     public class MapParts : HostCollection<MapPart>
