@@ -122,7 +122,9 @@ Imports System.Windows.Forms
             o_addInInstance = Nothing
             GC.Collect()
         Else
-            ' All the command variables need to be released.
+            ' All the command variables need to be released. Objects of a host that is not COM (the
+            ' stand-in) can't be: the first call throws, and nothing else is released.
+            Try
             Marshal.ReleaseComObject(NewCommand)
             ' Every command created in OnConnection or CreateViewAddCommands is released in this
             ' list, so a new command needs a line here as well.
@@ -173,6 +175,8 @@ Imports System.Windows.Forms
             Marshal.ReleaseComObject(AddCommand19)
 
             Marshal.ReleaseComObject(eventHandler)
+            Catch ex As ArgumentException
+            End Try
 
             ' Free the add-in object
             o_addInInstance = Nothing
@@ -351,17 +355,17 @@ Imports System.Windows.Forms
 
 
 #Region "Logic To control Command Availability"
-    Private Sub NewCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean)
+    Private Sub NewCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles NewCommand.UpdateState
 
-        Dim currentMap As MindMap
+        Dim currentMap As MAMap
         currentMap = MAGetCurrentMap()
         enabled = ((m_ApplicationObject.Documents.Count > 0) And MAIsEditable())
 
 
     End Sub
-    Private Sub AddCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean)
+    Private Sub AddCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles AddCommand.UpdateState
 
-        Dim currentMap As MindMap
+        Dim currentMap As MAMap
         currentMap = MAGetCurrentMap()
 
         viewscount = views.ViewsLoad(MAGetCurrentMap())
@@ -370,8 +374,8 @@ Imports System.Windows.Forms
         enabled = ((viewscount > 0) And MAIsEditable() And MAGetCurrentMap().map.Selection.Count > 0 And MAGetCurrentMap().map.Selection.HasTopic)
 
     End Sub
-    Private Sub ViewCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean)
-        Dim currentMap As MindMap
+    Private Sub ViewCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles ViewCommand.UpdateState
+        Dim currentMap As MAMap
         currentMap = MAGetCurrentMap()
 
         viewscount = views.ViewsLoad(MAGetCurrentMap())
@@ -379,19 +383,21 @@ Imports System.Windows.Forms
         enabled = ((viewscount > 0))
 
     End Sub
-    Private Sub ViewCommandX_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean)
+    Private Sub ViewCommandX_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles _
+        ViewCommand0.UpdateState, ViewCommand1.UpdateState, ViewCommand2.UpdateState, ViewCommand3.UpdateState, ViewCommand4.UpdateState, ViewCommand5.UpdateState, ViewCommand6.UpdateState, ViewCommand7.UpdateState, ViewCommand8.UpdateState, ViewCommand9.UpdateState, ViewCommand10.UpdateState, ViewCommand11.UpdateState, ViewCommand12.UpdateState, ViewCommand13.UpdateState, ViewCommand14.UpdateState, ViewCommand15.UpdateState, ViewCommand16.UpdateState, ViewCommand17.UpdateState, ViewCommand18.UpdateState, ViewCommand19.UpdateState, _
+        AddCommand0.UpdateState, AddCommand1.UpdateState, AddCommand2.UpdateState, AddCommand3.UpdateState, AddCommand4.UpdateState, AddCommand5.UpdateState, AddCommand6.UpdateState, AddCommand7.UpdateState, AddCommand8.UpdateState, AddCommand9.UpdateState, AddCommand10.UpdateState, AddCommand11.UpdateState, AddCommand12.UpdateState, AddCommand13.UpdateState, AddCommand14.UpdateState, AddCommand15.UpdateState, AddCommand16.UpdateState, AddCommand17.UpdateState, AddCommand18.UpdateState, AddCommand19.UpdateState
 
         enabled = True
 
     End Sub
-    Private Sub ManageTemplatesCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean)
+    Private Sub ManageTemplatesCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles ManageTemplatesCommand.UpdateState
         enabled = True
     End Sub
-    Private Sub NoSavedViewsCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean)
+    Private Sub NoSavedViewsCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles NoSavedViewsCommand.UpdateState
         enabled = True
 
     End Sub
-    Private Sub ViewAddCommandX_UpdateState()
+    Private Sub ViewAddCommandX_UpdateState() Handles ViewCommand.UpdateState, AddCommand.UpdateState
 
         UpdateViewAddCommands()
 
