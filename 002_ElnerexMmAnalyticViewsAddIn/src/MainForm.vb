@@ -72,7 +72,7 @@ Public Class MainForm
         MAStartUndo(My.Resources.MmAnalyticViewsAddIn.mmCommand2)
         For Each mt As MATopic In topics
             If MAIsTopic(mt) Then
-                Dim t As TopicInfo
+                Dim t As New TopicInfo
                 Dim i As Integer = views.TopicCountAll() - 1
                 Do While i >= 0 AndAlso views.TopicRead(i).topicguid <> MAGetTopicUid(mt)
                     i -= 1
