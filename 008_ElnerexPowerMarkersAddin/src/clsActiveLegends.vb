@@ -236,6 +236,7 @@ Friend Class clsActiveLegends
         'even when reusing existing Business Type/definitions from older MindManager Types 
         'so the various event handler types assign their handlers to existing Business Types:
         f_CreateAttachCommand()
+        f_CreateReloadCommand()
 
         o__CustomIcons = New clsCustomIcons()
 

@@ -1275,13 +1275,50 @@ Friend Class clsMap
 
     ''' <summary>
     ''' Runs on every idle pass once the host's UI is ready (Events.vb). While a pass is under way
-    ''' the Stepper takes its next batch of steps. An idle map does nothing.
+    ''' the Stepper takes its next batch of steps. Between passes, marker groups edited in the host
+    ''' are checked one step an idle pass, and any change they bring, or a new visible central
+    ''' topic, indexes the map afresh; in Auto mode the topics of the change pool, with their
+    ''' parents, are indexed again, starting on this idle pass. An idle map does nothing.
     ''' </summary>
     Friend Sub Idle()
         '
         If b__IsValidMap AndAlso e__IndexingStatus <> enumIndexingStatus.ixs_Idle Then
             '
-            Stepper.RunDeltaBatch(Stepper.ProgressBar)
+            If Stepper.RunDeltaBatch(Stepper.ProgressBar) Then
+                '
+                If MarkerSetChanged Then _
+                    o__SessionMarkerSet.SyncMarkerSetStatus = clsMapMarkerSet.enumSyncMarkerSetStatus.mss_Start
+                If o__SessionMarkerSet.SyncMarkerSetStatus <> clsMapMarkerSet.enumSyncMarkerSetStatus.mss_Stopped Then _
+                    o__SessionMarkerSet.SyncMarkerSet()
+                '
+                Dim b_Reindex As Boolean = VisibleCentralTopicChanged
+                Dim e_Change As clsMarkerSetChangeQueue.enumMarkerSetChanges
+                Dim o_Group As clsMarkerGroup = Nothing
+                Dim m_Group As MapMarkerGroup = Nothing
+                Dim o_Marker As clsMarker = Nothing
+                Dim m_Marker As MapMarker = Nothing
+                Dim s_GUID As String = ""
+                Dim i_ReinstateAt As Integer
+                '
+                Do While o__SessionMarkerSet.NotificationQueue.Pop( _
+                            e_Change, o_Group, m_Group, o_Marker, m_Marker, s_GUID, i_ReinstateAt)
+                    b_Reindex = True
+                Loop
+                '
+                If b_Reindex Then
+                    IndexingStatus = enumIndexingStatus.ixs_Cycle
+                ElseIf AutoMode AndAlso o__ChangePool.Count > 0 Then
+                    ExpandChangePool()
+                    Stepper.Launch( _
+                        clsStepper.enumStepperCommandCodes.scc_Startover, _
+                        e__IndexingStatus, _
+                        False, _
+                        False, _
+                        VisibleCentralTopic)
+                    Stepper.RunDeltaBatch(False)
+                End If
+                '
+            End If
             '
         End If
         '

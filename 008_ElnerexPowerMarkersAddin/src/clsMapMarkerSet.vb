@@ -832,7 +832,7 @@ Friend Class clsMapMarkerSet
 
             Case MM.MmMapMarkerGroupType.mmGroupTypeTextEmoticon, _
             MM.MmMapMarkerGroupType.mmGroupTypeTextLabel
-                Dim s_TextLabel As String = o_Marker.Name
+                Dim s_TextLabel As String = o_Marker.RawName
 
                 For Iz As Integer = 0 To Me.i__TextLabelCache - 1
                     If String.Compare(s_TextLabel, Me.s__TextLabelCache(Iz), True) = 0 Then

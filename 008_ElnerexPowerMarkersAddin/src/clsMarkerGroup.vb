@@ -379,8 +379,8 @@ Friend Class clsMarkerGroup
 
                     For i = 0 To i__Count - 1
                         If Not o__Markers(i).IsDeleted Then
-                            ' Tags compare case-insensitively.
-                            If String.Compare(o__Markers(i).Name, s_TextLabel, True) = 0 Then
+                            ' Tags compare case-insensitively, with the marker's label as topics carry it.
+                            If String.Compare(o__Markers(i).RawName, s_TextLabel, True) = 0 Then
                                 HasTextLabel = True
                                 Exit For
                             End If

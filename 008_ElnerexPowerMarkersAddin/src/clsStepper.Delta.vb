@@ -5,7 +5,11 @@ Imports Elnerex.MindManager
 ''' <summary>
 ''' The stepper's engine. Launch flushes the set stack to its base item and Delta then runs one
 ''' indexing pass one step at a time: the base item starts and ends the pass, and ends the map's
-''' transition to the persistent status it was launched for.
+''' transition to the persistent status it was launched for. Each topic gets an item of its own
+''' that walks its floating topics (central topic only), callouts and subtopics depth first, then
+''' updates the topic: its auto markers and roll-ups are set and signed, markers signed before
+''' that no longer apply come off, and its hot-list entries are renewed. What it then holds goes
+''' up to its parent's item for the parent's roll-up.
 ''' </summary>
 Partial Friend Class clsStepper
 
@@ -43,6 +47,58 @@ Partial Friend Class clsStepper
                 Case enumStepperStateMachine.ssm_0_AbortPass
                     Delta = Me.f_EndPass(enumStepperEndingCodes.sec_Aborted)
 
+                '---
+                'One item a topic, walked depth first: its subtopics end before it is updated
+                '---
+                Case enumStepperStateMachine.ssm_4_CheckFloatingTopics
+                    ' SubLists gathers what the subtopics hold for the roll-up. A topic with
+                    ' nothing dirty at or below it is only read for its parent.
+                    o_Item.SubLists = New clsIntLists(Me.o__MapMarkerSet)
+                    If Not Me.o__Map.ContainsDirtyTopic(o_Item.Topic) Then
+                        o_Item.NextStep = enumStepperStateMachine.ssm_4_FinishTopic
+                    ElseIf o_Item.Topic.IsCentralTopic Then
+                        o_Item.NextStep = enumStepperStateMachine.ssm_4_ProcFloatingTopics
+                    Else
+                        o_Item.NextStep = enumStepperStateMachine.ssm_4_CheckCalloutTopics
+                    End If
+
+                Case enumStepperStateMachine.ssm_4_ProcFloatingTopics
+                    ' Floating topics count as subtopics of the central topic (f_GetParentTopic),
+                    ' whose own callouts are not walked (as in clsMap.p_FilterTree).
+                    If Not Me.f_PushSubTopic(o_Item, f_FloatingTopics(o_Item.Topic.Document)) Then
+                        o_Item.NextStep = enumStepperStateMachine.ssm_4_CheckSubtopics
+                    End If
+
+                Case enumStepperStateMachine.ssm_4_CheckCalloutTopics
+                    o_Item.Counter1 = 0
+                    o_Item.NextStep = enumStepperStateMachine.ssm_4_ProcCalloutTopics
+
+                Case enumStepperStateMachine.ssm_4_ProcCalloutTopics
+                    If Not Me.f_PushSubTopic(o_Item, o_Item.Topic.CalloutTopics(True)) Then
+                        o_Item.NextStep = enumStepperStateMachine.ssm_4_CheckSubtopics
+                    End If
+
+                Case enumStepperStateMachine.ssm_4_CheckSubtopics
+                    o_Item.Counter1 = 0
+                    o_Item.NextStep = enumStepperStateMachine.ssm_4_ProcSubtopics
+
+                Case enumStepperStateMachine.ssm_4_ProcSubtopics
+                    If Not Me.f_PushSubTopic(o_Item, o_Item.Topic.SubTopics(True)) Then
+                        o_Item.NextStep = enumStepperStateMachine.ssm_4_UpdateTopic
+                    End If
+
+                Case enumStepperStateMachine.ssm_4_UpdateTopic
+                    o_Item.NextStep = enumStepperStateMachine.ssm_4_FinishTopic
+                    If Not Me.f_UpdateTopic(o_Item) Then
+                        ' Cancelled in the overwrite prompt: the rest of the pass is dropped.
+                        Me.o__SetStack.Flush()
+                        Me.o__SetStack.Item().NextStep = enumStepperStateMachine.ssm_0_AbortPass
+                    End If
+                    Delta = enumStepperEndingCodes.sec_Changed
+
+                Case enumStepperStateMachine.ssm_4_FinishTopic
+                    Me.p_FinishTopic(o_Item)
+
             End Select
 
         Catch ex As Exception
@@ -65,8 +121,20 @@ Partial Friend Class clsStepper
             Return enumStepperEndingCodes.sec_Changed
         End If
 
-        Me.o__Map.ReloadMarkers()
-        If Me.b__UpdateActiveLegends Then Me.o__Map.UpdateGroupLegends()
+        ' A transition or a cycle indexes the whole map afresh. A pass in Auto mode takes in the
+        ' topics of the change pool only (clsMap.ContainsDirtyTopic).
+        If Not Me.o__Map.AutoMode Then
+            Me.o__Map.ReloadMarkers()
+            If Me.b__UpdateActiveLegends Then Me.o__Map.UpdateGroupLegends()
+        End If
+        Me.e__OverwritePermission = enumExtendedBoolean.exb_Neither
+        If b_ProgressBar Then
+            Me.o__Map.SetProgressBar(f_Format(My.Resources.MmPowerMarkersAddin.T_frmProgress_Body), _
+                                     f_TopicCount(o_Item.Topic.Document))
+            Utilities.o_HotListPane.UpdateTreeView()
+        End If
+
+        Me.o__SetStack.Push(o_Item.Topic, enumStepperStateMachine.ssm_4_CheckFloatingTopics)
         Return enumStepperEndingCodes.sec_Changed
 
     End Function
@@ -81,6 +149,9 @@ Partial Friend Class clsStepper
             Me.b__RestoreTopicEvents = False
         End If
         Me.o__SetStack.Flush()
+        Me.o__Map.SetProgressBar("", 0)
+        Me.o__Map.ContainsDirtyTopic = False
+        Me.DeltaBatchSize = N_NormalDeltaBatch
 
         ' An aborted pass ends the transition too. Assigning a persistent status the map already
         ' has changes nothing.
@@ -88,6 +159,108 @@ Partial Friend Class clsStepper
         Me.o__Map.IndexingStatus = f_PersistentStatus(Me.e__TargetStatus)
         Utilities.o_HotListPane.UpdateTreeView()
         Return e_EndingCode
+
+    End Function
+    '------------------------------------------------------------------------------
+
+    '------------------------------------------------------------------------------
+    Private Function f_PushSubTopic(ByVal o_Item As clsSetData, ByVal o_Topics As IEnumerable) As Boolean
+
+        ' Counter1 counts the topics of this collection taken so far. Filtered topics, with all
+        ' below them, stay out unless the map includes them.
+        Dim i_Skip As Integer = o_Item.Counter1
+
+        For Each m_Topic As Interop.Topic In o_Topics
+            If i_Skip = 0 Then
+                o_Item.Counter1 += 1
+                If f_IsTopicInScope(m_Topic) AndAlso _
+                    (Not m_Topic.Filtered OrElse Me.o__MapMarkerSet.IncludeFiltered(False)) Then
+                    Me.o__SetStack.Push(m_Topic, enumStepperStateMachine.ssm_4_CheckFloatingTopics)
+                End If
+                Return True
+            End If
+            i_Skip -= 1
+        Next
+
+        Return False
+
+    End Function
+    '------------------------------------------------------------------------------
+
+    '------------------------------------------------------------------------------
+    Private Function f_UpdateTopic(ByVal o_Item As clsSetData) As Boolean
+
+        Dim o_Topic As New clsTopicWrapper(o_Item.Topic, Me.o__Map.HideCompleted)
+        Dim o_SigList As New clsSignatureList(o_Item.Topic)
+        Dim o_Local As New clsIntLists(Me.o__MapMarkerSet)
+        Dim o_Auto As New clsIntLists(Me.o__MapMarkerSet)
+        Dim b_Continue As Boolean = True
+
+        ' The central topic takes nothing from its subtopics unless the map rolls up to it.
+        If o_Item.Topic.IsCentralTopic And Not Me.o__MapMarkerSet.RollupCT(False) Then o_Item.SubLists.Clear()
+
+        ' The topic's auto markers go on it as its own (primary topic); then each group's
+        ' behaviour decides what it takes from its subtopics.
+        Me.o__MapMarkerSet.GetMarkers(o_Topic, o_Local, o_Auto)
+        For i_Group As Integer = 0 To Me.o__MapMarkerSet.Count - 1
+            b_Continue = Me.o__MapMarkerSet(i_Group).SetExheritedMarkers(Me.e__OverwritePermission, o_Topic, o_SigList, o_Local, o_Auto, True) _
+                AndAlso Me.o__MapMarkerSet(i_Group).SetExheritedMarkers(Me.e__OverwritePermission, o_Topic, o_SigList, o_Local, o_Item.SubLists, False)
+            If Not b_Continue Then Exit For
+        Next
+
+        If b_Continue Then
+            ' Markers signed on an earlier pass that no longer apply come off the topic.
+            Me.o__MapMarkerSet.RemoveSignedMarkers(o_Topic, o_SigList, o_Local, True)
+            o_SigList.Save()
+
+            o_Local.Import(o_Auto, True)
+            Me.o__MapMarkerSet.RefreshTopicOnHotList(o_Topic, Me.o__Map.HotList, o_SigList, o_Local, o_Item.SubLists)
+            Me.o__Map.ClearChangedTopic(o_Item.Topic)
+            Me.o__Map.BumpProgressBar()
+        End If
+
+        o_Auto.Destroy()
+        o_Local.Destroy()
+        o_SigList.Destroy()
+        o_Topic.Destroy()
+        Return b_Continue
+
+    End Function
+    '------------------------------------------------------------------------------
+
+    '------------------------------------------------------------------------------
+    Private Sub p_FinishTopic(ByVal o_Item As clsSetData)
+
+        ' What the topic holds now, its own markers and those set on it, goes up to its parent.
+        Dim o_Topic As New clsTopicWrapper(o_Item.Topic, Me.o__Map.HideCompleted)
+        Dim o_Lists As New clsIntLists(Me.o__MapMarkerSet)
+
+        Me.o__MapMarkerSet.GetMarkers(o_Topic, o_Lists, Nothing)
+        Me.o__SetStack.Pop()
+        If Me.o__SetStack.Item().SubLists IsNot Nothing Then Me.o__SetStack.Item().SubLists.Import(o_Lists, False)
+
+        o_Lists.Destroy()
+        o_Topic.Destroy()
+
+    End Sub
+    '------------------------------------------------------------------------------
+
+    '------------------------------------------------------------------------------
+    Private Shared Function f_FloatingTopics(ByVal m_Document As Interop.Document) As List(Of Interop.Topic)
+
+        f_FloatingTopics = New List(Of Interop.Topic)
+        For Each m_Topic As Interop.Topic In m_Document.Range(Interop.MmRange.mmRangeAllTopics, True)
+            If m_Topic.IsFloatingTopic Then f_FloatingTopics.Add(m_Topic)
+        Next
+
+    End Function
+
+    Private Shared Function f_TopicCount(ByVal m_Document As Interop.Document) As Integer
+
+        f_TopicCount = 0
+        For Each m_Topic As Interop.Topic In m_Document.Range(Interop.MmRange.mmRangeAllTopics, True)
+            f_TopicCount += 1
+        Next
 
     End Function
     '------------------------------------------------------------------------------

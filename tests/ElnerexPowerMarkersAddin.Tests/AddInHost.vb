@@ -71,6 +71,63 @@ Friend NotInheritable Class AddInHost
         Return b_Enabled
     End Function
 
+    Friend Function Topic(ByVal s_Text As String) As MM.Topic
+        Return Map.Range().Cast(Of MM.Topic).First(Function(t) t.Text = s_Text)
+    End Function
+
+    ''' <summary>The host's notice of an edited topic: the modified event, before and after.</summary>
+    Friend Sub Modified(ByVal m_Topic As MM.Topic)
+        App.Events.FireDocumentEvent(4, MM.MmEventTime.mmEventTimeBefore, m_Topic)
+        App.Events.FireDocumentEvent(4, MM.MmEventTime.mmEventTimeAfter, m_Topic)
+    End Sub
+
+    ''' <summary>The hot list's tree as "group/marker/topic" lines.</summary>
+    Friend Function HotList() As String()
+        Dim o_Lines As New List(Of String)
+        ' The map's tree joins the pane when the pane first shows it.
+        If HotListTree() Is Nothing Then Return o_Lines.ToArray()
+        For Each o_Group As TreeNode In HotListTree().Nodes
+            For Each o_Marker As TreeNode In o_Group.Nodes
+                For Each o_Topic As TreeNode In o_Marker.Nodes
+                    o_Lines.Add(o_Group.Text & "/" & o_Marker.Text & "/" & o_Topic.Text)
+                Next
+            Next
+        Next
+        Return o_Lines.ToArray()
+    End Function
+
+    Friend Function HotListTree() As TreeView
+        Return PaneForm("Power Markers").Controls.OfType(Of TreeView)().FirstOrDefault()
+    End Function
+
+    ''' <summary>
+    ''' Runs p_Act on each open window, every tenth of a second, while the caller's modal dialogs
+    ''' are up; p_Act answers the one it knows. It runs posted, so that a dialog it opens can be
+    ''' answered in turn, and once at a time for each window. Dispose the timer when the dialogs
+    ''' are done.
+    ''' </summary>
+    Friend Shared Function Answer(ByVal p_Act As Action(Of Form)) As Timer
+        Dim o_Timer As New Timer With {.Interval = 100}
+        Dim o_Busy As New HashSet(Of Form)
+        AddHandler o_Timer.Tick, Sub()
+                                     For Each o_Form As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                         If o_Busy.Add(o_Form) Then o_Form.BeginInvoke(Sub()
+                                                                                          p_Act(o_Form)
+                                                                                          o_Busy.Remove(o_Form)
+                                                                                      End Sub)
+                                     Next
+                                 End Sub
+        o_Timer.Start()
+        Return o_Timer
+    End Function
+
+    ''' <summary>Clicks the button with the text on a message box.</summary>
+    Friend Shared Sub Press(ByVal o_Form As Form, ByVal s_Button As String)
+        For Each o_Button As Button In o_Form.Controls.OfType(Of Button)()
+            If o_Button.Text = s_Button Then o_Button.PerformClick() : Exit Sub
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim a_Custom As Array = New Object() {}
         o_AddIn.OnBeginShutdown(a_Custom)

@@ -1,0 +1,230 @@
+Imports MM = Elnerex.MindManager.Interop
+
+Public Class IndexingTests
+
+    ''' <summary>
+    ''' A hot-list-only label group with a due-date auto marker, a roll-up icon group (the highest,
+    ''' that is the first, marker goes up), and topics that carry their markers.
+    ''' </summary>
+    Private Shared Sub MarkedMap(ByVal m_Map As MM.Document)
+        With m_Map.MapMarkerGroups.AddTextLabelMarkerGroup("Status*")
+            .AddTextLabelMarker("Open")
+            .AddTextLabelMarker("Late$task:duedate:overdue")
+        End With
+        With m_Map.MapMarkerGroups.AddIconMarkerGroup("Signals+")
+            .AddStockIconMarker("Idea", MM.MmStockIcon.mmStockIconLightBulb)
+            .AddStockIconMarker("Goal", MM.MmStockIcon.mmStockIconTarget)
+        End With
+        With m_Map.CentralTopic
+            .AddSubTopic("Design").TextLabels().AddTextLabel("Open")
+            With .AddSubTopic("Build")
+                With .AddSubTopic("Tests")
+                    .TextLabels().AddTextLabel("Open")
+                    .Icons(False).AddStockIcon(MM.MmStockIcon.mmStockIconTarget)
+                End With
+                .AddSubTopic("Code").Icons(False).AddStockIcon(MM.MmStockIcon.mmStockIconLightBulb)
+            End With
+            With .AddSubTopic("Ship").Task
+                .DueDate = Date.Today.AddDays(-2)
+                .Complete = 0
+            End With
+        End With
+    End Sub
+
+    ''' <summary>Connects with the trial unexpired, shows the hot list and lets Auto mode index the map.</summary>
+    Private Shared Function IndexedHost() As AddInHost
+        Dim o_Host As New AddInHost(False, AddressOf MarkedMap)
+        Assert.True(o_Host.App.Commands(1).PerformClick())
+        o_Host.Idle(3)
+        Return o_Host
+    End Function
+
+    Private Shared Function Icons(ByVal m_Topic As MM.Topic) As String()
+        Return m_Topic.Icons(False).Cast(Of MM.Icon).Select(Function(i) i.Name).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub AutoModeFillsTheHotList()
+        Using o_Host As AddInHost = IndexedHost()
+            Assert.Equal(New String() {"Status/Open/Design", "Status/Open/Tests", "Status/Late/Ship", _
+                                       "Signals/Idea/Code", "Signals/Goal/Tests"}, o_Host.HotList())
+            ' Indexing is on, and the map keeps its own markers.
+            Dim b_Enabled, b_Checked As Boolean
+            o_Host.App.Commands(3).QueryState(b_Enabled, b_Checked)
+            Assert.True(b_Enabled And b_Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IndexingStaysOffWhileTheTrialHasExpired()
+        Using o_Host As New AddInHost(True, AddressOf MarkedMap)
+            o_Host.Idle(3)
+            Assert.Empty(o_Host.Topic("Build").Icons(False).Cast(Of Object))
+            Assert.False(o_Host.Topic("Ship").TextLabels().ContainsTextLabel("Late$task:duedate:overdue"))
+            Assert.Empty(o_Host.HotList())
+
+            ' Once the trial no longer counts as expired, Auto indexing can be switched on.
+            o_Host.App.TrialExpired = False
+            Assert.True(o_Host.App.Commands(3).PerformClick())
+            o_Host.Idle(3)
+            Assert.Contains("Signals/Idea/Code", o_Host.HotList())
+            Assert.Equal(New String() {"StockIcon-3"}, Icons(o_Host.Topic("Build")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MarkerChangesShowInTheHotListAfterTheNextIdle()
+        Using o_Host As AddInHost = IndexedHost()
+            Dim m_Design As MM.Topic = o_Host.Topic("Design")
+            m_Design.Icons(False).AddStockIcon(MM.MmStockIcon.mmStockIconTarget)
+            o_Host.Modified(m_Design)
+            o_Host.Idle()
+            Assert.Contains("Signals/Goal/Design", o_Host.HotList())
+
+            m_Design.TextLabels().RemoveTextLabel("Open")
+            o_Host.Modified(m_Design)
+            o_Host.Idle()
+            Assert.DoesNotContain("Status/Open/Design", o_Host.HotList())
+            Assert.Contains("Status/Open/Tests", o_Host.HotList())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ADueDateAutoMarkerComesAndGoesWithTheLateTask()
+        Using o_Host As AddInHost = IndexedHost()
+            Dim m_Ship As MM.Topic = o_Host.Topic("Ship")
+            Assert.True(m_Ship.TextLabels().ContainsTextLabel("Late$task:duedate:overdue"))
+            ' Signed as an auto marker, so that it can be taken off again.
+            Assert.EndsWith("$$", m_Ship.Attributes("PowerMarkers").GetAttributeValue("SignatureList"))
+            Assert.False(o_Host.Topic("Design").TextLabels().ContainsTextLabel("Late$task:duedate:overdue"))
+
+            m_Ship.Task.Complete = 100
+            o_Host.Modified(m_Ship)
+            o_Host.Idle()
+            Assert.False(m_Ship.TextLabels().ContainsTextLabel("Late$task:duedate:overdue"))
+            Assert.False(m_Ship.Attributes("PowerMarkers").HasAttribute("SignatureList"))
+            Assert.DoesNotContain("Status/Late/Ship", o_Host.HotList())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARollUpGroupSetsTheParentsMarkerFromItsSubtopics()
+        Using o_Host As AddInHost = IndexedHost()
+            ' Idea ranks above Goal, so Build takes Idea; the central topic takes nothing.
+            Assert.Equal(New String() {"StockIcon-3"}, Icons(o_Host.Topic("Build")))
+            Assert.Empty(Icons(o_Host.Topic("Project")))
+            ' A marker taken from the subtopics is not the parent's own: it stays off the hot list.
+            Assert.DoesNotContain("Signals/Idea/Build", o_Host.HotList())
+
+            Dim m_Code As MM.Topic = o_Host.Topic("Code")
+            m_Code.Icons(False).RemoveStockIcon(MM.MmStockIcon.mmStockIconLightBulb)
+            o_Host.Modified(m_Code)
+            o_Host.Idle()
+            Assert.Equal(New String() {"StockIcon-8"}, Icons(o_Host.Topic("Build")))
+        End Using
+    End Sub
+
+    ''' <summary>A left click on the node's label, as the tree view reports it.</summary>
+    Private Shared Sub Click(ByVal o_Tree As TreeView, ByVal o_Node As TreeNode)
+        Dim o_Point As Drawing.Point = o_Node.Bounds.Location + New Drawing.Size(2, o_Node.Bounds.Height \ 2)
+        GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(o_Tree, New Object() {New MouseEventArgs(MouseButtons.Left, 1, o_Point.X, o_Point.Y, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub ClickingATopicNodeSelectsTheTopic()
+        Using o_Host As AddInHost = IndexedHost()
+            Dim o_Tree As TreeView = o_Host.HotListTree()
+            ' A marker node comes closed: a click opens it, and a click on one of its topics selects that topic.
+            Click(o_Tree, o_Tree.Nodes(0).Nodes(0))
+            Assert.Equal("Tests", o_Tree.Nodes(0).Nodes(0).Nodes(1).Text)
+            Click(o_Tree, o_Tree.Nodes(0).Nodes(0).Nodes(1))
+            Assert.Same(o_Host.Topic("Tests"), o_Host.Map.Selection.PrimaryTopic)
+            Assert.Equal(1, o_Host.Map.Selection.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AChangeInTheConfigurationDialogReindexesTheMap()
+        Using o_Host As AddInHost = IndexedHost()
+            ' Signals rolls up the lowest marker from now on.
+            Using o_Timer As Timer = AddInHost.Answer( _
+                Sub(o_Form)
+                    If o_Form.Name <> "frmConfig" Then Return
+                    Dim o_Behaviour As ComboBox = AddInHost.Find(Of TableLayoutPanel)(o_Form, "tblMarkerSet").Controls.OfType(Of ComboBox)().ElementAt(1)
+                    o_Behaviour.SelectedIndex = o_Behaviour.Items.Cast(Of String).ToList().FindIndex(Function(s) s.Contains("lowest"))
+                    AddInHost.Find(Of Button)(o_Form, "btnOK").PerformClick()
+                End Sub)
+                Assert.True(o_Host.App.Commands(4).PerformClick())
+            End Using
+            o_Host.Idle(3)
+            Assert.Equal("-", o_Host.Map.MapMarkerGroups(2).GetAttributes("PowerMarkers").GetAttributeValue("GroupBehaviour"))
+            Assert.Equal(New String() {"StockIcon-8"}, Icons(o_Host.Topic("Build")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportMarkersAddsATopicsOrphanLabelsToTheMapsGroups()
+        Using o_Host As AddInHost = IndexedHost()
+            o_Host.Topic("Design").TextLabels().AddTextLabel("Urgent")
+            Dim i_MessageBoxes As Integer = 0
+            Using o_Timer As Timer = AddInHost.Answer( _
+                Sub(o_Form)
+                    Select Case o_Form.Name
+                        Case "frmConfig"
+                            ' Import, then (once its dialogs are done) close without saving.
+                            Dim o_Import As Button = AddInHost.Find(Of Button)(o_Form, "btnImport")
+                            If o_Import.Tag Is Nothing AndAlso o_Import.Visible Then
+                                o_Import.Tag = "pressed"
+                                o_Import.PerformClick()
+                            Else
+                                o_Form.Close()
+                            End If
+                        Case "frmImportMarker"
+                            ' The label is imported; the task's completion, an orphan too, is not.
+                            Dim b_Label As Boolean = AddInHost.Find(Of TextBox)(o_Form, "txtMarkerName").Text = "Urgent"
+                            AddInHost.Find(Of Button)(o_Form, If(b_Label, "btnImport", "btnSkipMarker")).PerformClick()
+                        Case Else
+                            ' The message boxes: the import prompt and the report, then
+                            ' the question whether to save the dialog's own changes.
+                            If o_Form.Controls.OfType(Of Button).Any(Function(b) b.Text = "OK") Then
+                                i_MessageBoxes += 1
+                                AddInHost.Press(o_Form, "OK")
+                            Else
+                                AddInHost.Press(o_Form, "No")
+                            End If
+                    End Select
+                End Sub)
+                Assert.True(o_Host.App.Commands(4).PerformClick())
+            End Using
+            Assert.Equal(2, i_MessageBoxes)
+            ' The map's text label group takes the new label; labels it holds are not offered.
+            Assert.Equal(New String() {"Open", "Late$task:duedate:overdue", "Urgent"}, _
+                         o_Host.Map.MapMarkerGroups(1).Cast(Of MM.MapMarker).Select(Function(m) m.Label).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithActiveLegendsTheReloadCommandReattachesALegend()
+        ' Active Legends come on with their map part file in the user's map schema folder.
+        Dim s_Folder As String = IO.Path.Combine(New MM.Application(MM.MmEdition.mm_Professional).Path(MM.MmDirectory.mmDirUserMapSchema), "Power Markers")
+        IO.Directory.CreateDirectory(s_Folder)
+        IO.File.WriteAllText(IO.Path.Combine(s_Folder, "Active Legends.mmmp"), "")
+        Try
+            Using o_Host As New AddInHost(False, Sub(m) m.CentralTopic.AddSubTopic("Legend"))
+                Dim m_Legend As MM.Topic = o_Host.Topic("Legend")
+                o_Host.Map.Selection.Add(m_Legend)
+                Assert.Equal(New String() {"Rebuild markers", "Attach Active Legend", "Detach and reload Active Legend settings"}, _
+                             o_Host.App.Commands.Cast(Of MM.Command).Skip(4).Select(Function(c) c.Caption).ToArray())
+                ' Reload is for legends only.
+                Assert.False(o_Host.App.Commands(7).PerformClick())
+                Assert.True(o_Host.App.Commands(6).PerformClick())
+                Assert.True(o_Host.App.Commands(7).PerformClick())
+                Assert.Equal("www.addin-vendor.example/uri/pm/bt/activelegend", m_Legend.BusinessTopic.BusinessTypeUri)
+            End Using
+        Finally
+            IO.Directory.Delete(s_Folder, True)
+        End Try
+    End Sub
+
+End Class
