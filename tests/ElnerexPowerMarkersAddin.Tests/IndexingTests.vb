@@ -90,6 +90,18 @@ Public Class IndexingTests
     End Sub
 
     <Fact>
+    Public Sub AMarkerAddedInTheHostIsIndexedOnceTheMarkersPaneRefreshes()
+        Using o_Host As AddInHost = IndexedHost()
+            o_Host.Map.MapMarkerGroups(1).AddTextLabelMarker("Blocked")
+            o_Host.Topic("Code").TextLabels().AddTextLabel("Blocked")
+            o_Host.App.Events.FireUserInterfaceEvent(4, MM.MmEventTime.mmEventTimeAfter, o_Host.Map)
+            ' The groups are checked one step an idle pass, then the map is indexed afresh.
+            o_Host.Idle(5)
+            Assert.Contains("Status/Blocked/Code", o_Host.HotList())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ADueDateAutoMarkerComesAndGoesWithTheLateTask()
         Using o_Host As AddInHost = IndexedHost()
             Dim m_Ship As MM.Topic = o_Host.Topic("Ship")
