@@ -100,6 +100,7 @@ Public Class ConnectTests
             Dim o_Strip As ToolStrip = AddInHost.Find(Of ToolStrip)(o_Host.PaneForm("Power Markers"), "tsHotList")
             Assert.True(o_Strip.Items("tsbtnUpdate").Available)
         End Using
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(AddInHost.OptionsKey, False)
     End Sub
 
     ''' <summary>The open options page: the host's pane window that holds the add-in's form.</summary>
