@@ -11,6 +11,7 @@ namespace Examples
             { "hash", HashExample.Run },
             { "log", LogExample.Run },
             { "usagelog", UsageLogExample.Run },
+            { "wildcat", WildcatExample.Run },
             { "glg", GlgExample.Run },
             { "swf2pdf", Swf2PdfExample.Run },
             { "x5", X5Example.Run },
