@@ -122,9 +122,7 @@ Imports System.Windows.Forms
             o_addInInstance = Nothing
             GC.Collect()
         Else
-            ' All the command variables need to be released. Objects of a host that is not COM (the
-            ' stand-in) can't be: the first call throws, and nothing else is released.
-            Try
+            ' All the command variables need to be released.
             Marshal.ReleaseComObject(NewCommand)
             ' Every command created in OnConnection or CreateViewAddCommands is released in this
             ' list, so a new command needs a line here as well.
@@ -175,8 +173,6 @@ Imports System.Windows.Forms
             Marshal.ReleaseComObject(AddCommand19)
 
             Marshal.ReleaseComObject(eventHandler)
-            Catch ex As ArgumentException
-            End Try
 
             ' Free the add-in object
             o_addInInstance = Nothing

@@ -103,6 +103,10 @@ Friend NotInheritable Class AddInHost
         Return CType(o_Parent.Controls.Find(s_Name, True)(0), T)
     End Function
 
+    ''' <summary>
+    ''' The host unloading the add-in. Only for other editions: in Pro, OnDisconnection's
+    ''' Marshal.ReleaseComObject calls need COM objects, which the stand-in's are not.
+    ''' </summary>
     Friend Sub Disconnect()
         Dim a_Custom As Array = New Object() {}
         o_AddIn.OnBeginShutdown(a_Custom)

@@ -14,7 +14,7 @@ Public Class AnalyticViewsTests
     End Sub
 
     <Fact>
-    Public Sub LoadsOnlyInProAndUnloadRemovesItsGroup()
+    Public Sub LoadsOnlyInPro()
         Using o_Host As New AddInHost(MM.MmEdition.mm_Essential)
             Assert.Equal(0, o_Host.App.Commands.Count)
             Assert.Equal(0, o_Host.App.Ribbon.Tabs(MM.MmRibbonTabType.mmTabAnalyze).Groups.Count)
@@ -33,8 +33,6 @@ Public Class AnalyticViewsTests
             Assert.True(o_Host.App.Commands(27).VisibleInDynamicMenu)
             Assert.False(o_Host.App.Commands(8).VisibleInDynamicMenu)
             Assert.False(o_Host.App.Commands(28).VisibleInDynamicMenu)
-            o_Host.Disconnect()
-            Assert.Equal(0, o_Host.App.Ribbon.Tabs(MM.MmRibbonTabType.mmTabAnalyze).Groups.Count)
         End Using
     End Sub
 
