@@ -130,7 +130,7 @@ Partial Friend Class clsStepper
         Me.e__OverwritePermission = enumExtendedBoolean.exb_Neither
         If b_ProgressBar Then
             Me.o__Map.SetProgressBar(f_Format(My.Resources.MmPowerMarkersAddin.T_frmProgress_Body), _
-                                     f_TopicCount(o_Item.Topic.Document))
+                                     o_Item.Topic.Document.Range(Interop.MmRange.mmRangeAllTopics, True).Count)
             Utilities.o_HotListPane.UpdateTreeView()
         End If
 
@@ -251,15 +251,6 @@ Partial Friend Class clsStepper
         f_FloatingTopics = New List(Of Interop.Topic)
         For Each m_Topic As Interop.Topic In m_Document.Range(Interop.MmRange.mmRangeAllTopics, True)
             If m_Topic.IsFloatingTopic Then f_FloatingTopics.Add(m_Topic)
-        Next
-
-    End Function
-
-    Private Shared Function f_TopicCount(ByVal m_Document As Interop.Document) As Integer
-
-        f_TopicCount = 0
-        For Each m_Topic As Interop.Topic In m_Document.Range(Interop.MmRange.mmRangeAllTopics, True)
-            f_TopicCount += 1
         Next
 
     End Function

@@ -31,8 +31,6 @@ Friend Class frmOverwrite
       Handles btnOverwrite.Click, btnOverwriteAll.Click, btnCancel.Click
       ' Only a ticked box is written back, and it switches the warning off.
       If chkHide.Checked Then o_Options.WarnBeforeOverwrite = False
-      Me.DialogResult = CType(sender, Button).DialogResult
-      Me.Close()
    End Sub
 
    Friend Property HeaderText() As String
