@@ -45,7 +45,6 @@ namespace MmHost
 
         static void SetData(Document document, Topic topic, string key, string value)
         {
-            string[] list = value.Split(',').Select(s => s.Trim()).Where(s => s.Length > 0).ToArray();
             switch (key)
             {
                 case "note": topic.Notes.Text += (topic.Notes.Text.Length > 0 ? Environment.NewLine : "") + value; break;

@@ -20,7 +20,7 @@ namespace Elnerex.MindManager.Interop
 
     public class Application
     {
-        public const string UriBase = "http://www.elnerex.com/MindManager/";
+        internal const string UriBase = "http://www.elnerex.com/MindManager/";
         private readonly Dictionary<MmDirectory, string> paths = new Dictionary<MmDirectory, string>();
 
         public Application(MmEdition edition)
@@ -35,16 +35,16 @@ namespace Elnerex.MindManager.Interop
             SetPath(MmDirectory.mmDirUserMapSchema, System.IO.Path.Combine(localData, "Schemas"));
         }
 
-        public MmEdition Edition { get; set; }
-        public string Version { get; set; } = "10.1.162";
-        public string ObjectModelVersion { get; set; } = "10.1.162";
-        public string MindManagerLanguage { get; set; } = "en-US";
+        public MmEdition Edition { get; }
+        public string Version { get; } = "10.1.162";
+        public string ObjectModelVersion { get; } = "10.1.162";
+        public string MindManagerLanguage { get; } = "en-US";
 
         /// <summary>The trial has expired unless a test says otherwise.</summary>
         public bool TrialExpired { get; set; } = true;
         public bool GetTrialExpired() => TrialExpired;
 
-        public Document ActiveDocument { get; set; }
+        public Document ActiveDocument { get; private set; }
         private readonly Documents documents = new Documents();
         public Documents Documents(bool visibleOnly = false) => documents;
         public Documents VisibleDocuments => documents;
@@ -74,9 +74,8 @@ namespace Elnerex.MindManager.Interop
         public string GetPath(MmDirectory directory) => paths[directory];
         public string Path(MmDirectory directory) => GetPath(directory);
 
-        /// <summary>The help topic last asked for (there is no help viewer here).</summary>
-        public int LastHelpShown { get; private set; } = -1;
-        public void ShowHelp(int helpType) => LastHelpShown = helpType;
+        /// <summary>There is no help viewer here: nothing to show.</summary>
+        public void ShowHelp(int helpType) { }
     }
 
     public class Documents : HostCollection<Document> { }
@@ -110,10 +109,9 @@ namespace Elnerex.MindManager.Interop
         public bool Mutable { get; set; }
         public bool VisibleInDynamicMenu { get; set; }
         public bool IsUndoable { get; set; }
-        public MmDynamicMenu DynamicMenu { get; private set; }
 
-        public void SetDynamicMenu(MmDynamicMenu menus, bool show) =>
-            DynamicMenu = show ? DynamicMenu | menus : DynamicMenu & ~menus;
+        /// <summary>There are no context menus here: nothing to show the command in.</summary>
+        public void SetDynamicMenu(MmDynamicMenu menus, bool show) { }
 
         /// <summary>Raised on a click, under each name the add-ins handle it by.</summary>
         public event CommandEventHandler Click, Execute, Executed;
@@ -174,16 +172,16 @@ namespace Elnerex.MindManager.Interop
             IsDocumentEvent = isDocumentEvent; Mask = mask; Before = before; After = after;
         }
 
-        public bool IsDocumentEvent { get; }
-        public int Mask { get; }
-        public bool Before { get; }
-        public bool After { get; }
+        internal bool IsDocumentEvent { get; }
+        internal int Mask { get; }
+        internal bool Before { get; }
+        internal bool After { get; }
         public bool Enabled { get; set; } = true;
 
         /// <summary>Raised when the host fires the event, under both names the add-ins handle it by.</summary>
         public event FireEventHandler Fire, Fired;
 
-        public void RaiseFire(int flag, MmEventTime time, object source, ref object extra)
+        internal void RaiseFire(int flag, MmEventTime time, object source, ref object extra)
         {
             Fire?.Invoke(flag, time, source, ref extra);
             Fired?.Invoke(flag, time, source, ref extra);
@@ -212,7 +210,7 @@ namespace Elnerex.MindManager.Interop
     {
         public TaskPane Add(int hWnd, string iconPath, string caption, string tabCaption)
         {
-            var pane = new TaskPane(this, hWnd, iconPath, caption, tabCaption);
+            var pane = new TaskPane(this, hWnd, caption, tabCaption);
             Items.Add(pane);
             return pane;
         }
@@ -224,14 +222,13 @@ namespace Elnerex.MindManager.Interop
         private readonly TaskPanes owner;
         private readonly PaneWindow window;
 
-        internal TaskPane(TaskPanes owner, int hWnd, string iconPath, string caption, string tabCaption)
+        internal TaskPane(TaskPanes owner, int hWnd, string caption, string tabCaption)
         {
             this.owner = owner;
-            IconPath = iconPath; Caption = caption; TabCaption = tabCaption;
+            Caption = caption; TabCaption = tabCaption;
             window = new PaneWindow(caption, hWnd);
         }
 
-        public string IconPath { get; }
         public string Caption { get; }
         public string TabCaption { get; }
         public bool TabVisible { get; set; }
@@ -363,7 +360,7 @@ namespace Elnerex.MindManager.Interop
     {
         public MapPart Add(string uri)
         {
-            var part = new MapPart(uri);
+            var part = new MapPart();
             Items.Add(part);
             return part;
         }
@@ -372,35 +369,18 @@ namespace Elnerex.MindManager.Interop
     public delegate void IsMapPartTopicEventHandler(Topic topic, ref bool isMapPartTopic, ref string name, ref string undoCaption);
     public delegate void MapPartRefreshEventHandler(Topic topic, bool isNew, ref bool success);
 
-    /// <summary>A kind of topic an add-in keeps up to date itself.</summary>
+    /// <summary>A kind of topic an add-in keeps up to date itself; the host's views that raise its events are not here.</summary>
     public class MapPart
     {
-        internal MapPart(string uri) { Uri = uri; }
-        public string Uri { get; }
         public event IsMapPartTopicEventHandler IsMapPartTopic;
         public event MapPartRefreshEventHandler Refresh;
-
-        public bool RaiseIsMapPartTopic(Topic topic, out string name, out string undoCaption)
-        {
-            bool isPart = false;
-            name = ""; undoCaption = "";
-            IsMapPartTopic?.Invoke(topic, ref isPart, ref name, ref undoCaption);
-            return isPart;
-        }
-
-        public bool RaiseRefresh(Topic topic, bool isNew)
-        {
-            bool success = false;
-            Refresh?.Invoke(topic, isNew, ref success);
-            return success;
-        }
     }
 
+    /// <summary>The host's own topic control strips; this stand-in has none.</summary>
     public class ControlStripTypeRegistry : HostCollection<ControlStripType> { }
 
     public class ControlStripType
     {
-        public ControlStripType(string uri) { Uri = uri; }
         public string Uri { get; }
     }
 
@@ -414,7 +394,7 @@ namespace Elnerex.MindManager.Interop
         {
             foreach (ExportFilter filter in Items)
                 if (filter.ProgId == progId && filter.Extension == extension) return filter;
-            var added = new ExportFilter(progId, extension, description);
+            var added = new ExportFilter(progId, extension);
             Items.Add(added);
             return added;
         }
@@ -425,14 +405,10 @@ namespace Elnerex.MindManager.Interop
     /// <summary>A file type the host can save a map as, written by an add-in.</summary>
     public class ExportFilter
     {
-        internal ExportFilter(string progId, string extension, string description)
-        {
-            ProgId = progId; Extension = extension; Description = description;
-        }
+        internal ExportFilter(string progId, string extension) { ProgId = progId; Extension = extension; }
 
-        public string ProgId { get; }
+        internal string ProgId { get; }
         public string Extension { get; }
-        public string Description { get; }
         public event ExportEventHandler Export;
 
         /// <summary>Has the add-in save the document to the file; returns whether it did.</summary>

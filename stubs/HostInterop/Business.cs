@@ -9,7 +9,7 @@ namespace Elnerex.MindManager.Interop
         public BusinessType RegisterBusinessType(string uri, string imagePath)
         {
             UnRegisterBusinessType(uri);
-            var type = new BusinessType(uri, imagePath);
+            var type = new BusinessType(uri);
             Items.Add(type);
             return type;
         }
@@ -22,22 +22,19 @@ namespace Elnerex.MindManager.Interop
 
     public class BusinessType
     {
-        private readonly Dictionary<MmBusinessTypeUi, string> uiTexts = new Dictionary<MmBusinessTypeUi, string>();
+        internal BusinessType(string uri) { Uri = uri; }
 
-        internal BusinessType(string uri, string imagePath) { Uri = uri; ImagePath = imagePath; }
-
-        public string Uri { get; }
-        public string ImagePath { get; }
+        internal string Uri { get; }
         public string ToolTip { get; set; } = "";
         public Command Command { get; set; }
         public MmDataContainerType DataContainerType { get; set; }
         public DataContainerDefinition DataContainerDefinition { get; } = new DataContainerDefinition();
 
-        public void SetUiText(MmBusinessTypeUi ui, string text) => uiTexts[ui] = text;
-        public string GetUiText(MmBusinessTypeUi ui) => uiTexts.TryGetValue(ui, out string text) ? text : "";
+        /// <summary>There are no context menus here: nothing to show the texts in.</summary>
+        public void SetUiText(MmBusinessTypeUi ui, string text) { }
 
+        /// <summary>Raised by the host's menu entry for the type, which is not here.</summary>
         public event BusinessTypeReloadEventHandler Reload;
-        public void RaiseReload(Document document, Topic topic) => Reload?.Invoke(document, topic);
     }
 
     public class DataContainerDefinition
@@ -52,28 +49,15 @@ namespace Elnerex.MindManager.Interop
         public bool ShortForm { get; set; }
         public CustomPropertyDefinitionCollection CustomPropertyDefinitionCollection { get; } = new CustomPropertyDefinitionCollection();
 
+        /// <summary>Asked by the host's property views, which are not here.</summary>
         public event CustomPropertiesQueryEventHandler CanDefineProperties, CanShowBasicOrAllProperties;
-
-        public bool RaiseCanDefineProperties()
-        {
-            bool answer = true;
-            CanDefineProperties?.Invoke(ref answer);
-            return answer;
-        }
-
-        public bool RaiseCanShowBasicOrAllProperties()
-        {
-            bool answer = true;
-            CanShowBasicOrAllProperties?.Invoke(ref answer);
-            return answer;
-        }
     }
 
     public class CustomPropertyDefinitionCollection : HostCollection<CustomPropertyDefinition>
     {
         public CustomPropertyDefinition AddCustomPropertyDefinition(string uri, string caption)
         {
-            var definition = new CustomPropertyDefinition(uri, caption);
+            var definition = new CustomPropertyDefinition(uri);
             Items.Add(definition);
             return definition;
         }
@@ -81,9 +65,8 @@ namespace Elnerex.MindManager.Interop
 
     public class CustomPropertyDefinition
     {
-        internal CustomPropertyDefinition(string uri, string caption) { Uri = uri; Caption = caption; }
-        public string Uri { get; }
-        public string Caption { get; }
+        internal CustomPropertyDefinition(string uri) { Uri = uri; }
+        internal string Uri { get; }
         public bool Basic { get; set; }
         public bool ReadOnly { get; set; }
         public CustomPropertyFormat Format { get; } = new CustomPropertyFormat();

@@ -17,7 +17,7 @@ namespace Elnerex.MindManager.Interop
             MapMarkerGroups = new MapMarkerGroups(this);
         }
 
-        public Application Application { get; }
+        internal Application Application { get; }
         public string Name { get; set; }
         public Topic CentralTopic { get; }
         public Topic VisibleCentralTopic => CentralTopic;
@@ -45,7 +45,6 @@ namespace Elnerex.MindManager.Interop
 
         public CustomAttributes GetAttributes(string ns) => attributes.Get(ns);
         public bool ContainsAttributesNamespace(string ns) => attributes.Contains(ns);
-        internal AttributeStore Attributes => attributes;
     }
 
     public class ExternalDocument
@@ -107,11 +106,11 @@ namespace Elnerex.MindManager.Interop
     public class Transaction
     {
         private readonly Document document;
+        private readonly string caption;
         private bool committed;
 
-        internal Transaction(Document document, string caption) { this.document = document; Caption = caption; }
+        internal Transaction(Document document, string caption) { this.document = document; this.caption = caption; }
 
-        public string Caption { get; }
         public bool IsUndoable { get; set; } = true;
         public bool IsExecuting { get; private set; }
         public event TransactionExecuteEventHandler Execute;
@@ -128,7 +127,7 @@ namespace Elnerex.MindManager.Interop
         {
             if (committed) return;
             committed = true;
-            if (IsUndoable) document.UndoCaptions.Add(Caption);
+            if (IsUndoable) document.UndoCaptions.Add(caption);
         }
     }
 

@@ -6,9 +6,9 @@ namespace Elnerex.MindManager.Interop
     {
         public Ribbon()
         {
-            Tabs.Add(1, "Home", Application.UriBase + "Ribbon/2007/HomeTab", (int)MmRibbonTab.mmRibbonTabHome)
+            Tabs.Add(1, Application.UriBase + "Ribbon/2007/HomeTab", (int)MmRibbonTab.mmRibbonTabHome)
                 .Groups.Add(0, "Tools", Application.UriBase + "Ribbon/2007/ToolsGroup", "");
-            Tabs.Add(2, "Analyze", Application.UriBase + "Ribbon/2007/AnalyzeTab", (int)MmRibbonTabType.mmTabAnalyze);
+            Tabs.Add(2, Application.UriBase + "Ribbon/2007/AnalyzeTab", (int)MmRibbonTabType.mmTabAnalyze);
         }
 
         public RibbonTabs Tabs { get; } = new RibbonTabs();
@@ -33,11 +33,11 @@ namespace Elnerex.MindManager.Interop
         public RibbonTab FindRibbonTabByUri(string uri) => Items.Find(t => t.Uri == uri);
 
         /// <summary>Adds a tab at a 1-based position (at the end when out of range).</summary>
-        public RibbonTab Add(int index, string caption, string uri) => Add(index, caption, uri, 0);
+        public RibbonTab Add(int index, string caption, string uri) => Add(index, uri, 0);
 
-        internal RibbonTab Add(int index, string caption, string uri, int kind)
+        internal RibbonTab Add(int index, string uri, int kind)
         {
-            var tab = new RibbonTab(caption, uri, kind);
+            var tab = new RibbonTab(uri, kind);
             Items.Insert(index >= 1 && index <= Items.Count ? index - 1 : Items.Count, tab);
             return tab;
         }
@@ -47,8 +47,7 @@ namespace Elnerex.MindManager.Interop
 
     public class RibbonTab
     {
-        internal RibbonTab(string caption, string uri, int kind) { Caption = caption; Uri = uri; Kind = kind; }
-        public string Caption { get; }
+        internal RibbonTab(string uri, int kind) { Uri = uri; Kind = kind; }
         public string Uri { get; }
         internal int Kind { get; }
         public RibbonGroups Groups { get; } = new RibbonGroups();
@@ -59,7 +58,7 @@ namespace Elnerex.MindManager.Interop
         /// <summary>Adds a group at a 1-based position (at the end when out of range).</summary>
         public RibbonGroup Add(int index, string caption, string uri, string imagePath)
         {
-            var group = new RibbonGroup(this, caption, uri, imagePath);
+            var group = new RibbonGroup(this, caption, uri);
             Items.Insert(index >= 1 && index <= Items.Count ? index - 1 : Items.Count, group);
             return group;
         }
@@ -71,14 +70,13 @@ namespace Elnerex.MindManager.Interop
     {
         private readonly RibbonGroups owner;
 
-        internal RibbonGroup(RibbonGroups owner, string caption, string uri, string imagePath)
+        internal RibbonGroup(RibbonGroups owner, string caption, string uri)
         {
-            this.owner = owner; DisplayName = caption; Uri = uri; ImagePath = imagePath;
+            this.owner = owner; DisplayName = caption; Uri = uri;
         }
 
         public string DisplayName { get; }
-        public string Uri { get; }
-        public string ImagePath { get; }
+        internal string Uri { get; }
         public RibbonControls GroupControls { get; } = new RibbonControls();
         public void Delete() => owner.Items.Remove(this);
     }

@@ -15,7 +15,7 @@ namespace Elnerex.MindManager.Interop
         internal readonly List<Icon> UserIconList = new List<Icon>();
         internal readonly List<string> Labels = new List<string>();
         internal readonly AttributeStore AttributeStore = new AttributeStore();
-        internal readonly HashSet<string> ControlStripTypes = new HashSet<string>();
+        private string imagePath;
 
         internal Topic(Document document, Topic parent, string text)
             : base(document, MmDocumentObjectType.mmObjectTopic)
@@ -49,7 +49,6 @@ namespace Elnerex.MindManager.Interop
         public bool Filtered { get; set; }
         public bool HasTopicBookmark { get; set; }
         public bool IsValid { get; set; } = true;
-        public string ImagePath { get; private set; }
         public Boundary Boundary { get; set; }
         public Relationship ParentRelationship { get; set; }
 
@@ -61,7 +60,7 @@ namespace Elnerex.MindManager.Interop
         public bool IsCalloutTopic => false;
         public bool IsSummaryTopic => false;
         public bool HasHyperlink => Hyperlink.Address.Length > 0;
-        public bool HasImage => ImagePath != null;
+        public bool HasImage => imagePath != null;
         public bool HasBoundary => Boundary != null;
         public Boundary ParentBoundary => Boundary ?? ParentTopic?.ParentBoundary;
 
@@ -95,9 +94,10 @@ namespace Elnerex.MindManager.Interop
         public bool HasAttributesNamespace(string Name) => AttributeStore.Contains(Name);
         public IDictionary<string, CustomAttributes> AttributeNamespaces => AttributeStore.Namespaces;
 
-        public bool ContainsControlStripType(string uri) => ControlStripTypes.Contains(uri);
+        /// <summary>There are no control strips here (the registry is empty): no topic has one.</summary>
+        public bool ContainsControlStripType(string uri) => false;
 
-        public void CreateImage(string path) => ImagePath = path;
+        public void CreateImage(string path) => imagePath = path;
         public void SetLevelOfDetail(int level) => Collapsed = level == 0;
 
         public void SelectOnly()
@@ -112,10 +112,10 @@ namespace Elnerex.MindManager.Interop
         public void CenterInView() { }
         public void SnapIntoView() { }
 
-        /// <summary>The topic as XML: text, notes, task priority and completion, and subtopics.</summary>
+        /// <summary>Replaces the topic with one given as XML: a Topic element with text, notes,
+        /// priority and complete attributes, and its subtopics as Topic elements.</summary>
         public string Xml
         {
-            get => ToXml().ToString(SaveOptions.DisableFormatting);
             set
             {
                 var element = XElement.Parse(value);
@@ -123,11 +123,6 @@ namespace Elnerex.MindManager.Interop
                 FromXml(element);
             }
         }
-
-        private XElement ToXml() => new XElement("Topic",
-            new XAttribute("text", Text), new XAttribute("notes", Notes.Text),
-            new XAttribute("priority", (int)Task.Priority), new XAttribute("complete", Task.Complete),
-            Children.Select(c => c.ToXml()));
 
         private void FromXml(XElement element)
         {
@@ -163,7 +158,7 @@ namespace Elnerex.MindManager.Interop
 
     public class Task
     {
-        public const double HoursPerDay = 8, DaysPerWeek = 5, DaysPerMonth = 20;
+        private const double HoursPerDay = 8, DaysPerWeek = 5, DaysPerMonth = 20;
 
         public MmTaskPriority Priority { get; set; } = MmTaskPriority.mmTaskPriorityNone;
 
