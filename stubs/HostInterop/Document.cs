@@ -18,15 +18,15 @@ namespace Elnerex.MindManager.Interop
         }
 
         internal Application Application { get; }
-        public string Name { get; set; }
+        public string Name { get; }
         public Topic CentralTopic { get; }
         public Topic VisibleCentralTopic => CentralTopic;
         public Selection Selection { get; }
         public MapMarkerGroups MapMarkerGroups { get; }
-        public MmDocumentType Type { get; set; } = MmDocumentType.mmDocTypeStandard;
-        public MmViewMode ActiveViewMode { get; set; } = MmViewMode.mm_ViewModeMap;
+        public MmDocumentType Type { get; } = MmDocumentType.mmDocTypeStandard;
+        public MmViewMode ActiveViewMode { get; } = MmViewMode.mm_ViewModeMap;
         public bool IsEditable { get; set; } = true;
-        public bool IsValid { get; set; } = true;
+        public bool IsValid { get; } = true;
         public ExternalDocument ExternalDocument { get; } = new ExternalDocument();
         public Window Window { get; } = new Window();
 
@@ -49,8 +49,8 @@ namespace Elnerex.MindManager.Interop
 
     public class ExternalDocument
     {
-        public bool IsExternal { get; set; }
-        public bool IsLoading { get; set; }
+        public bool IsExternal { get; }
+        public bool IsLoading { get; }
     }
 
     /// <summary>The document's window; there is no view here, so it has no handle.</summary>

@@ -45,12 +45,12 @@ namespace Elnerex.MindManager.Interop
         public DataContainer DataContainer { get; }
         public Attachments Attachments { get; } = new Attachments();
         public ReviewComments ReviewComments { get; } = new ReviewComments();
-        public bool Collapsed { get; set; }
+        public bool Collapsed { get; private set; }
         public bool Filtered { get; set; }
-        public bool HasTopicBookmark { get; set; }
-        public bool IsValid { get; set; } = true;
-        public Boundary Boundary { get; set; }
-        public Relationship ParentRelationship { get; set; }
+        public bool HasTopicBookmark { get; }
+        public bool IsValid { get; } = true;
+        public Boundary Boundary { get; }
+        public Relationship ParentRelationship { get; }
 
         public int Level => ParentTopic == null ? 0 : ParentTopic.Level + 1;
         public bool IsCentralTopic => Document.CentralTopic == this;
@@ -173,12 +173,12 @@ namespace Elnerex.MindManager.Interop
 
         public bool Milestone { get; set; }
         public double EffortInHours { get; set; }
-        public bool PriorityReadOnly { get; set; }
-        public bool CompleteReadOnly { get; set; }
-        public bool StartDateReadOnly { get; set; }
-        public bool DueDateReadOnly { get; set; }
-        public bool DurationReadOnly { get; set; }
-        public bool ResourcesReadOnly { get; set; }
+        public bool PriorityReadOnly { get; }
+        public bool CompleteReadOnly { get; }
+        public bool StartDateReadOnly { get; }
+        public bool DueDateReadOnly { get; }
+        public bool DurationReadOnly { get; }
+        public bool ResourcesReadOnly { get; }
 
         public double GetDuration(MmDurationUnit unit)
         {
@@ -332,30 +332,26 @@ namespace Elnerex.MindManager.Interop
     /// <summary>A colour an add-in makes itself.</summary>
     public class ColorClass : Color { }
 
-    /// <summary>A topic's font (named so as not to hide System.Drawing.Font from the add-ins).</summary>
+    /// <summary>A topic's font (named so as not to hide System.Drawing.Font from the add-ins). Nothing
+    /// sets a font here: every attribute is automatic, the map's default.</summary>
     public class TopicFont
     {
-        private MmAttributeFlags set;
-        private bool bold, italic, underline, strikethrough;
-
-        public bool Bold { get => bold; set { bold = value; set |= MmAttributeFlags.mmAttributeFontBold; } }
-        public bool Italic { get => italic; set { italic = value; set |= MmAttributeFlags.mmAttributeFontItalic; } }
-        public bool Underline { get => underline; set { underline = value; set |= MmAttributeFlags.mmAttributeFontUnderline; } }
-        public bool Strikethrough { get => strikethrough; set { strikethrough = value; set |= MmAttributeFlags.mmAttributeFontStrikethrough; } }
-
-        /// <summary>An attribute is automatic until it is set on the topic.</summary>
-        public bool IsAttributeAutomatic(MmAttributeFlags flags) => (set & flags) == 0;
+        public bool Bold { get; }
+        public bool Italic { get; }
+        public bool Underline { get; }
+        public bool Strikethrough { get; }
+        public bool IsAttributeAutomatic(MmAttributeFlags flags) => true;
     }
 
     public class Frame
     {
-        public bool IsValid { get; set; } = true;
-        public bool Visible { get; set; }
+        public bool IsValid { get; } = true;
+        public bool Visible { get; }
     }
 
     public class Hyperlink
     {
-        public string Address { get; set; } = "";
+        public string Address { get; } = "";
     }
 
     /// <summary>Attachments, review comments and relationships are not kept by this stand-in.</summary>
