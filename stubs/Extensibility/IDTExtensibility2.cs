@@ -5,20 +5,13 @@ namespace Extensibility
 {
     public enum ext_ConnectMode
     {
-        ext_cm_AfterStartup,
-        ext_cm_Startup,
-        ext_cm_External,
-        ext_cm_CommandLine,
-        ext_cm_Solution,
-        ext_cm_UISetup
+        ext_cm_Startup
     }
 
     public enum ext_DisconnectMode
     {
         ext_dm_HostShutdown,
-        ext_dm_UserClosed,
-        ext_dm_UISetupComplete,
-        ext_dm_SolutionClosed
+        ext_dm_UserClosed
     }
 
     public interface IDTExtensibility2
