@@ -153,10 +153,9 @@ Partial Friend Class clsStepper
         Me.o__Map.ContainsDirtyTopic = False
         Me.DeltaBatchSize = N_NormalDeltaBatch
 
-        ' An aborted pass ends the transition too. Assigning a persistent status the map already
-        ' has changes nothing.
-        Me.e__EndingCode = e_EndingCode
-        Me.o__Map.IndexingStatus = f_PersistentStatus(Me.e__TargetStatus)
+        ' An aborted pass ends the transition too. A map that has settled meanwhile (Auto switched
+        ' to Active by the options) keeps its status: assigning Auto to it would start Auto afresh.
+        If Not Me.o__Map.TransitionComplete Then Me.o__Map.IndexingStatus = f_PersistentStatus(Me.e__TargetStatus)
         Utilities.o_HotListPane.UpdateTreeView()
         Return e_EndingCode
 

@@ -61,6 +61,14 @@ Friend NotInheritable Class AddInHost
         Return Nothing
     End Function
 
+    ''' <summary>The open options page: the host's pane window that holds the add-in's form.</summary>
+    Friend Shared Function OptionsForm() As Form
+        For Each o_Window As Form In Application.OpenForms
+            If o_Window.Controls.Count > 0 AndAlso o_Window.Controls(0).Name = "frmOptions" Then Return CType(o_Window.Controls(0), Form)
+        Next
+        Return Nothing
+    End Function
+
     Friend Shared Function Find(Of T As Control)(ByVal o_Parent As Control, ByVal s_Name As String) As T
         Return CType(o_Parent.Controls.Find(s_Name, True)(0), T)
     End Function

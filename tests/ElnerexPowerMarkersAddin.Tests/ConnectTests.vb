@@ -79,7 +79,7 @@ Public Class ConnectTests
             o_Host.Idle()
             Dim o_Pane As MM.OptionPane = o_Host.App.OptionPanes(1)
             o_Pane.Open()
-            Dim o_Form As Form = OptionsForm()
+            Dim o_Form As Form = AddInHost.OptionsForm()
             Assert.False(AddInHost.Find(Of CheckBox)(o_Form, "chkFocusWhenSelecting").Checked)
             Assert.True(AddInHost.Find(Of CheckBox)(o_Form, "chkAutomaticRefresh").Checked)
             Assert.Equal(1, AddInHost.Find(Of ComboBox)(o_Form, "cboFYStart").SelectedIndex)
@@ -92,7 +92,7 @@ Public Class ConnectTests
         Using o_Host As New AddInHost(False, Nothing, b_KeepOptions:=True)
             o_Host.Idle()
             o_Host.App.OptionPanes(1).Open()
-            Dim o_Form As Form = OptionsForm()
+            Dim o_Form As Form = AddInHost.OptionsForm()
             Assert.True(AddInHost.Find(Of CheckBox)(o_Form, "chkFocusWhenSelecting").Checked)
             Assert.False(AddInHost.Find(Of CheckBox)(o_Form, "chkAutomaticRefresh").Checked)
             Assert.Equal(3, AddInHost.Find(Of ComboBox)(o_Form, "cboFYStart").SelectedIndex)
@@ -102,13 +102,5 @@ Public Class ConnectTests
         End Using
         Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(AddInHost.OptionsKey, False)
     End Sub
-
-    ''' <summary>The open options page: the host's pane window that holds the add-in's form.</summary>
-    Private Shared Function OptionsForm() As Form
-        For Each o_Window As Form In Application.OpenForms
-            If o_Window.Controls.Count > 0 AndAlso o_Window.Controls(0).Name = "frmOptions" Then Return CType(o_Window.Controls(0), Form)
-        Next
-        Return Nothing
-    End Function
 
 End Class

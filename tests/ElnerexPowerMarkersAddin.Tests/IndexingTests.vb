@@ -102,6 +102,24 @@ Public Class IndexingTests
     End Sub
 
     <Fact>
+    Public Sub AutomaticRefreshSwitchedOffDuringAPassLeavesTheMapActive()
+        Using o_Host As AddInHost = IndexedHost()
+            ' Five edited topics and their parents: their pass takes more than one idle.
+            For Each s_Topic As String In New String() {"Design", "Build", "Tests", "Code", "Ship"}
+                o_Host.Modified(o_Host.Topic(s_Topic))
+            Next
+            o_Host.Idle()
+            o_Host.App.OptionPanes(1).Open()
+            AddInHost.Find(Of CheckBox)(AddInHost.OptionsForm(), "chkAutomaticRefresh").Checked = False
+            Assert.True(o_Host.App.OptionPanes(1).Apply())
+            o_Host.Idle(3)
+            ' The map is Active with no transition under way, so it can be configured.
+            Assert.True(o_Host.IsEnabled(4))
+        End Using
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(AddInHost.OptionsKey, False)
+    End Sub
+
+    <Fact>
     Public Sub ADueDateAutoMarkerComesAndGoesWithTheLateTask()
         Using o_Host As AddInHost = IndexedHost()
             Dim m_Ship As MM.Topic = o_Host.Topic("Ship")
