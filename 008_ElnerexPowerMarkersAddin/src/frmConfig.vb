@@ -96,7 +96,6 @@ Friend Class frmConfig
             .chkHideCompleted.Text = f_Wrap(f_Format(My.Resources.MmPowerMarkersAddin.T_frmConfig_Chk_HideCompleted, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%"), N_TextBlockWidth)
             .btnImport.Text = f_Format(My.Resources.MmPowerMarkersAddin.T_frmConfig_Btn_Import, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
             .lblImport.Text = f_Wrap(f_Format(My.Resources.MmPowerMarkersAddin.T_frmConfig_Lbl_Import, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%"), N_TextBlockWidth)
-            ' The designer hides both; nothing else shows them.
             .btnImport.Visible = True
             .lblImport.Visible = True
 
