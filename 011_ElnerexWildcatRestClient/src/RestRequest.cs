@@ -85,8 +85,7 @@ namespace Elnerex.Wildcat.RestClient
       catch (Exception ex)
       {
         LogWriter.LogInternalError("REST response not processed: " + ex.Message);
-        OnResponseProcessingFailed();
-        Callback.ProcessFailedRequest(ex, httpResponseMessage.StatusCode, 0, false);
+        ProcessFailedRequest(ex, httpResponseMessage.StatusCode, 0);
         return;
       }
 

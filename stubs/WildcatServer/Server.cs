@@ -17,7 +17,7 @@ using System.Web.Script.Serialization;
 
 namespace WildcatServer
 {
-    public class Server : IDisposable
+    public class Server
     {
         public const int WrongPassword = 10001, InvalidSession = 4001, UnknownId = 20004, BadRequest = 400;
         public const int MapLimit = 100;
@@ -74,11 +74,6 @@ namespace WildcatServer
             if (_listener != null)
                 _listener.Close();
             _listener = null;
-        }
-
-        public void Dispose()
-        {
-            Stop();
         }
 
         // Ends every session, as the service does when they time out.
