@@ -14,21 +14,18 @@ namespace ElnerexWildcatRestClient.Tests
     // The real client against the stand-in service (stubs/WildcatServer), started afresh for each test on one free
     // loopback port. The client sends from Windows Forms timers and answers on the thread that runs them, so every
     // call is made on one thread with a message loop (needs an X display: xvfb-run).
-    public class WildcatClientTests : IDisposable
+    public class WildcatClientTests : IClassFixture<WildcatClientTests.UiThread>, IDisposable
     {
         static readonly int Port = FreePort();
         static readonly string Url = "http://127.0.0.1:" + Port + "/";
-        static readonly object UiLock = new object();
-        static SynchronizationContext _ui;
 
+        readonly UiThread _ui;
         readonly Server _server = new Server();
         readonly List<string> _notifications = new List<string>();
 
-        public WildcatClientTests()
+        public WildcatClientTests(UiThread ui)
         {
-            // Started here, not in the type initializer, which the new thread would wait for.
-            lock (UiLock)
-                _ui = _ui ?? StartUiThread();
+            _ui = ui;
             _server.Start(Port);
             OnUi(() =>
             {
@@ -188,7 +185,7 @@ namespace ElnerexWildcatRestClient.Tests
         }
 
         // Starts a request on the UI thread and waits for its end.
-        static Callback Send(Func<RestRequestCallback, bool> start, Callback callback = null)
+        Callback Send(Func<RestRequestCallback, bool> start, Callback callback = null)
         {
             callback = callback ?? new Callback();
             bool sent = false;
@@ -199,11 +196,11 @@ namespace ElnerexWildcatRestClient.Tests
         }
 
         // Runs the action on the UI thread and waits for it (bounded).
-        static void OnUi(Action action)
+        void OnUi(Action action)
         {
             Exception failure = null;
             var done = new ManualResetEventSlim();
-            _ui.Post(_ =>
+            _ui.Context.Post(_ =>
             {
                 try
                 {
@@ -220,35 +217,6 @@ namespace ElnerexWildcatRestClient.Tests
                 throw new InvalidOperationException("failed on the UI thread", failure);
         }
 
-        static SynchronizationContext StartUiThread()
-        {
-            SynchronizationContext context = null;
-            Exception failure = null;
-            var ready = new ManualResetEventSlim();
-            var thread = new Thread(() =>
-            {
-                try
-                {
-                    context = new WindowsFormsSynchronizationContext();
-                    SynchronizationContext.SetSynchronizationContext(context);
-                    RestAccessManager.GetManager(); // its timers tick on this thread
-                }
-                catch (Exception e)
-                {
-                    failure = e;
-                }
-                ready.Set();
-                if (failure == null)
-                    Application.Run();
-            });
-            thread.IsBackground = true;
-            thread.Start();
-            Assert.True(ready.Wait(30000), "the UI thread does not start");
-            if (failure != null)
-                throw new InvalidOperationException("the UI thread failed to start", failure);
-            return context;
-        }
-
         static int FreePort()
         {
             var listener = new TcpListener(IPAddress.Loopback, 0);
@@ -256,6 +224,48 @@ namespace ElnerexWildcatRestClient.Tests
             int port = ((IPEndPoint)listener.LocalEndpoint).Port;
             listener.Stop();
             return port;
+        }
+
+        // The thread with a message loop that the client runs on, one for all the tests; its loop ends with them,
+        // so that no client timer still ticks there when the test domain is unloaded.
+        public sealed class UiThread : IDisposable
+        {
+            readonly Thread _thread;
+
+            public UiThread()
+            {
+                Exception failure = null;
+                var ready = new ManualResetEventSlim();
+                _thread = new Thread(() =>
+                {
+                    try
+                    {
+                        Context = new WindowsFormsSynchronizationContext();
+                        SynchronizationContext.SetSynchronizationContext(Context);
+                        RestAccessManager.GetManager(); // its timers tick on this thread
+                    }
+                    catch (Exception e)
+                    {
+                        failure = e;
+                    }
+                    ready.Set();
+                    if (failure == null)
+                        Application.Run();
+                });
+                _thread.IsBackground = true;
+                _thread.Start();
+                Assert.True(ready.Wait(30000), "the UI thread does not start (does the X display answer?)");
+                if (failure != null)
+                    throw new InvalidOperationException("the UI thread failed to start", failure);
+            }
+
+            public SynchronizationContext Context { get; private set; }
+
+            public void Dispose()
+            {
+                Context.Post(_ => Application.ExitThread(), null);
+                Assert.True(_thread.Join(10000), "the UI thread does not end");
+            }
         }
 
         sealed class Callback : RestRequestCallback
