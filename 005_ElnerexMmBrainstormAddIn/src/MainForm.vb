@@ -506,7 +506,7 @@ Public Class MainForm
 
         If dlgEditBranches.Visible = False Then
             dlgEditBranches.SetMainForm(Me, "categorization", cboAddCategorization.SelectedIndex)
-            dlgEditBranches.ShowDialog()
+            dlgEditBranches.Show(Me)
         Else
             dlgEditBranches.SetEditBranches("categorization")
         End If
@@ -517,7 +517,7 @@ Public Class MainForm
 
         If dlgEditBranches.Visible = False Then
             dlgEditBranches.SetMainForm(Me, "refinement", cboAddRefinement.SelectedIndex)
-            dlgEditBranches.ShowDialog()
+            dlgEditBranches.Show(Me)
         Else
             dlgEditBranches.SetEditBranches("refinement")
         End If

@@ -163,14 +163,15 @@ Module mdlCardDeck
     ''' <summary>
     ''' Replaces the deck by the cards of an XML deck file: &lt;deck&gt; holding one &lt;card&gt;
     ''' element a card, its fields as attributes (mode, type, text, word, image, backtext,
-    ''' favorite). Call CardSelect afterwards.
+    ''' favorite). A file that can't be read leaves the deck as it was. Call CardSelect afterwards.
     ''' </summary>
     Public Sub DeckLoad(ByVal filename As String)
         Dim c As Card = Nothing
         Dim xcard As XElement
+        Dim xdeck As XDocument = XDocument.Load(filename)
 
         DeckClear()
-        For Each xcard In XDocument.Load(filename).Root.Elements("card")
+        For Each xcard In xdeck.Root.Elements("card")
             c.Mode = If(xcard.@mode, "")
             c.Type = If(xcard.@type, "")
             c.Text = If(xcard.@text, "")

@@ -143,15 +143,25 @@ Public Class ConnectTests
         Using o_Host As New BrainstormHost(False)
             Dim o_Form As Form = o_Host.ShowPane()
             BrainstormHost.Click(o_Form, "btnCategorizeNRefine")
+            ' The editor opens beside the pane, owned by its window. A modal one would leave the pane
+            ' disabled; it is hidden here, so that the test fails rather than waits.
             BrainstormHost.WithDialog(Of frmEditBranches)( _
                 Sub() BrainstormHost.Click(o_Form, "btnEditCategorization"), _
-                Sub(o_Dialog)
-                    BrainstormHost.Find(Of TextBox)(o_Dialog, "txtBranches").Focus()
-                    BrainstormHost.Find(Of TextBox)(o_Dialog, "txtBranches").Text = "Inside" & vbCrLf & "Outside"
-                    ' Leaving the box stores the edit, as a click on Save does.
-                    BrainstormHost.Find(Of Button)(o_Dialog, "OK_Button").Focus()
-                    BrainstormHost.Find(Of Button)(o_Dialog, "OK_Button").PerformClick()
-                End Sub)
+                Sub(o_Modal) If o_Modal.Modal Then o_Modal.Hide())
+            Dim o_Dialog As frmEditBranches = BrainstormHost.OpenForm(Of frmEditBranches)()
+            Assert.Same(o_Form.TopLevelControl, o_Dialog.Owner)
+            ' Cancel hides it, and the next Edit click shows it again.
+            BrainstormHost.Click(o_Dialog, "Cancel_Button")
+            Assert.False(o_Dialog.Visible)
+            BrainstormHost.Click(o_Form, "btnEditCategorization")
+            Assert.True(o_Dialog.Visible)
+
+            BrainstormHost.Find(Of TextBox)(o_Dialog, "txtBranches").Focus()
+            BrainstormHost.Find(Of TextBox)(o_Dialog, "txtBranches").Text = "Inside" & vbCrLf & "Outside"
+            ' Leaving the box stores the edit, as a click on Save does.
+            BrainstormHost.Find(Of Button)(o_Dialog, "OK_Button").Focus()
+            BrainstormHost.Click(o_Dialog, "OK_Button")
+            Assert.False(o_Dialog.Visible)
 
             Dim o_List As ListBox = BrainstormHost.Find(Of ListBox)(o_Form, "lstAddCategorization")
             Assert.Equal(New Object() {"Inside", "Outside"}, o_List.Items.Cast(Of Object)().ToArray())
@@ -190,6 +200,33 @@ Public Class ConnectTests
             Dim x_Card As XElement = XDocument.Load(Path.Combine(o_Host.LocalData, "BrainstormingAddIn", "BrainstormCards.mmbd")) _
                 .Root.Elements("card").Single(Function(c) c.@favorite = "true")
             Assert.Equal("How would a child solve it?", x_Card.@text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ADeckFileThatCannotBeReadLeavesTheDeckAsItWas()
+        Using o_Host As New BrainstormHost(False)
+            Dim o_Form As Form = o_Host.ShowPane()
+            BrainstormHost.Click(o_Form, "btnGenerateIdeas")
+            Dim s_File As String = Path.Combine(o_Host.LocalData, "broken.mmbd")
+            File.WriteAllText(s_File, "<deck><card text=""Broken""")
+            ' The file dialog is given the file, and the error message its OK.
+            Dim i_Answered As Integer = 0
+            Dim o_Timer As New Timer With {.Interval = 50}
+            AddHandler o_Timer.Tick, Sub()
+                                         Dim o_Dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                                         If o_Dialog Is Nothing Then Exit Sub
+                                         If TypeOf o_Dialog.ActiveControl Is ComboBox Then o_Dialog.ActiveControl.Text = s_File
+                                         i_Answered += 1
+                                         o_Dialog.AcceptButton.PerformClick()
+                                     End Sub
+            o_Timer.Start()
+            BrainstormHost.Find(Of TextBox)(o_Form, "txtPromptBig").ContextMenuStrip.Items("LoadCardDeckToolStripMenuItem").PerformClick()
+            o_Timer.Dispose()
+
+            Assert.Equal(2, i_Answered)
+            BrainstormHost.Click(o_Form, "btnNext")
+            Assert.Equal("Turn it around: what would make the problem worse?", BrainstormHost.Find(Of TextBox)(o_Form, "txtPromptBig").Text)
         End Using
     End Sub
 
