@@ -36,7 +36,7 @@ namespace Elnerex.MindManager.Interop
         }
 
         public MmEdition Edition { get; }
-        public string Version { get; } = "10.1.162";
+        public string Version { get; set; } = "10.1.162";
         public string ObjectModelVersion { get; } = "10.1.162";
         public string MindManagerLanguage { get; } = "en-US";
 

@@ -23,10 +23,16 @@ Friend NotInheritable Class AddInHost
     Private ReadOnly o_AddIn As Extensibility.IDTExtensibility2 = New Elnerex.PowerMarkersAddin.Connect()
 
     Friend Sub New(ByVal b_TrialExpired As Boolean, ByVal p_Setup As Action(Of MM.Document), _
-                   Optional ByVal b_DebugTab As Boolean = False, Optional ByVal b_KeepOptions As Boolean = False)
+                   Optional ByVal b_DebugTab As Boolean = False, Optional ByVal b_KeepOptions As Boolean = False, _
+                   Optional ByVal s_Version As String = "10.1.162")
         If Not b_KeepOptions Then Registry.CurrentUser.DeleteSubKeyTree(OptionsKey, False)
         App = New MM.Application(MM.MmEdition.mm_Professional)
         App.TrialExpired = b_TrialExpired
+        ' The add-in keeps the host's version for the process once read: it forgets it here.
+        App.Version = s_Version
+        GetType(Elnerex.PowerMarkersAddin.Connect).Assembly.GetType("Elnerex.PowerMarkersAddin.Utilities") _
+            .GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static) _
+            .First(Function(f) f.Name.EndsWith("$s_MMVersion")).SetValue(Nothing, "")
         If b_DebugTab Then App.Ribbon.Tabs.Add(3, "Debug", DebugTabUri)
         Map = App.NewDocument("Project")
         If p_Setup IsNot Nothing Then p_Setup(Map)

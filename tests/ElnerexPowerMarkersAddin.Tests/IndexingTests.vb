@@ -102,6 +102,24 @@ Public Class IndexingTests
     End Sub
 
     <Fact>
+    Public Sub WithoutTheMarkersPaneEventAMarkerRenamedInTheHostStopsIndexingUntilItIsSwitchedOnAgain()
+        ' A host from before the markers-pane event: the add-in checks the groups itself.
+        Using o_Host As New AddInHost(False, AddressOf MarkedMap, s_Version:="10.1.161")
+            Assert.True(o_Host.App.Commands(1).PerformClick())
+            o_Host.Idle(3)
+            Assert.Contains("Signals/Goal/Tests", o_Host.HotList())
+            CType(o_Host.Map.MapMarkerGroups(2)(2), MM.MapMarker).Label = "Aim"
+            o_Host.Idle(12)
+            ' The hot list gives way to the note that the groups have changed.
+            Assert.Empty(o_Host.HotList())
+            Assert.Equal("Index again", AddInHost.Find(Of LinkLabel)(o_Host.PaneForm("Power Markers"), "linkListStatus").Text)
+            Assert.True(o_Host.App.Commands(3).PerformClick())
+            o_Host.Idle(3)
+            Assert.Contains("Signals/Aim/Tests", o_Host.HotList())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AutomaticRefreshSwitchedOffDuringAPassLeavesTheMapActive()
         Using o_Host As AddInHost = IndexedHost()
             ' Five edited topics and their parents: their pass takes more than one idle.
