@@ -156,6 +156,7 @@ Partial Friend Class clsStepper
         ' An aborted pass ends the transition too. A map that has settled meanwhile (Auto switched
         ' to Active by the options) keeps its status: assigning Auto to it would start Auto afresh.
         If Not Me.o__Map.TransitionComplete Then Me.o__Map.IndexingStatus = f_PersistentStatus(Me.e__TargetStatus)
+        Utilities.o_HotListPane.UpdateMenuStrip()
         Utilities.o_HotListPane.UpdateTreeView()
         Return e_EndingCode
 

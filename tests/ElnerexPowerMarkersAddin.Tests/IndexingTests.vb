@@ -102,6 +102,20 @@ Public Class IndexingTests
     End Sub
 
     <Fact>
+    Public Sub OnceAutoIndexingIsSwitchedOffTheHotListsButtonsCanSwitchItOnAgain()
+        Using o_Host As AddInHost = IndexedHost()
+            Assert.True(o_Host.App.Commands(3).PerformClick())
+            o_Host.Idle(3)
+            Dim o_Strip As ToolStrip = AddInHost.Find(Of ToolStrip)(o_Host.PaneForm("Power Markers"), "tsHotList")
+            Assert.True(o_Strip.Items("tsbtnAuto").Enabled)
+            Assert.True(o_Strip.Items("tsbtnConfigure").Enabled)
+            o_Strip.Items("tsbtnAuto").PerformClick()
+            o_Host.Idle(3)
+            Assert.Contains("Signals/Idea/Code", o_Host.HotList())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WithoutTheMarkersPaneEventAMarkerRenamedInTheHostStopsIndexingUntilItIsSwitchedOnAgain()
         ' A host from before the markers-pane event: the add-in checks the groups itself.
         Using o_Host As New AddInHost(False, AddressOf MarkedMap, s_Version:="10.1.161")
