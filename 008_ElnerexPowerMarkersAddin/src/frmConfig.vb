@@ -179,9 +179,9 @@ Friend Class frmConfig
                 N_HeightInit = N_HeightInit + 6 + .chkHideCompleted.Height
             End If
 
-            ' Both the import button and its label start hidden in the designer, so this block
-            ' runs only once both are visible and the button is enabled.
-            If (.btnImport.Enabled And .btnImport.Visible And .lblImport.Visible) Then
+            ' p_LoadTexts shows the import button and its label; as with the options, Enabled
+            ' tells whether they take part (Visible reads False until the form is shown).
+            If .btnImport.Enabled Then
                 ' Ensure the button height before measuring
                 .btnImport.Height = 24
                 N_Text = Utilities.f_HigherOf(N_Text, .btnImport.Width)
@@ -273,7 +273,7 @@ Friend Class frmConfig
                 End With
             End If
 
-            If (.btnImport.Enabled And .btnImport.Visible And .lblImport.Visible) Then
+            If .btnImport.Enabled Then
                 With .btnImport
                     .Top = N_HeightInit + 6
                     .Left = Me.lblOptionsHeading.Left

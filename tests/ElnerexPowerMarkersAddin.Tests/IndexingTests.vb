@@ -230,6 +230,7 @@ Public Class IndexingTests
         Using o_Host As AddInHost = IndexedHost()
             o_Host.Topic("Design").TextLabels().AddTextLabel("Urgent")
             Dim i_MessageBoxes As Integer = 0
+            Dim b_InReach As Boolean = False
             Using o_Timer As Timer = AddInHost.Answer( _
                 Sub(o_Form)
                     Select Case o_Form.Name
@@ -237,6 +238,12 @@ Public Class IndexingTests
                             ' Import, then (once its dialogs are done) close without saving.
                             Dim o_Import As Button = AddInHost.Find(Of Button)(o_Form, "btnImport")
                             If o_Import.Tag Is Nothing AndAlso o_Import.Visible Then
+                                ' The button and its label lie inside the dialog, clear of the other buttons.
+                                Dim o_Label As Drawing.Rectangle = AddInHost.Find(Of Label)(o_Form, "lblImport").Bounds
+                                b_InReach = o_Form.ClientRectangle.Contains(Drawing.Rectangle.Union(o_Import.Bounds, o_Label)) _
+                                    AndAlso o_Form.GetChildAtPoint(o_Import.Location + New Drawing.Size(o_Import.Width \ 2, o_Import.Height \ 2)) Is o_Import _
+                                    AndAlso Not o_Form.Controls.OfType(Of Button).Any(Function(b) b IsNot o_Import AndAlso b.Visible AndAlso _
+                                        (b.Bounds.IntersectsWith(o_Import.Bounds) OrElse b.Bounds.IntersectsWith(o_Label)))
                                 o_Import.Tag = "pressed"
                                 o_Import.PerformClick()
                             Else
@@ -259,6 +266,7 @@ Public Class IndexingTests
                 End Sub)
                 Assert.True(o_Host.App.Commands(4).PerformClick())
             End Using
+            Assert.True(b_InReach)
             Assert.Equal(2, i_MessageBoxes)
             ' The map's text label group takes the new label; labels it holds are not offered.
             Assert.Equal(New String() {"Open", "Late$task:duedate:overdue", "Urgent"}, _
