@@ -56,9 +56,10 @@ namespace Elnerex.MmExcelExportAddIn
             return "";
         }
 
+        /// <summary>The host's null date, 1899-12-30, is no date.</summary>
         private static string GetDateString(DateTime date)
         {
-            return date == default(DateTime) ? "" : date.ToShortDateString();
+            return date == new DateTime(1899, 12, 30) ? "" : date.ToShortDateString();
         }
 
         private static string GetDurationString(double value, MmDurationUnit unit)

@@ -112,8 +112,9 @@ namespace MmHost
             var parts = new List<string>();
             if (task.Priority != MmTaskPriority.mmTaskPriorityNone) parts.Add("priority " + (int)task.Priority);
             if (task.Complete >= 0) parts.Add("complete " + task.Complete + "%");
-            if (task.StartDate != default(DateTime)) parts.Add("start " + task.StartDate.ToString("yyyy-MM-dd"));
-            if (task.DueDate != default(DateTime)) parts.Add("due " + task.DueDate.ToString("yyyy-MM-dd"));
+            // The host's null date, 1899-12-30, is no date.
+            if (task.StartDate != new DateTime(1899, 12, 30)) parts.Add("start " + task.StartDate.ToString("yyyy-MM-dd"));
+            if (task.DueDate != new DateTime(1899, 12, 30)) parts.Add("due " + task.DueDate.ToString("yyyy-MM-dd"));
             if (task.DurationInHours != 0) parts.Add("duration " + task.DurationInHours + "h");
             if (task.Resources.Length > 0) parts.Add("resources " + task.Resources);
             if (task.Categories.Length > 0) parts.Add("categories " + task.Categories);

@@ -164,8 +164,10 @@ namespace Elnerex.MindManager.Interop
 
         /// <summary>Percentage complete; -1 when the task has none.</summary>
         public int Complete { get; set; } = -1;
-        public DateTime StartDate { get; set; }
-        public DateTime DueDate { get; set; }
+        /// <summary>An unset date is the host's null date, 1899-12-30.</summary>
+        public DateTime StartDate { get; set; } = NullDate;
+        public DateTime DueDate { get; set; } = NullDate;
+        internal static readonly DateTime NullDate = new DateTime(1899, 12, 30);
         public double DurationInHours { get; set; }
         public MmDurationUnit DurationUnit { get; set; } = MmDurationUnit.mmDays;
         public string Resources { get; set; } = "";
@@ -192,7 +194,7 @@ namespace Elnerex.MindManager.Interop
         }
 
         public bool IsEmpty => Priority == MmTaskPriority.mmTaskPriorityNone && Complete < 0
-            && StartDate == default(DateTime) && DueDate == default(DateTime) && DurationInHours == 0
+            && StartDate == NullDate && DueDate == NullDate && DurationInHours == 0
             && Resources.Length == 0 && Categories.Length == 0 && !Milestone && EffortInHours == 0;
     }
 

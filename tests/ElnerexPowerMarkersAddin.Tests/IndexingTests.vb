@@ -158,7 +158,12 @@ Public Class IndexingTests
             Assert.True(m_Ship.TextLabels().ContainsTextLabel("Late$task:duedate:overdue"))
             ' Signed as an auto marker, so that it can be taken off again.
             Assert.EndsWith("$$", m_Ship.Attributes("PowerMarkers").GetAttributeValue("SignatureList"))
-            Assert.False(o_Host.Topic("Design").TextLabels().ContainsTextLabel("Late$task:duedate:overdue"))
+            ' A task with no due date is not late.
+            Dim m_Design As MM.Topic = o_Host.Topic("Design")
+            m_Design.Task.Complete = 0
+            o_Host.Modified(m_Design)
+            o_Host.Idle()
+            Assert.False(m_Design.TextLabels().ContainsTextLabel("Late$task:duedate:overdue"))
 
             m_Ship.Task.Complete = 100
             o_Host.Modified(m_Ship)
