@@ -481,7 +481,8 @@ Friend Class clsMap
                     ' due date gets only that date rewritten.
                     o_TopicWrapper = New clsTopicWrapper(o_Topic, b__HideCompleted)
                     '
-                    If o_TopicWrapper.HasDate Then
+                    ' Both dates are read (Or, not OrElse) before they are cleared below.
+                    If o_TopicWrapper.HasStartDate Or o_TopicWrapper.HasDueDate Then
                         '
                         Try
                             ' Duration and both dates are cleared first. The shifted dates are

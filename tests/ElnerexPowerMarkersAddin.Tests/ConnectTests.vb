@@ -36,6 +36,26 @@ Public Class ConnectTests
     End Sub
 
     <Fact>
+    Public Sub AMapWithABaselineHasItsDatesMovedToTodayAtConnection()
+        Using o_Host As New AddInHost(False, _
+            Sub(m)
+                m.CentralTopic.Attributes("PowerMarkers").SetAttributeValue("Baseline.Format", "yyyyMMdd")
+                m.CentralTopic.Attributes("PowerMarkers").SetAttributeValue("Baseline.Date", "20240101")
+                With m.CentralTopic.AddSubTopic("Both").Task
+                    .StartDate = New Date(2024, 1, 3)
+                    .DueDate = New Date(2024, 1, 11)
+                End With
+                m.CentralTopic.AddSubTopic("Undated")
+            End Sub)
+            Assert.Equal(Date.Today.AddDays(2), o_Host.Topic("Both").Task.StartDate)
+            Assert.Equal(Date.Today.AddDays(10), o_Host.Topic("Both").Task.DueDate)
+            ' A topic with no dates gets none.
+            Assert.True(o_Host.Topic("Undated").Task.IsEmpty)
+            Assert.False(o_Host.Map.CentralTopic.Attributes("PowerMarkers").HasAttribute("Baseline.Date"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WhileTheTrialHasExpiredTheCommandsAreDisabled()
         Using o_Host As New AddInHost(True, AddressOf StatusGroup)
             o_Host.Idle(2)
