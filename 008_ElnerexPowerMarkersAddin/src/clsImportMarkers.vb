@@ -642,8 +642,9 @@ s05:
                         End If
                     Next x
 
-                ' Only stock icons are added here. Custom icons never reach imp_Import.
-                Case MmMapMarkerGroupType.mmMapMarkerGroupTypeStockIcon, MmMapMarkerGroupType.mmMapMarkerGroupTypeFlagIcon
+                ' Only stock icons are added here, once: their entries carry the stock icon type (the
+                ' flag icon type is an entry of e_GroupTypeOrder too). Custom icons never reach imp_Import.
+                Case MmMapMarkerGroupType.mmMapMarkerGroupTypeStockIcon
                     o_Group = Nothing
                     For x = 0 To i__ImportList - 1
                         If o__ImportList(x).e__Permission = enumImportMarkerPermission.imp_Import _

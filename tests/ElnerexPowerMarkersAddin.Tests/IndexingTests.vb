@@ -231,9 +231,10 @@ Public Class IndexingTests
     End Sub
 
     <Fact>
-    Public Sub ImportMarkersAddsATopicsOrphanLabelsToTheMapsGroups()
+    Public Sub ImportMarkersAddsATopicsOrphanMarkersToTheMapsGroups()
         Using o_Host As AddInHost = IndexedHost()
             o_Host.Topic("Design").TextLabels().AddTextLabel("Urgent")
+            o_Host.Topic("Design").Icons(False).AddStockIcon(MM.MmStockIcon.mmStockIconQuestion)
             Dim i_MessageBoxes As Integer = 0
             Dim b_InReach As Boolean = False
             Using o_Timer As Timer = AddInHost.Answer( _
@@ -255,9 +256,10 @@ Public Class IndexingTests
                                 o_Form.Close()
                             End If
                         Case "frmImportMarker"
-                            ' The label is imported; the task's completion, an orphan too, is not.
-                            Dim b_Label As Boolean = AddInHost.Find(Of TextBox)(o_Form, "txtMarkerName").Text = "Urgent"
-                            AddInHost.Find(Of Button)(o_Form, If(b_Label, "btnImport", "btnSkipMarker")).PerformClick()
+                            ' The label and the icon, named here, are imported; the task's completion, an orphan too, is not.
+                            Dim o_Name As TextBox = AddInHost.Find(Of TextBox)(o_Form, "txtMarkerName")
+                            If AddInHost.Find(Of Label)(o_Form, "lblIconCaption").Text = "Icon" Then o_Name.Text = "Ask"
+                            AddInHost.Find(Of Button)(o_Form, If(o_Name.Text = "", "btnSkipMarker", "btnImport")).PerformClick()
                         Case Else
                             ' The message boxes: the import prompt and the report, then
                             ' the question whether to save the dialog's own changes.
@@ -276,6 +278,9 @@ Public Class IndexingTests
             ' The map's text label group takes the new label; labels it holds are not offered.
             Assert.Equal(New String() {"Open", "Late$task:duedate:overdue", "Urgent"}, _
                          o_Host.Map.MapMarkerGroups(1).Cast(Of MM.MapMarker).Select(Function(m) m.Label).ToArray())
+            ' The icon goes into the map's stock icon group, once.
+            Assert.Equal(New String() {"Ask"}, o_Host.Map.MapMarkerGroups.GetMandatoryMarkerGroup(MM.MmMapMarkerGroupType.mmMapMarkerGroupTypeStockIcon) _
+                         .Cast(Of MM.MapMarker).Select(Function(m) m.Label).ToArray())
         End Using
     End Sub
 
