@@ -217,6 +217,9 @@ Partial Friend Class clsStepper
             Me.o__MapMarkerSet.RefreshTopicOnHotList(o_Topic, Me.o__Map.HotList, o_SigList, o_Local, o_Item.SubLists)
             Me.o__Map.ClearChangedTopic(o_Item.Topic)
             Me.o__Map.BumpProgressBar()
+        Else
+            ' Cancelled in the overwrite prompt: the roll-ups set on the topic so far stay signed.
+            o_SigList.Save()
         End If
 
         o_Auto.Destroy()

@@ -191,6 +191,44 @@ Public Class IndexingTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ARollUpSetBeforeACancelInTheOverwritePromptStaysSigned()
+        Using o_Host As New AddInHost(False, _
+            Sub(m)
+                m.MapMarkerGroups.AddTextLabelMarkerGroup("Phase+").AddTextLabelMarker("Alpha")
+                m.MapMarkerGroups.AddIconMarkerGroup("Signals+").AddStockIconMarker("Idea", MM.MmStockIcon.mmStockIconLightBulb)
+                With m.CentralTopic.AddSubTopic("Build")
+                    .Icons(False).AddStockIcon(MM.MmStockIcon.mmStockIconLightBulb)
+                    With .AddSubTopic("Code")
+                        .TextLabels().AddTextLabel("Alpha")
+                        .Icons(False).AddStockIcon(MM.MmStockIcon.mmStockIconLightBulb)
+                    End With
+                End With
+            End Sub)
+            ' Build takes Alpha from Code; its own Idea would become Code's too: the prompt asks, and Cancel ends the pass.
+            Dim i_Prompts As Integer = 0
+            Using o_Timer As Timer = AddInHost.Answer( _
+                Sub(o_Form)
+                    If o_Form.Name <> "frmOverwrite" Then Return
+                    i_Prompts += 1
+                    AddInHost.Find(Of Button)(o_Form, "btnCancel").PerformClick()
+                End Sub)
+                Assert.True(o_Host.App.Commands(1).PerformClick())
+                o_Host.Idle(3)
+            End Using
+            Assert.Equal(1, i_Prompts)
+            Assert.True(o_Host.Topic("Build").TextLabels().ContainsTextLabel("Alpha"))
+
+            ' Alpha is signed as taken from Code, so it goes once Code no longer has it.
+            Dim m_Code As MM.Topic = o_Host.Topic("Code")
+            m_Code.TextLabels().RemoveTextLabel("Alpha")
+            m_Code.Icons(False).RemoveStockIcon(MM.MmStockIcon.mmStockIconLightBulb)
+            o_Host.Modified(m_Code)
+            o_Host.Idle()
+            Assert.False(o_Host.Topic("Build").TextLabels().ContainsTextLabel("Alpha"))
+        End Using
+    End Sub
+
     ''' <summary>A left click on the node's label, as the tree view reports it.</summary>
     Private Shared Sub Click(ByVal o_Tree As TreeView, ByVal o_Node As TreeNode)
         Dim o_Point As Drawing.Point = o_Node.Bounds.Location + New Drawing.Size(2, o_Node.Bounds.Height \ 2)
