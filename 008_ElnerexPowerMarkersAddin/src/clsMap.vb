@@ -1278,9 +1278,10 @@ Friend Class clsMap
     ''' Runs on every idle pass once the host's UI is ready (Events.vb). While a pass is under way
     ''' the Stepper takes its next batch of steps. Between passes, marker groups edited in the host
     ''' are checked one step an idle pass, and any change they bring, or a new visible central
-    ''' topic, indexes the map afresh (without the host's markers-pane event, an edit found by
-    ''' CheckForEdits makes the configuration stale, which drops the map to Idle); in Auto mode the topics of the change pool, with their
-    ''' parents, are indexed again, starting on this idle pass. An idle map does nothing.
+    ''' topic, indexes the map afresh; in Auto mode the topics of the change pool, with their
+    ''' parents, are indexed again, starting on this idle pass. Without the host's markers-pane
+    ''' event, an edit that CheckForEdits finds makes the configuration stale, which drops the map
+    ''' to Idle. An idle map does nothing.
     ''' </summary>
     Friend Sub Idle()
         '
@@ -1288,7 +1289,8 @@ Friend Class clsMap
             '
             If Stepper.RunDeltaBatch(Stepper.ProgressBar) Then
                 '
-                If Not Events.f_HasMarkerPaneRefreshedEvent() AndAlso o__SessionMarkerSet.CheckForEdits() Then ConfigIsStale = True
+                If Not Events.f_HasMarkerPaneRefreshedEvent() AndAlso o__SessionMarkerSet.CheckForEdits() Then _
+                    ConfigIsStale = True
                 If MarkerSetChanged Then _
                     o__SessionMarkerSet.SyncMarkerSetStatus = clsMapMarkerSet.enumSyncMarkerSetStatus.mss_Start
                 If o__SessionMarkerSet.SyncMarkerSetStatus <> clsMapMarkerSet.enumSyncMarkerSetStatus.mss_Stopped Then _
