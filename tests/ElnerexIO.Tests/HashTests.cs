@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.IO.Compression;
 using System.Linq;
 using Elnerex.IO.Hash;
 using Xunit;
@@ -24,10 +25,16 @@ namespace ElnerexIO.Tests
         public void EuHashIsTheSameForEveryVariantAndInputKind(int n, string expected)
         {
             byte[] data = Data(n);
+            var packed = new MemoryStream();
+            using (var gzip = new GZipStream(packed, CompressionMode.Compress, true))
+                gzip.Write(data, 0, n);
             foreach (var hash in new[] { new EuHash(false), new EuHash(true, false), new EuHash(true, true) })
             {
                 Assert.Equal(expected, Hex(hash.ComputeHash(data)));
                 Assert.Equal(expected, Hex(hash.ComputeHash(new MemoryStream(data))));
+                packed.Position = 0;
+                // A stream that can't seek.
+                Assert.Equal(expected, Hex(hash.ComputeHash(new GZipStream(packed, CompressionMode.Decompress, true))));
                 Assert.Equal(expected, Hex(hash.ComputeHash(data)));
             }
         }

@@ -103,9 +103,14 @@ namespace Elnerex.IO.Hash
             else
             {
                 // non-seekable storage forces use of a buffer
-                byte[] buf = new byte[stream.Length - stream.Position];
-                stream.Read(buf, 0, buf.Length);
-                return ComputeHash(buf);
+                using (MemoryStream ms = new MemoryStream())
+                {
+                    byte[] chunk = new byte[4096];
+                    int n;
+                    while ((n = stream.Read(chunk, 0, chunk.Length)) > 0)
+                        ms.Write(chunk, 0, n);
+                    return ComputeHash(ms.ToArray());
+                }
             }
         }
 
