@@ -42,7 +42,7 @@ namespace Elnerex.IO.Hash
         {
             _treatment = treatment;
             _step = Steps.Init;
-            Debug.Assert(_length >= 4);
+            Debug.Assert(sizeof(uint) >= 4);
 
             _hashid = Murmur2Consts.Seed;
         }
@@ -83,9 +83,12 @@ namespace Elnerex.IO.Hash
             }
             else
             {
-                byte[] buf = new byte[stream.Length - stream.Position];
-                stream.Read(buf, 0, buf.Length);
-                ComputeHash_(buf);
+                System.IO.MemoryStream ms = new System.IO.MemoryStream();
+                byte[] chunk = new byte[(int)Chunks.Size];
+                int read;
+                while ((read = stream.Read(chunk, 0, chunk.Length)) > 0)
+                    ms.Write(chunk, 0, read);
+                ComputeHash_(ms.ToArray());
             }
             return BitConverter.GetBytes(_hashid);
         }
