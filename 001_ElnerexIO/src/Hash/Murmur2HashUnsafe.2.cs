@@ -109,12 +109,17 @@ namespace Elnerex.IO.Hash
                     uptr_key += 1;
                 }
 
+                byte* uptr_tail = (byte*)uptr_key;
                 switch (length)
                 {
-                    case 3: hashid ^= (*uptr_key & 0xffffff) << 16; hashid ^= (*uptr_key & 0xffffff) << 8; hashid ^= (*uptr_key & 0xffffff); hashid *= m; break;
-                    case 2: hashid ^= (*uptr_key & 0xffff) << 8; hashid ^= (*uptr_key & 0xffff); hashid *= m; break;
-                    case 1: hashid ^= (*uptr_key & 0xff); hashid *= m; break;
+                    case 3: hashid ^= (uint)uptr_tail[2] << 16; goto case 2;
+                    case 2: hashid ^= (uint)uptr_tail[1] << 8; goto case 1;
+                    case 1: hashid ^= (uint)uptr_tail[0]; hashid *= m; break;
                 }
+
+                hashid ^= hashid >> 13;
+                hashid *= m;
+                hashid ^= hashid >> 15;
             }
             else
             {
