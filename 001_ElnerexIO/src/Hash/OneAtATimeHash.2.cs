@@ -66,7 +66,10 @@ namespace Elnerex.IO.Hash
         public byte[] ComputeHash(System.IO.Stream stream)
         {
             if (_step != Steps.Init)
+            {
                 _1AT = OneAtATimeConsts.InitVal;
+                _step = Steps.Init;
+            }
             if (_treatment == StreamTreatment.Leave)
             {
                 ComputeHash_(stream);
@@ -91,7 +94,7 @@ namespace Elnerex.IO.Hash
                 writesize = stream.Length - stream.Position > size ? size : (int)(stream.Length - stream.Position);
                 buf = new byte[writesize];
                 tmp = _step;
-                if (tmp != Steps.Final && stream.Length - stream.Position > size)
+                if (stream.Length - stream.Position > size)
                     tmp = Steps.NonFinal;
                 stream.Read(buf, 0, writesize);
                 One_At_A_Time(buf);
