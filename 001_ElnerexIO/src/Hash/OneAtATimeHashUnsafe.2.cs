@@ -75,7 +75,10 @@ namespace Elnerex.IO.Hash
         public byte[] ComputeHash(System.IO.Stream stream)
         {
             if (_step != Steps.Init)
+            {
                 _1AT = OneAtATimeConsts.InitVal;
+                _step = Steps.Init;
+            }
             if (_treatment == StreamTreatment.Leave)
             {
                 ComputeHash_(stream);
@@ -111,6 +114,7 @@ namespace Elnerex.IO.Hash
                 fixed (void* uptr_buf = buf)
                     One_At_A_Time1(uptr_buf, _do32bits, buf.Length, tmp == Steps.Init);
             } while (tmp == Steps.NonFinal);
+            _step = Steps.Final;
         }
 
         private unsafe void One_At_A_Time1(void* key, bool bits32, int length, bool first = false )
