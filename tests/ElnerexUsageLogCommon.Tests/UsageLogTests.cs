@@ -72,6 +72,9 @@ namespace ElnerexUsageLogCommon.Tests
             Assert.Equal(original + ".gzip", file);
             byte[] gz = File.ReadAllBytes(file);
             Assert.Equal(new byte[] { 0x1f, 0x8b }, new[] { gz[0], gz[1] });
+            string again = original;
+            Assert.False(Compression.CompressFile(ref again, false, null));
+            Assert.Equal(gz, File.ReadAllBytes(file));
             Assert.True(Compression.DecompressFile(file, original + ".out", true, null));
             Assert.Equal("<entry>usage</entry>\n", File.ReadAllText(original + ".out"));
 

@@ -40,7 +40,7 @@ namespace Elnerex.UsageLog.Common.Utilities
                 if (overwrite)
                     outputFile = new FileStream(fullFileName, FileMode.Create);
                 else
-                    outputFile = new FileStream(fullFileName, FileMode.OpenOrCreate);
+                    outputFile = new FileStream(fullFileName, FileMode.CreateNew);
 
                 // Save compressed file
                 GZipStream zipStream = new GZipStream(outputFile, CompressionMode.Compress);
