@@ -38,7 +38,11 @@ namespace Elnerex.TransformationServices
 
                     PdfTemplate template = PdfTemplate.CreateTemplate(writer, 800, 600);
 
-                    Image image = Image.GetInstance(System.Drawing.Image.FromHbitmap(Elnerex.TransformationServices.Properties.Resources.playerImage.GetHbitmap()), Color.WHITE);
+                    Image image;
+                    using (System.Drawing.Bitmap playerBitmap = Elnerex.TransformationServices.Properties.Resources.playerImage)
+                    {
+                        image = Image.GetInstance(playerBitmap, Color.WHITE);
+                    }
                     image.SetAbsolutePosition(0, 0);
                     template.AddImage(image);
                     flash.SetAppearance(PdfName.N, template);
@@ -57,11 +61,15 @@ namespace Elnerex.TransformationServices
         {
             try
             {
+                MemoryStream outputpdf = CreatePdfFromSwf(inputSwf);
+                if (outputpdf == null)
+                {
+                    return false;
+                }
                 if (File.Exists(outputPdffilePath))
                 {
                     File.Delete(outputPdffilePath);
                 }
-                MemoryStream outputpdf = CreatePdfFromSwf(inputSwf);
                 using (FileStream fs = File.Create(outputPdffilePath))
                 {
                     //write from memory to output file

@@ -66,12 +66,14 @@ namespace ElnerexTransformationServices.Tests
         [Fact]
         public void AnInputThatCantBeReadOrAnOutputThatCantBeWrittenFails()
         {
-            string unreadable = Temp("write-only.swf");
+            string unreadable = Temp("write-only.swf"), earlier = Temp("out.pdf");
+            File.WriteAllText(earlier, "earlier output");
             using (var writeOnly = new FileStream(unreadable, FileMode.Create, FileAccess.Write))
             {
                 Assert.Null(SwfToPdfConverter.CreatePdfFromSwf(writeOnly));
-                Assert.False(SwfToPdfConverter.CreatePdfFromSwf(writeOnly, Temp("out.pdf")));
+                Assert.False(SwfToPdfConverter.CreatePdfFromSwf(writeOnly, earlier));
             }
+            Assert.Equal("earlier output", File.ReadAllText(earlier));
             using (var stream = new MemoryStream(Swf))
                 Assert.False(SwfToPdfConverter.CreatePdfFromSwf(stream, Path.Combine(Temp("none"), "out.pdf")));
             Assert.Throws<FileNotFoundException>(() => SwfToPdfConverter.CreatePdfFromSwf(Temp("missing.swf"), Temp("out.pdf")));
