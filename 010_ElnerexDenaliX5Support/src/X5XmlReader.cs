@@ -23,6 +23,7 @@ namespace Elnerex.Denali.X5Support {
         private MemoryStream _denaliDocumentStream;
 
         private readonly Stream _mapDocumentStream;
+        private readonly long _mapDocumentStartPosition;
         private readonly Dictionary<string, byte[]> _binaries;
         private readonly bool _isConvertImageToPng;
 
@@ -36,6 +37,7 @@ namespace Elnerex.Denali.X5Support {
 
         public X5XmlReader(Stream mapDocumentStream, Dictionary<string, byte[]> binaries, bool isConvertImageToPng) {
             _mapDocumentStream = mapDocumentStream;
+            _mapDocumentStartPosition = (mapDocumentStream != null && mapDocumentStream.CanSeek) ? mapDocumentStream.Position : 0;
             _binaries = binaries;
             _isConvertImageToPng = isConvertImageToPng;
         }
@@ -84,6 +86,10 @@ namespace Elnerex.Denali.X5Support {
             XmlReaderSettings readerSettings = new XmlReaderSettings();
             readerSettings.ConformanceLevel = ConformanceLevel.Fragment;
             readerSettings.IgnoreWhitespace = false;
+
+            if (_mapDocumentStream.CanSeek) {
+                _mapDocumentStream.Seek(_mapDocumentStartPosition, SeekOrigin.Begin);
+            }
 
             using (XmlReader denaliXmlReader = XmlReader.Create(_mapDocumentStream, readerSettings)) {
                 MapDocumentWriterFilter filter = new MapDocumentWriterFilter(denaliXmlReader, writer, _binaries);
@@ -156,6 +162,10 @@ namespace Elnerex.Denali.X5Support {
 
                 XmlReaderSettings readerSettings = new XmlReaderSettings();
                 readerSettings.IgnoreWhitespace = false;
+
+                if (_mapDocumentStream.CanSeek) {
+                    _mapDocumentStream.Seek(_mapDocumentStartPosition, SeekOrigin.Begin);
+                }
 
                 using (XmlReader mindManagerReader = XmlReader.Create(_mapDocumentStream, readerSettings)) {
                     using (XmlWriter documentWriter = XmlWriter.Create(partialDocumentStream, documentWriterSettings)) {

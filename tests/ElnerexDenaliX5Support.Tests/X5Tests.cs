@@ -108,6 +108,8 @@ namespace ElnerexDenaliX5Support.Tests
         {
             using (var reader = new X5XmlReader(Utf8(Map(""))))
             {
+                // Read after the map XML, the map is read again from its start.
+                Write(reader.WriteToMindManagerXml);
                 var error = Assert.Throws<InvalidDataException>(() => reader.GetMapId());
                 Assert.Equal("Map ID not found.", error.Message);
             }
@@ -118,6 +120,8 @@ namespace ElnerexDenaliX5Support.Tests
         {
             using (var reader = new X5XmlReader(Utf8(Map(""))))
             {
+                // Written after the Denali XML, the map XML is read again from the map's start.
+                Write(reader.WriteTo);
                 XDocument map = Write(reader.WriteToMindManagerXml);
                 Assert.True(Convert.FromBase64String((string)map.Descendants(XName.Get("Base64", Cor)).Single()).Take(4).SequenceEqual(PngSignature));
                 Assert.Equal(new[] { "logo.gif", "missing.gif" }, map.Descendants(XName.Get("Uri", Cor)).Select(u => u.Value));
