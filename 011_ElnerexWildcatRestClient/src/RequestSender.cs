@@ -131,6 +131,11 @@ namespace Elnerex.Wildcat.RestClient
         var requestMessage = kvp.Key;
   		  var restRequest = kvp.Value;
 
+        if (restRequest.HttpClient == null)
+        {
+          continue;
+        }
+
         SendRequest(requestMessage, restRequest);
         sentRequests.Add(requestMessage);
 
