@@ -1172,32 +1172,32 @@ Public Class MainForm
 
         Dim snappedmode As String = ""
 
-        ' Only the listed flag values are handled. Flags 2 and 524288 are accepted and ignored,
-        ' and any other value does nothing.
+        ' Only the listed flag values are handled. Flag 2 and mmEventTopicOpenHyperlink are accepted
+        ' and ignored, and any other value does nothing.
         If flag = 2 Then
 
-        ElseIf flag = 2048 Then
+        ElseIf flag = MmEventType.mmEventBrowserSelection Then
             ' Focusing on a challenge needs both a selected topic and an editable map.
             If MAHasSelection() And MAIsEditable() Then
                 btnFocusOnSelectedChallenge.Enabled = Not f_IsExpiredTrial() And True
             Else
                 btnFocusOnSelectedChallenge.Enabled = Not f_IsExpiredTrial() And False
             End If
-        ElseIf flag = 8 Then
+        ElseIf flag = MmEventType.mmEventScreenPointerMove Then
             ' Each of these flags re-reads the current map and disables the map-changing buttons
             ' when it is not editable.
             MAGetCurrentMap()
             SetDisable(Not MAIsEditable())
-        ElseIf flag = 256 Then
+        ElseIf flag = MmEventType.mmEventWindowsDisplayedItemsChanged Then
             MAGetCurrentMap()
             SetDisable(Not MAIsEditable())
-        ElseIf flag = 128 Then
+        ElseIf flag = MmEventType.mmEventWindowActivate_ Then
             MAGetCurrentMap()
             SetDisable(Not MAIsEditable())
-        ElseIf flag = 64 Then
+        ElseIf flag = MmEventType.mmEventDocumentOpen Then
             MAGetCurrentMap()
             SetDisable(Not MAIsEditable())
-        ElseIf flag = 524288 Then
+        ElseIf flag = MmEventType.mmEventTopicOpenHyperlink Then
 
         End If
     End Sub
