@@ -1204,16 +1204,14 @@ Public Class MainForm
 
     Private Sub SetDisable(ByVal disabling As Boolean)
 
-        Dim disabled As Boolean
-        ' Despite its name, "disabled" holds the Enabled value, the inverse of the "disabling"
-        ' argument.
-        disabled = Not disabling
-        btnFocusOnSelectedChallenge.Enabled = (Not f_IsExpiredTrial()) And disabled
-        btnAddCategorization.Enabled = (Not f_IsExpiredTrial()) And disabled
-        btnAddRefinement.Enabled = (Not f_IsExpiredTrial()) And disabled
+        Dim buttonsEnabled As Boolean
+        buttonsEnabled = Not disabling
+        btnFocusOnSelectedChallenge.Enabled = (Not f_IsExpiredTrial()) And buttonsEnabled
+        btnAddCategorization.Enabled = (Not f_IsExpiredTrial()) And buttonsEnabled
+        btnAddRefinement.Enabled = (Not f_IsExpiredTrial()) And buttonsEnabled
         ' The OK buttons are not trial-gated, only gated on editability.
-        dlgEnterIdeas.OK_Button.Enabled = disabled
-        dlgChallenges.OK_Button.Enabled = disabled
+        dlgEnterIdeas.OK_Button.Enabled = buttonsEnabled
+        dlgChallenges.OK_Button.Enabled = buttonsEnabled
 
     End Sub
 

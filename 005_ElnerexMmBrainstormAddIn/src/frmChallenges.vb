@@ -157,10 +157,10 @@ Public Class frmChallenges
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        Dim BS As New clsTransactionWrapper("OK_Button_Click")
-        BS.Execute(Nothing, AddressOf Me.p_OKButton_Handler, True, My.Resources.MmBrainstormAddIn.OK_Button)
-        BS.Destroy()
-        BS = Nothing
+        Dim txWrap As New clsTransactionWrapper("OK_Button_Click")
+        txWrap.Execute(Nothing, AddressOf Me.p_OKButton_Handler, True, My.Resources.MmBrainstormAddIn.OK_Button)
+        txWrap.Destroy()
+        txWrap = Nothing
         Me.txtChallenge.Focus()
     End Sub
 
