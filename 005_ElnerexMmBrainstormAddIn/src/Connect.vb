@@ -44,8 +44,7 @@ Public Class Connect
     Implements IDTExtensibility2.OnBeginShutdown
         'Save any data to MMP
         If deckchanged Then
-            Dim smmpfilename As String = MAGetLocalDataPath(My.Resources.fileCards)
-            DeckSave(smmpfilename)
+            DeckSave(MAGetLocalDataPath(My.Resources.fileCards))
         End If
     End Sub
 

@@ -477,8 +477,7 @@ Public Class frmChallenges
         ' edited text.
         ChallengesSet(Me.txtChallengesEdit.Text)
 
-        Dim strpath As String = MAGetLocalDataPath(My.Resources.MmBrainstormAddIn.fileChallenges)
-        ChallengesExport(strpath)
+        ChallengesExport(MAGetLocalDataPath(My.Resources.MmBrainstormAddIn.fileChallenges))
 
         ' Set the textbox containing the challenges to be blank, so that when the user
         ' clicks on the "edit" button again, no duplicate challenges are shown in the

@@ -117,12 +117,10 @@ Public Class frmEditBranches
     ''' personal branch file gets exactly that state.
     ''' </summary>
     Private Sub SaveChanges()
-        Dim tfile As String
 
         BranchesLoad(MAGetLocalDataPath(My.Resources.MmBrainstormAddIn.fileBranchesTemp))
-        tfile = MAGetLocalDataPath(My.Resources.MmBrainstormAddIn.fileBranches)
 
-        BranchesSave(tfile)
+        BranchesSave(MAGetLocalDataPath(My.Resources.MmBrainstormAddIn.fileBranches))
 
     End Sub
 
