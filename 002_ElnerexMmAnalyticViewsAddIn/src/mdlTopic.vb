@@ -44,15 +44,15 @@ Friend Class mdlTopic
         Return alltopics.Count
     End Function
     Friend Function TopicCountInUse() As Integer
-        Dim i_tmp As Integer = 0
+        Dim i_InUseCount As Integer = 0
         For i As Integer = 0 To alltopics.Count - 1 Step 1
             ' The match ignores case, so "InUse" counts too; any other status, including an empty
             ' one, does not.
             If String.Compare(alltopics.Item(i).status, "inuse", True) = 0 Then
-                i_tmp = i_tmp + 1
+                i_InUseCount = i_InUseCount + 1
             End If
         Next i
-        Return i_tmp
+        Return i_InUseCount
     End Function
     Public Function IsEmpty() As Boolean
         Return alltopics.Count = 0
@@ -192,12 +192,12 @@ Friend Class mdlTopic
     Public Sub TopicsLoadFromMap(ByVal map As mdlMapAPI.MAMap, ByVal view As mdlUtil.AView, ByVal viewno As Integer)
         'goes within active view and checks for topics for that view
         'suffix of custom params determines the view the topic belongs to. This may be clumsy
-        Dim t_Map As Elnerex.MindManager.Interop.Topic
-        t_Map = mdlMapAPI.MAGetCurrentMap.map.CentralTopic
+        Dim t_CentralTopic As Elnerex.MindManager.Interop.Topic
+        t_CentralTopic = mdlMapAPI.MAGetCurrentMap.map.CentralTopic
 
         alltopics.Clear()
-        Call GetTopicsInfo(t_Map, view, viewno)
-        t_Map = Nothing
+        Call GetTopicsInfo(t_CentralTopic, view, viewno)
+        t_CentralTopic = Nothing
 
     End Sub
     ''' <summary>

@@ -162,7 +162,7 @@ Module mdlUtil
     ''' index, an empty entry, or a path found on neither try falls back to the no-image path.
     ''' </summary>
     Public Function GetIconFromString(ByVal s_csList As String, ByVal i_Index As Integer, ByVal m_Document As elnerex.MindManager.Interop.Document) As String
-        Dim arrWorkSession(128) As String
+        Dim arrIconNames(128) As String
         Dim currIcon As String
         Dim ret_str As String
 
@@ -170,14 +170,14 @@ Module mdlUtil
         ret_str = currIcon
 
 
-        arrWorkSession = Split(s_csList, ",")
+        arrIconNames = Split(s_csList, ",")
         If i_Index >= 0 Then
-            If arrWorkSession.Count > i_Index Then
-                If Not IsNothing(arrWorkSession(i_Index)) And arrWorkSession(i_Index) <> "" Then
+            If arrIconNames.Count > i_Index Then
+                If Not IsNothing(arrIconNames(i_Index)) And arrIconNames(i_Index) <> "" Then
 
                     ' The local icon path is tried first; only if that file is missing is the name
                     ' converted and tried again.
-                    currIcon = mdlMapAPI.MAGetLocalIconPath(arrWorkSession(i_Index))
+                    currIcon = mdlMapAPI.MAGetLocalIconPath(arrIconNames(i_Index))
                     If mdlMapAPI.MAFileExists(currIcon) Then
                         ret_str = currIcon
                     Else
