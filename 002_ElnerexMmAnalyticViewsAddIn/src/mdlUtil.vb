@@ -9,7 +9,6 @@ Module mdlUtil
     Friend m_ApplicationObject As elnerex.MindManager.Interop.Application
 
     Public Const T_AddIn_Name As String = "Elnerex.MmAnalyticViewsAddIn"
-    Public Const B_MMD_5372 As Boolean = True
 
     ''' <summary>
     ''' Settings of one analytic view. Several string fields hold delimited lists whose slot counts
