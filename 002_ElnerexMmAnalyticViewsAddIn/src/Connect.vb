@@ -189,9 +189,6 @@ Imports System.Windows.Forms
     End Sub
 
     Public Sub OnConnection(ByVal application As Object, ByVal connectMode As Extensibility.ext_ConnectMode, ByVal addInInst As Object, ByRef custom As System.Array) Implements Extensibility.IDTExtensibility2.OnConnection
-        Dim eventMask As Integer
-
-
         ' The flags are combined with + rather than Or. That gives the same mask only while each
         ' flag is a distinct bit listed once; a repeated flag would carry into another bit and
         ' change the mask.
@@ -337,12 +334,9 @@ Imports System.Windows.Forms
             mform = New MainForm
         End If
 
-        eventMask = EVENT_MASK
-
-
         ' Created last, after mform exists, so the first Fire call can already pass events to the
         ' form.
-        eventHandler = m_ApplicationObject.Events.AddDocumentEvent(eventMask, True, True, Nothing)
+        eventHandler = m_ApplicationObject.Events.AddDocumentEvent(EVENT_MASK, True, True, Nothing)
 
         mdlUtil.p_Trace("OnConnection() finished")
 
@@ -353,16 +347,14 @@ Imports System.Windows.Forms
 #Region "Logic To control Command Availability"
     Private Sub NewCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles NewCommand.UpdateState
 
-        Dim currentMap As MAMap
-        currentMap = MAGetCurrentMap()
+        MAGetCurrentMap()
         enabled = ((m_ApplicationObject.Documents.Count > 0) And MAIsEditable())
 
 
     End Sub
     Private Sub AddCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles AddCommand.UpdateState
 
-        Dim currentMap As MAMap
-        currentMap = MAGetCurrentMap()
+        MAGetCurrentMap()
 
         viewscount = views.ViewsLoad(MAGetCurrentMap())
         ' Enables the Add button only when the current map has saved views, is editable and has at
@@ -371,8 +363,7 @@ Imports System.Windows.Forms
 
     End Sub
     Private Sub ViewCommand_UpdateState(ByRef enabled As Boolean, ByRef checked As Boolean) Handles ViewCommand.UpdateState
-        Dim currentMap As MAMap
-        currentMap = MAGetCurrentMap()
+        MAGetCurrentMap()
 
         viewscount = views.ViewsLoad(MAGetCurrentMap())
         ' The View button is enabled only when the current map has at least one saved view.

@@ -324,9 +324,7 @@ Module mdlMapAPI
         Dim centraltopic As MATopic
         centraltopic.topic = Nothing
 
-        Dim doc As Document
-        doc = map.map
-        centraltopic.topic = doc.CentralTopic
+        centraltopic.topic = map.map.CentralTopic
         Return (centraltopic)
     End Function
 
@@ -556,18 +554,14 @@ Module mdlMapAPI
 
         ElseIf attr = "TextColor" Then
             Dim myred, myblue, mygreen, myalpha As Byte
-            Dim textcol As String = ""
             topic.topic.TextColor.GetARGB(myalpha, myred, mygreen, myblue)
             ' Parts are not padded: red 255, green 0, blue 128 gives "255 0 128" (9 characters),
             ' which is not the 11-character form MASetAttr expects.
-            textcol = myred & " " & mygreen & " " & myblue
-            Return textcol
+            Return myred & " " & mygreen & " " & myblue
         ElseIf attr = "ShapeColor" Then
             Dim myred, myblue, mygreen, myalpha As Byte
-            Dim textcol As String = ""
             topic.topic.FillColor.GetARGB(myalpha, myred, mygreen, myblue)
-            textcol = myred & " " & mygreen & " " & myblue
-            Return textcol
+            Return myred & " " & mygreen & " " & myblue
         ElseIf attr = "Custom" Then
             Dim temp As CustomAttributes = topic.topic.Attributes("http://schemas.realize.se/therealizer/therealizeraddin/1.0")
             Dim result As String = temp.GetAttributeValue(value)

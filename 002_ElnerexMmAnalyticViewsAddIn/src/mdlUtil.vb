@@ -129,32 +129,22 @@ Module mdlUtil
     ''' Not a strict inverse of underline2space: "a_b c" becomes "a_b_c" and comes back as "a b c".
     ''' </summary>
     Public Function space2underline(ByVal convstr As String) As String
-        Dim returnstr As String
-        returnstr = Replace(convstr, " ", "_")
-        Return returnstr
+        Return Replace(convstr, " ", "_")
     End Function
     Public Function underline2space(ByVal convstr As String) As String
-        Dim returnstr As String
-        returnstr = Replace(convstr, "_", " ")
-        Return returnstr
+        Return Replace(convstr, "_", " ")
     End Function
     ''' <summary>
     ''' Maps 0.15..0.85 linearly onto 0..100: 0.15 gives 0, 0.5 gives 50, 0.85 gives 100.
     ''' </summary>
     Public Function coord2percent(ByVal coord As Double) As Double
-        Dim tmpcoord As Double
-
-        tmpcoord = coord * 1000 / 7 - 150 / 7
-        Return tmpcoord
+        Return coord * 1000 / 7 - 150 / 7
     End Function
     ''' <summary>
     ''' Inverse of coord2percent, e.g. 50 gives (350+150)/1000 = 0.5 and 0 gives 0.15.
     ''' </summary>
     Public Function percent2coord(ByVal percent As Double) As Double
-        Dim tmppercent As Double
-
-        tmppercent = (percent * 7 + 150) / 1000
-        Return tmppercent
+        Return (percent * 7 + 150) / 1000
     End Function
     ''' <summary>
     ''' Picks entry i_Index of a comma list, e.g. index 1 of "a,b,c" is "b". A negative or too large
@@ -322,13 +312,11 @@ Module mdlUtil
     ''' </summary>
     Public Function Abbreviate(ByVal instr As String, ByVal reqlen As Integer) As String
         'instr is string to be abbreviated to length reqlen
-        Dim newstr As String = ""
 
         If Len(instr) < reqlen Or reqlen < 15 Then
             Return instr
         Else
-            newstr = Left(instr, reqlen - 6) & "..." & Right(instr, 3)
-            Return newstr
+            Return Left(instr, reqlen - 6) & "..." & Right(instr, 3)
         End If
     End Function
 
