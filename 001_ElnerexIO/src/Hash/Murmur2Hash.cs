@@ -23,7 +23,7 @@ namespace Elnerex.IO.Hash
 
 		public byte[] ComputeHash(byte[] key)
 		{
-			ulong result = this.Hash(key, key.Length, 3941543435U);
+			ulong result = this.Hash(key, key.Length, Murmur2Consts.Seed);
 			
 			return BitConverter.GetBytes(result);
 		}
@@ -34,7 +34,7 @@ namespace Elnerex.IO.Hash
 			{
 				case StreamTreatment.Leave:
 				{
-					ulong result = this.Hash(stream, (int)(stream.Length-stream.Position), 3941543435U);
+					ulong result = this.Hash(stream, (int)(stream.Length-stream.Position), Murmur2Consts.Seed);
 					
 					return BitConverter.GetBytes(result);
 				}
@@ -49,9 +49,9 @@ namespace Elnerex.IO.Hash
 
 		ulong Hash(byte[] key,int length,uint seed) 
 		{
-			uint m = 0x5bd1e995;
+			uint m = Murmur2Consts.InitValM;
 			uint size=(uint)length;
-			ulong h = seed ^ (uint)size;
+			ulong h = seed ^ size;
 			
 			uint currentIndex = 0;
 			
@@ -65,7 +65,7 @@ namespace Elnerex.IO.Hash
 		      	k  |= ((uint)key[currentIndex+3] << 24);
 
 		      	k   *= m;
-		      	k   ^= k >> 24;
+		      	k   ^= k >> Murmur2Consts.InitValR;
 		      	k   *= m;
 
 		      	h   *= m;
@@ -101,9 +101,9 @@ namespace Elnerex.IO.Hash
 		
 		ulong Hash(System.IO.Stream stream,int length,uint seed) 
 		{
-			uint m = 0x5bd1e995;
+			uint m = Murmur2Consts.InitValM;
 			uint size=(uint)length;
-			ulong h = seed ^ (uint)size;
+			ulong h = seed ^ size;
 
 			ulong k;
 			
@@ -115,7 +115,7 @@ namespace Elnerex.IO.Hash
 		      	k |= ((uint)(stream.ReadByte() << 24));
 		
 		      	k   *= m;
-		      	k   ^= k >> 24;
+		      	k   ^= k >> Murmur2Consts.InitValR;
 		      	k   *= m;
 		
 		      	h   *= m;

@@ -8,7 +8,7 @@ namespace Elnerex.IO.Hash
 		{
 			fixed(byte* ptr = key)
 			{
-				return BitConverter.GetBytes(Hash(ptr, key.Length, 3941543435U));
+				return BitConverter.GetBytes(Hash(ptr, key.Length, Murmur2Consts.Seed));
 			}
 		}
 	} //end class definition

@@ -37,7 +37,7 @@ namespace Elnerex.IO.Hash
 			{
 				case StreamTreatment.Leave:
 				{
-					ulong result = Hash(stream, (int)(stream.Length-stream.Position), 3941543435U);
+					ulong result = Hash(stream, (int)(stream.Length-stream.Position), Murmur2Consts.Seed);
 					return BitConverter.GetBytes(result);
 				}
 				default:
@@ -51,10 +51,10 @@ namespace Elnerex.IO.Hash
 
 		ulong Hash(System.IO.Stream stream,int length,uint seed) 
 		{
-			uint m = 0x5bd1e995U;
-			int r = 24;
+			uint m = Murmur2Consts.InitValM;
+			int r = Murmur2Consts.InitValR;
 			uint length_ = (uint)length;
-			ulong h = seed ^ (uint)length_;
+			ulong h = seed ^ length_;
 			ulong k;
 			
 			while(length_ >= 4) 
@@ -108,10 +108,10 @@ namespace Elnerex.IO.Hash
 
 		unsafe ulong Hash(void* key, int length, uint seed) 
 		{
-			uint m = 0x5bd1e995U;
-			int r = 24;
+			uint m = Murmur2Consts.InitValM;
+			int r = Murmur2Consts.InitValR;
 			uint length_ = (uint)length;
-			ulong h = seed ^ (uint)length_;
+			ulong h = seed ^ length_;
 
 			byte* data = (byte*)key;
 			ulong k;

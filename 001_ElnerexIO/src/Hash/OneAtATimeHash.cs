@@ -23,7 +23,7 @@ namespace Elnerex.IO.Hash
 		public byte[] ComputeHash(byte[] key)
 		{
 			uint result=0;
-			Hash(key, (uint)key.Length, 0xdeadbeef, ref result);
+			Hash(key, (uint)key.Length, OneAtATimeConsts.InitVal, ref result);
 			return BitConverter.GetBytes(result);
 		}
 		#endregion
@@ -46,7 +46,7 @@ namespace Elnerex.IO.Hash
 			uint a, b, c;
 			uint len = length;
 			
-			a = b = 0x9e3779b9;
+			a = b = OneAtATimeConsts.InitValAB;
 			c = initval;
 			
 			while(len >= 12)
@@ -101,7 +101,7 @@ namespace Elnerex.IO.Hash
 			int  currentIndex=0;
 			
 			len = length;
-			a = b = 0x9e3779b9;
+			a = b = OneAtATimeConsts.InitValAB;
 			c = initval;
 			
 			while(len >= 12)
@@ -156,7 +156,7 @@ namespace Elnerex.IO.Hash
 				case StreamTreatment.Leave:
 				{
 					uint result = 0;
-					Hash(stream, (uint)(stream.Length - stream.Position), 0xdeadbeef, ref result);
+					Hash(stream, (uint)(stream.Length - stream.Position), OneAtATimeConsts.InitVal, ref result);
 					return BitConverter.GetBytes(result);
 				}
 				default:

@@ -66,7 +66,7 @@ namespace Elnerex.IO.Hash
 			uint result;
 
 			fixed(byte* p = key)
-				Hash(p, (uint)key.Length, 0xdeadbeef, &result);
+				Hash(p, (uint)key.Length, OneAtATimeConsts.InitVal, &result);
 		
 			return BitConverter.GetBytes(result);
 		}
@@ -75,7 +75,7 @@ namespace Elnerex.IO.Hash
 		{
 			uint result;
 			
-			Hash(stream, (uint)(stream.Length - stream.Position), 0xdeadbeef, &result);
+			Hash(stream, (uint)(stream.Length - stream.Position), OneAtATimeConsts.InitVal, &result);
 			
 			return BitConverter.GetBytes(result);
 		}
@@ -98,7 +98,7 @@ namespace Elnerex.IO.Hash
 			uint a, b, c;
 			uint len = length;
 			
-			a = b = 0x9e3779b9;
+			a = b = OneAtATimeConsts.InitValAB;
 			c = initval;
 			
 			while(len >= 12)
@@ -157,14 +157,14 @@ namespace Elnerex.IO.Hash
 			byte* k = key;
 
 			len = length;
-			a = b = 0x9e3779b9;
+			a = b = OneAtATimeConsts.InitValAB;
 			c = initval;
 			
 			while(len >= 12)
 			{
-				a += (uint)(k[0] + (((uint)k[1])<<8) + (((uint)k[2])<<16) + (((uint)k[3])<<24));
-				b += (uint)(k[4] + (((uint)k[5])<<8) + (((uint)k[6])<<16) + (((uint)k[7])<<24));
-				c += (uint)(k[8] + (((uint)k[9])<<8) + (((uint)k[10])<<16) + (((uint)k[11])<<24));
+				a += k[0] + (((uint)k[1])<<8) + (((uint)k[2])<<16) + (((uint)k[3])<<24);
+				b += k[4] + (((uint)k[5])<<8) + (((uint)k[6])<<16) + (((uint)k[7])<<24);
+				c += k[8] + (((uint)k[9])<<8) + (((uint)k[10])<<16) + (((uint)k[11])<<24);
 				Mix(&a, &b, &c);
 				
 				k += 12;
