@@ -4,7 +4,7 @@ using System.IO;
 namespace Elnerex.IO.Hash
 {
     /// <summary>
-    /// Computes 20-byte hash based on Lookup3 0OneAtATime and Murmr hashing algorithms.
+    /// Computes 20-byte hash based on Lookup3, OneAtATime and Murmur2 hashing algorithms.
     /// </summary>
     public class EuHash : IHashProvider
     {
@@ -25,7 +25,7 @@ namespace Elnerex.IO.Hash
         /// <summary>
         /// Initializes a new instance of the <see cref="EuHash"/> class.
         /// </summary>
-        /// <param name="fastCode">if set to <c>true</c> implementation uses unserafe code.</param>
+        /// <param name="fastCode">if set to <c>true</c> implementation uses unsafe code.</param>
         public EuHash(bool fastCode)
             : this(fastCode, false)
         { }
@@ -33,7 +33,7 @@ namespace Elnerex.IO.Hash
         /// <summary>
         /// Initializes a new instance of the <see cref="EuHash"/> class.
         /// </summary>
-        /// <param name="fastCode">if set to <c>true</c> implementation uses unserafe code.</param>
+        /// <param name="fastCode">if set to <c>true</c> implementation uses unsafe code.</param>
         /// <param name="do32bits">if set to <c>true</c> the unsafe algorithms read keys in 32-bit words.</param>
         public EuHash(bool fastCode, bool do32bits)
             :this(fastCode, do32bits, StreamTreatment.Leave)
@@ -42,7 +42,7 @@ namespace Elnerex.IO.Hash
         /// <summary>
         /// Initializes a new instance of the <see cref="EuHash"/> class.
         /// </summary>
-        /// <param name="fastCode">if set to <c>true</c> implementation uses unserafe code.</param>
+        /// <param name="fastCode">if set to <c>true</c> implementation uses unsafe code.</param>
         /// <param name="do32bits">if set to <c>true</c> the unsafe algorithms read keys in 32-bit words.</param>
         /// <param name="treatment">The treatment.</param>
         public EuHash(bool fastCode, bool do32bits, StreamTreatment treatment)
