@@ -21,15 +21,15 @@ namespace Elnerex.UsageLog.Common.Utilities
                 FileInfo[] files = dir.GetFiles();
 
                 // Initialize the variable holding the oldest timestamp.
-                DateTime latest = DateTime.Now;
+                DateTime oldestTime = DateTime.Now;
 
                 FileInfo oldestFile = null;
 
                 foreach (FileInfo file in files)
                 {
-                    if (file.CreationTime < latest)
+                    if (file.CreationTime < oldestTime)
                     {
-                        latest = file.CreationTime;
+                        oldestTime = file.CreationTime;
                         oldestFile = file;
                     }
                 }
