@@ -111,10 +111,10 @@ namespace Elnerex.Denali.X5Support {
                     writer.WriteString(reader.Value);
                 }
                 else {
-                    int bufferSize;
+                    int charsRead;
                     char[] buffer = new char[ChunkBufferSize];
-                    while ((bufferSize = reader.ReadValueChunk(buffer, 0, ChunkBufferSize)) > 0) {
-                        writer.WriteChars(buffer, 0, bufferSize);
+                    while ((charsRead = reader.ReadValueChunk(buffer, 0, ChunkBufferSize)) > 0) {
+                        writer.WriteChars(buffer, 0, charsRead);
                     }
                 }
             }

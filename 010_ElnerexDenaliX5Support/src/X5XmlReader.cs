@@ -91,8 +91,8 @@ namespace Elnerex.Denali.X5Support {
                 _mapDocumentStream.Seek(_mapDocumentStartPosition, SeekOrigin.Begin);
             }
 
-            using (XmlReader denaliXmlReader = XmlReader.Create(_mapDocumentStream, readerSettings)) {
-                MapDocumentWriterFilter filter = new MapDocumentWriterFilter(denaliXmlReader, writer, _binaries);
+            using (XmlReader mindManagerXmlReader = XmlReader.Create(_mapDocumentStream, readerSettings)) {
+                MapDocumentWriterFilter filter = new MapDocumentWriterFilter(mindManagerXmlReader, writer, _binaries);
                 filter.ConvertImagesToPng(true);
                 filter.Filter();
             }
