@@ -78,7 +78,7 @@ namespace Elnerex.Wildcat.RestClient
 
     private void ResendRequests ()
     {
-      List<RestRequest> processedRequests = new List<RestRequest>();
+      List<RestRequest> remainingRequests = new List<RestRequest>();
 
       DateTime now = DateTime.Now;
 
@@ -114,12 +114,12 @@ namespace Elnerex.Wildcat.RestClient
         {
           // Requests that are not due yet are kept and copied back to the queue once all
           // due requests have been resent.
-          processedRequests.Add (request);
+          remainingRequests.Add (request);
         }
       }
 
       _requests.Clear();
-      _requests = processedRequests;
+      _requests = remainingRequests;
     }
     #endregion
 

@@ -278,13 +278,13 @@ namespace Elnerex.Wildcat.RestClient
     /// <param name="cookies">The cookies returned with the response.</param>
     internal void ProcessResponseCookies (WildcatRequest request, Dictionary<string, string> cookies)
     {
-      string s = null;
+      string sessionCookie = null;
 
-      if (request is WildcatConnectRequest && cookies != null && cookies.TryGetValue ("JSESSIONID", out s))
+      if (request is WildcatConnectRequest && cookies != null && cookies.TryGetValue ("JSESSIONID", out sessionCookie))
       {
         Microsoft.Http.Headers.HeaderValues<Microsoft.Http.Headers.Cookie> cookie = HttpClient.DefaultHeaders.Cookie;
         cookie.Clear();
-        cookie.AddString (s);
+        cookie.AddString (sessionCookie);
       }
     }
 

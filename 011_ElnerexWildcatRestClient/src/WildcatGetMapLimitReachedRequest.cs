@@ -34,8 +34,7 @@ namespace Elnerex.Wildcat.RestClient
 
     internal override object DeserializeResponse (HttpResponseMessage httpResponseMessage)
     {
-      string str = httpResponseMessage.Content.ReadAsString();
-      return bool.Parse (str);
+      return bool.Parse (httpResponseMessage.Content.ReadAsString());
     }
     #endregion
 
