@@ -5,10 +5,10 @@ namespace GlgoleLib {
     using System.Runtime.CompilerServices;
 
 
-    [TypeLibType(((short)(4096)))]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [Guid("51355699-3873-11CF-BA3F-94DE505063C0")]
     [ComImport()]
-    [InterfaceType(((short)(2)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _DGlgEvents {
         
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]

@@ -1121,7 +1121,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDTag", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetDTag(tag_name)));
+            double retVal = this.ocx.GetDTag(tag_name);
             return retVal;
         }
         
@@ -1129,7 +1129,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDTagExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetDTagExt(@object, tag_name)));
+            double retVal = this.ocx.GetDTagExt(@object, tag_name);
             return retVal;
         }
         
@@ -1153,7 +1153,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetXTag", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetXTag(tag_name)));
+            double retVal = this.ocx.GetXTag(tag_name);
             return retVal;
         }
         
@@ -1161,7 +1161,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetXTagExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetXTagExt(@object, tag_name)));
+            double retVal = this.ocx.GetXTagExt(@object, tag_name);
             return retVal;
         }
         
@@ -1169,7 +1169,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetYTag", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetYTag(tag_name)));
+            double retVal = this.ocx.GetYTag(tag_name);
             return retVal;
         }
         
@@ -1177,7 +1177,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetYTagExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetYTagExt(@object, tag_name)));
+            double retVal = this.ocx.GetYTagExt(@object, tag_name);
             return retVal;
         }
         
@@ -1185,7 +1185,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetZTag", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetZTag(tag_name)));
+            double retVal = this.ocx.GetZTag(tag_name);
             return retVal;
         }
         
@@ -1193,7 +1193,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetZTagExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetZTagExt(@object, tag_name)));
+            double retVal = this.ocx.GetZTagExt(@object, tag_name);
             return retVal;
         }
         
@@ -1622,7 +1622,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDResourceExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetDResourceExt(@object, resource_name)));
+            double retVal = this.ocx.GetDResourceExt(@object, resource_name);
             return retVal;
         }
         
@@ -1638,7 +1638,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetXResourceExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetXResourceExt(@object, resource_name)));
+            double retVal = this.ocx.GetXResourceExt(@object, resource_name);
             return retVal;
         }
         
@@ -1646,7 +1646,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetYResourceExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetYResourceExt(@object, resource_name)));
+            double retVal = this.ocx.GetYResourceExt(@object, resource_name);
             return retVal;
         }
         
@@ -1654,7 +1654,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetZResourceExt", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetZResourceExt(@object, resource_name)));
+            double retVal = this.ocx.GetZResourceExt(@object, resource_name);
             return retVal;
         }
         
@@ -1837,7 +1837,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetDResource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetDResource(resource_name)));
+            double retVal = this.ocx.GetDResource(resource_name);
             return retVal;
         }
         
@@ -1853,7 +1853,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetXResource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetXResource(resource_name)));
+            double retVal = this.ocx.GetXResource(resource_name);
             return retVal;
         }
         
@@ -1861,7 +1861,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetYResource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetYResource(resource_name)));
+            double retVal = this.ocx.GetYResource(resource_name);
             return retVal;
         }
         
@@ -1869,7 +1869,7 @@ namespace AxGlgoleLib {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetZResource", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            double retVal = ((double)(this.ocx.GetZResource(resource_name)));
+            double retVal = this.ocx.GetZResource(resource_name);
             return retVal;
         }
         
