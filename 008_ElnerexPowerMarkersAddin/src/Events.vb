@@ -38,12 +38,12 @@ Friend Module Events
 	End Enum
 
 	Friend Sub p_CreateEvents()
-		Dim m_Result As Integer
+		Dim i_EventFlag As Integer
 
 		' Idle event
 		Try
-			m_Result = 1
-			m_EventIdle = Utilities.m_MindManager.Events.AddUserInterfaceEvent(m_Result, False, True)
+			i_EventFlag = 1
+			m_EventIdle = Utilities.m_MindManager.Events.AddUserInterfaceEvent(i_EventFlag, False, True)
 			o_IdleTransaction = New clsTransactionWrapper("Idle Event")
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagIdle", "", ex)
@@ -52,8 +52,8 @@ Friend Module Events
 
 		' ObjectOpened events
 		Try
-			m_Result = 128
-			m_EventDocActivated = Utilities.m_MindManager.Events.AddDocumentEvent(m_Result, False, True)
+			i_EventFlag = 128
+			m_EventDocActivated = Utilities.m_MindManager.Events.AddDocumentEvent(i_EventFlag, False, True)
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagDocumentActivated", "", ex)
 			m_EventDocActivated = Nothing
@@ -61,10 +61,10 @@ Friend Module Events
 
 		' ObjectClosed events
 		Try
-			m_Result = 64
+			i_EventFlag = 64
 			' This uses (True, False), like the delete and before-modified registrations. Those
 			' handlers act on before-time, while the after-time ones use (False, True).
-			m_EventDocClosing = Utilities.m_MindManager.Events.AddDocumentEvent(m_Result, True, False)
+			m_EventDocClosing = Utilities.m_MindManager.Events.AddDocumentEvent(i_EventFlag, True, False)
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagDocumentClosed", "", ex)
 			m_EventDocClosing = Nothing
@@ -72,19 +72,19 @@ Friend Module Events
 
 		' SelectionChanged events
 		Try
-			m_Result = 2048
-			m_EventSelectionChanged = Utilities.m_MindManager.Events.AddDocumentEvent(m_Result, False, True)
+			i_EventFlag = 2048
+			m_EventSelectionChanged = Utilities.m_MindManager.Events.AddDocumentEvent(i_EventFlag, False, True)
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagDocumentSelectionChanged", "", ex)
 			m_EventSelectionChanged = Nothing
 		End Try
 
 		Try
-			m_Result = 4
+			i_EventFlag = 4
 			' Before and after modification share one flag value but are separate event objects.
 			' They can therefore be enabled independently.
-			m_EventBeforeObjectModified = Utilities.m_MindManager.Events.AddDocumentEvent(m_Result, True, False)
-			m_EventAfterObjectModified = Utilities.m_MindManager.Events.AddDocumentEvent(m_Result, False, True)
+			m_EventBeforeObjectModified = Utilities.m_MindManager.Events.AddDocumentEvent(i_EventFlag, True, False)
+			m_EventAfterObjectModified = Utilities.m_MindManager.Events.AddDocumentEvent(i_EventFlag, False, True)
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagObjectModified", "", ex)
 			m_EventBeforeObjectModified = Nothing
@@ -92,16 +92,16 @@ Friend Module Events
 		End Try
 
 		Try
-			m_Result = 1
-			m_EventObjectAdded = Utilities.m_MindManager.Events.AddDocumentEvent(m_Result, False, True)
+			i_EventFlag = 1
+			m_EventObjectAdded = Utilities.m_MindManager.Events.AddDocumentEvent(i_EventFlag, False, True)
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagObjectAdded", "", ex)
 			m_EventObjectAdded = Nothing
 		End Try
 
 		Try
-			m_Result = 2
-			m_EventObjectDeleted = Utilities.m_MindManager.Events.AddDocumentEvent(m_Result, True, False)
+			i_EventFlag = 2
+			m_EventObjectDeleted = Utilities.m_MindManager.Events.AddDocumentEvent(i_EventFlag, True, False)
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagObjectDeleted", "", ex)
 			m_EventObjectDeleted = Nothing
@@ -112,8 +112,8 @@ Friend Module Events
 			' The marker-pane event is registered only from this version on. Otherwise it stays
 			' Nothing, and f_HasMarkerPaneRefreshedEvent reports False.
 			If (f_VersionToDouble(Utilities.f_GetMMVersion) >= 10.001162) Then
-				m_Result = 4
-				m_EventMarkerPaneRefreshed = Utilities.m_MindManager.Events.AddUserInterfaceEvent(m_Result, False, True)
+				i_EventFlag = 4
+				m_EventMarkerPaneRefreshed = Utilities.m_MindManager.Events.AddUserInterfaceEvent(i_EventFlag, False, True)
 			End If
 		Catch ex As System.Exception
 			p_HandleError("While registering mmEventFlagMarkersPaneRefreshed", "", ex)

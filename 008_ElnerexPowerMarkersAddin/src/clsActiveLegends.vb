@@ -13,7 +13,7 @@ Friend Class clsActiveLegends
         ''' </summary>
         ged_Any = -1            'Sentinel value used when searching for group entries of any disposition
         ged_Unresolved = 0      'The group entry disposition has not been resolved (a consequent action has not yet been determined)
-        get_NoAction = 1        'No change is required
+        ged_NoAction = 1        'No change is required
         ged_Update = 2          'Update pending
         ged_Rebuild = 3         'Rebuild pending
         ged_Remove = 4          'Removal pending
@@ -1303,7 +1303,7 @@ Friend Class clsActiveLegends
 
             ' This flag is True when the stored properties are incomplete. Every property is then
             ' written; otherwise only changed properties are written.
-            Dim b_GroupExists As Boolean = Not f_ReadGroupLegend(m_Topic, e_OldGroupType, s_OldGroupName, b_OldGroupMutex, e_OldBehaviour, b_OldIsGroupLegend, True)
+            Dim b_IsIncomplete As Boolean = Not f_ReadGroupLegend(m_Topic, e_OldGroupType, s_OldGroupName, b_OldGroupMutex, e_OldBehaviour, b_OldIsGroupLegend, True)
 
             Try
 
@@ -1315,7 +1315,7 @@ Friend Class clsActiveLegends
                 For Each m_Property As MM.CustomProperty In m_Topic.DataContainer.CustomProperties.CustomPropertyCollection
                     Select Case m_Property.Uri
                         Case f_BuildURI(T_cpdType)
-                            If b_GroupExists Or e_GroupType <> e_OldGroupType Then
+                            If b_IsIncomplete Or e_GroupType <> e_OldGroupType Then
                                 Dim i_Indexer As Integer
                                 For i_Indexer = 0 To UBound(e__GroupTypeList)
                                     If e__GroupTypeList(i_Indexer) = e_GroupType Then
@@ -1332,12 +1332,12 @@ Friend Class clsActiveLegends
                             End If
 
                         Case f_BuildURI(T_cpdMutex)
-                            If b_GroupExists Or b_GroupMutex <> b_OldGroupMutex Then
+                            If b_IsIncomplete Or b_GroupMutex <> b_OldGroupMutex Then
                                 m_Property.Value = b_GroupMutex
                             End If
 
                         Case f_BuildURI(T_cpdBehaviour)
-                            If b_GroupExists Or e_Behaviour <> e_OldBehaviour Then
+                            If b_IsIncomplete Or e_Behaviour <> e_OldBehaviour Then
                                 Dim i_Indexer As Integer
                                 For i_Indexer = 0 To UBound(e__BehaviourList)
                                     If e__BehaviourList(i_Indexer) = e_Behaviour Then
@@ -1610,7 +1610,7 @@ Friend Class clsActiveLegends
                     e_Disposition = enumGroupEntryDisposition.ged_Update
                 Else
                     If v__OldGroups(i_OldGroup).i_MarkerCount = 0 Then
-                        e_Disposition = enumGroupEntryDisposition.get_NoAction
+                        e_Disposition = enumGroupEntryDisposition.ged_NoAction
                     Else
                         e_Disposition = enumGroupEntryDisposition.ged_Remove
                     End If
@@ -1703,7 +1703,7 @@ Friend Class clsActiveLegends
         For i_Indexer = 0 To i__OldGroups - 1
             e_Disposition = v__OldGroups(i_Indexer).e_Disposition
             If e_Disposition = enumGroupEntryDisposition.ged_Remove Then
-                v__OldGroups(i_Indexer).e_Disposition = enumGroupEntryDisposition.get_NoAction
+                v__OldGroups(i_Indexer).e_Disposition = enumGroupEntryDisposition.ged_NoAction
             End If
         Next
     End Sub
@@ -1748,7 +1748,7 @@ Friend Class clsActiveLegends
         Dim i_MarkerCount As Integer
         Dim i_MarkerPointer As Integer
         Dim b_Swapped As Boolean
-        Dim b_MarkerMatchFound As Boolean
+        Dim b_AddMarker As Boolean
         Dim i_Index As Integer
         Dim i_NewMarkers() As Integer
 
@@ -1914,13 +1914,13 @@ Friend Class clsActiveLegends
 
                     For Each i_Index In i_NewMarkers
 
-                        b_MarkerMatchFound = True
+                        b_AddMarker = True
 
                         Select Case m_MapMarkerGroup.Type
                             Case MM.MmMapMarkerGroupType.mgt_TaskPriorityGroup
                                 If m_MapMarkerGroup.Count >= i_MarkerPointer Then
                                     If CInt(f_PriorityNameToPriority(m_MapMarkerGroup.Item(i_MarkerPointer).Icon.Name)) = CInt(v__NewMarkers(i_Index).s_MarkerValue) Then
-                                        b_MarkerMatchFound = False
+                                        b_AddMarker = False
                                         If m_MapMarkerGroup.Item(i_MarkerPointer).Label <> v__NewMarkers(i_Index).s_MarkerName Then
                                             m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerName
                                             v__NewMarkers(i_Index).b_Updated = True
@@ -1929,7 +1929,7 @@ Friend Class clsActiveLegends
                                         f_FlushMarkers(m_MapMarkerGroup, i_MarkerPointer)
                                     End If
                                 End If
-                                If b_MarkerMatchFound Then
+                                If b_AddMarker Then
                                     m_MapMarker = m_MapMarkerGroup.AddPriorityMarker(v__NewMarkers(i_Index).s_MarkerName, CType(CInt(v__NewMarkers(i_Index).s_MarkerValue), MM.MmTaskPriority))
                                     v__NewMarkers(i_Index).b_Updated = True
                                 End If
@@ -1937,7 +1937,7 @@ Friend Class clsActiveLegends
                             Case MM.MmMapMarkerGroupType.mgt_TaskPercentageCompleteGroup
                                 If m_MapMarkerGroup.Count >= i_MarkerPointer Then
                                     If f_PercentNameToPercent(m_MapMarkerGroup.Item(i_MarkerPointer).Icon.Name) = CInt(v__NewMarkers(i_Index).s_MarkerValue) Then
-                                        b_MarkerMatchFound = False
+                                        b_AddMarker = False
                                         If m_MapMarkerGroup.Item(i_MarkerPointer).Label <> v__NewMarkers(i_Index).s_MarkerName Then
                                             m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerName
                                             v__NewMarkers(i_Index).b_Updated = True
@@ -1946,7 +1946,7 @@ Friend Class clsActiveLegends
                                         f_FlushMarkers(m_MapMarkerGroup, i_MarkerPointer)
                                     End If
                                 End If
-                                If b_MarkerMatchFound Then
+                                If b_AddMarker Then
                                     m_MapMarker = m_MapMarkerGroup.AddPercentageCompleteMarker(v__NewMarkers(i_Index).s_MarkerName, CInt(v__NewMarkers(i_Index).s_MarkerValue))
                                     v__NewMarkers(i_Index).b_Updated = True
                                 End If
@@ -1954,7 +1954,7 @@ Friend Class clsActiveLegends
                             Case MM.MmMapMarkerGroupType.mgt_ResourceGroup
                                 If m_MapMarkerGroup.Count >= i_MarkerPointer Then
                                     If m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerValue Then
-                                        b_MarkerMatchFound = False
+                                        b_AddMarker = False
                                         If m_MapMarkerGroup.Item(i_MarkerPointer).Label <> v__NewMarkers(i_Index).s_MarkerName Then
                                             m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerName
                                             v__NewMarkers(i_Index).b_Updated = True
@@ -1963,7 +1963,7 @@ Friend Class clsActiveLegends
                                         f_FlushMarkers(m_MapMarkerGroup, i_MarkerPointer)
                                     End If
                                 End If
-                                If b_MarkerMatchFound Then
+                                If b_AddMarker Then
                                     m_MapMarker = m_MapMarkerGroup.AddResourceMarker(v__NewMarkers(i_Index).s_MarkerValue)
                                     v__NewMarkers(i_Index).b_Updated = True
                                 End If
@@ -1979,15 +1979,15 @@ Friend Class clsActiveLegends
                                         Select Case m_MapMarkerGroup.Item(i_MarkerPointer).Icon.Type
                                             Case MM.MmIconType.mit_StockIcon
                                                 If CInt(m_MapMarkerGroup.Item(i_MarkerPointer).Icon.StockIcon) = CInt(v__NewMarkers(i_Index).s_MarkerValue) Then
-                                                    b_MarkerMatchFound = False
+                                                    b_AddMarker = False
                                                 End If
                                             Case MM.MmIconType.mit_CustomIcon
                                                 If m_MapMarkerGroup.Item(i_MarkerPointer).Icon.CustomIconSignature = v__NewMarkers(i_Index).s_MarkerValue Then
-                                                    b_MarkerMatchFound = False
+                                                    b_AddMarker = False
                                                 End If
                                         End Select
                                     End If
-                                    If Not b_MarkerMatchFound Then
+                                    If Not b_AddMarker Then
                                         If m_MapMarkerGroup.Item(i_MarkerPointer).Label <> v__NewMarkers(i_Index).s_MarkerName Then
                                             m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerName
                                             v__NewMarkers(i_Index).b_Updated = True
@@ -1996,7 +1996,7 @@ Friend Class clsActiveLegends
                                         f_FlushMarkers(m_MapMarkerGroup, i_MarkerPointer)
                                     End If
                                 End If
-                                If b_MarkerMatchFound Then
+                                If b_AddMarker Then
                                     If v__NewMarkers(i_Index).e_IconType = MM.MmIconType.mit_CustomIcon Then
                                         If Not o__CustomIcons Is Nothing Then
                                             o__CustomIcon = o__CustomIcons.Item(v__NewMarkers(i_Index).s_MarkerValue, Nothing)
@@ -2031,7 +2031,7 @@ Friend Class clsActiveLegends
                             Case MM.MmMapMarkerGroupType.mgt_TextLabelGroup, MM.MmMapMarkerGroupType.mgt_TagGroup
                                 If m_MapMarkerGroup.Count >= i_MarkerPointer Then
                                     If m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerValue Then
-                                        b_MarkerMatchFound = False
+                                        b_AddMarker = False
                                         If m_MapMarkerGroup.Item(i_MarkerPointer).Label <> v__NewMarkers(i_Index).s_MarkerName Then
                                             m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerName
                                             v__NewMarkers(i_Index).b_Updated = True
@@ -2040,7 +2040,7 @@ Friend Class clsActiveLegends
                                         f_FlushMarkers(m_MapMarkerGroup, i_MarkerPointer)
                                     End If
                                 End If
-                                If b_MarkerMatchFound Then
+                                If b_AddMarker Then
                                     m_MapMarker = m_MapMarkerGroup.AddTextLabelMarker(v__NewMarkers(i_Index).s_MarkerValue)
                                     v__NewMarkers(i_Index).b_Updated = True
                                 End If
@@ -2064,7 +2064,7 @@ Friend Class clsActiveLegends
                                 m_OrderedColor.Value = CInt(v__NewMarkers(i_Index).s_MarkerValue)
                                 If m_MapMarkerGroup.Count >= i_MarkerPointer Then
                                     If m_MapMarkerGroup.Item(i_MarkerPointer).Color.Value = m_OrderedColor.Value Then
-                                        b_MarkerMatchFound = False
+                                        b_AddMarker = False
                                         If m_MapMarkerGroup.Item(i_MarkerPointer).Label <> v__NewMarkers(i_Index).s_MarkerName Then
                                             m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerName
                                             v__NewMarkers(i_Index).b_Updated = True
@@ -2073,7 +2073,7 @@ Friend Class clsActiveLegends
                                         f_FlushMarkers(m_MapMarkerGroup, i_MarkerPointer)
                                     End If
                                 End If
-                                If b_MarkerMatchFound Then
+                                If b_AddMarker Then
                                     m_MapMarker = m_MapMarkerGroup.AddFillColorMarker(v__NewMarkers(i_Index).s_MarkerName, m_OrderedColor)
                                     v__NewMarkers(i_Index).b_Updated = True
                                 End If
@@ -2082,7 +2082,7 @@ Friend Class clsActiveLegends
                                 m_OrderedColor.Value = CInt(v__NewMarkers(i_Index).s_MarkerValue)
                                 If m_MapMarkerGroup.Count >= i_MarkerPointer Then
                                     If m_MapMarkerGroup.Item(i_MarkerPointer).Color.Value = m_OrderedColor.Value Then
-                                        b_MarkerMatchFound = False
+                                        b_AddMarker = False
                                         If m_MapMarkerGroup.Item(i_MarkerPointer).Label <> v__NewMarkers(i_Index).s_MarkerName Then
                                             m_MapMarkerGroup.Item(i_MarkerPointer).Label = v__NewMarkers(i_Index).s_MarkerName
                                             v__NewMarkers(i_Index).b_Updated = True
@@ -2091,7 +2091,7 @@ Friend Class clsActiveLegends
                                         f_FlushMarkers(m_MapMarkerGroup, i_MarkerPointer)
                                     End If
                                 End If
-                                If b_MarkerMatchFound Then
+                                If b_AddMarker Then
                                     m_MapMarker = m_MapMarkerGroup.AddTextColorMarker(v__NewMarkers(i_Index).s_MarkerName, m_OrderedColor)
                                     v__NewMarkers(i_Index).b_Updated = True
                                 End If

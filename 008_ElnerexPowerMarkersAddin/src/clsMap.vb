@@ -785,7 +785,7 @@ Friend Class clsMap
                     Optional ByVal m_Topic As Topic = Nothing, _
                     Optional ByVal i_Index As Integer = -1)
         '
-        Dim b_ShowDialog As Boolean
+        Dim b_ConfigChanged As Boolean
         Dim b_EnableIdle As Boolean = Events.f_EnableIdleEvents(False)
         '
         Select Case e_ConfigMethod
@@ -795,9 +795,9 @@ Friend Class clsMap
                 If Not o_ActiveLegends Is Nothing Then
                     ' Without an Active Legends object this path counts as a change and always
                     ' restarts indexing.
-                    b_ShowDialog = o_ActiveLegends.ExportActiveLegends(m_Topic)
+                    b_ConfigChanged = o_ActiveLegends.ExportActiveLegends(m_Topic)
                 Else
-                    b_ShowDialog = True
+                    b_ConfigChanged = True
                 End If
                 '
             Case enumMapConfigurationMethod.mcm_ConfigurationDialogue
@@ -807,13 +807,13 @@ Friend Class clsMap
                 o_Form = New frmConfig(Me)
                 '
                 'frmConfig modifies the SessionMarkerSet 
-                b_ShowDialog = _
+                b_ConfigChanged = _
                     o_Form.ShowDialog() = DialogResult.OK
                 '
                 o_Form.Dispose()
                 o_Form = Nothing
                 '
-                If b_ShowDialog Then
+                If b_ConfigChanged Then
                     '
                     'Refresh group legends
                     UpdateGroupLegends()
@@ -834,7 +834,7 @@ Friend Class clsMap
                     o__SessionMarkerSet.HasConfiguration = False
                     'Configuration changes are not written to the map here -
                     '    this is up to the caller
-                    b_ShowDialog = True
+                    b_ConfigChanged = True
                     'Refresh group legends
                     UpdateGroupLegends()
                     '
@@ -844,7 +844,7 @@ Friend Class clsMap
         '
         Events.f_EnableIdleEvents(b_EnableIdle)
         '
-        If b_ShowDialog Then
+        If b_ConfigChanged Then
             '
             'Restart the Stepper to incorporate changes
             IndexingStatus = enumIndexingStatus.ixs_Cycle
@@ -2049,7 +2049,7 @@ Friend Class clsMap
         Dim o_TopicLst As clsTopicWrapper = Nothing
         Dim o_Marker As clsMarker = Nothing
         Dim b_Current As Boolean = False
-        Dim b_Scroll As Boolean = True
+        Dim b_Consistent As Boolean = True
         Dim i_Index As Integer
         Dim b_Delete As Boolean
         '
@@ -2071,7 +2071,7 @@ Friend Class clsMap
                     b_Current = b_Delete
                 ElseIf b_Current <> b_Delete Then
                     'The selected topics are not consistent
-                    b_Scroll = False
+                    b_Consistent = False
                     Exit For
                 End If
             End If
@@ -2085,7 +2085,7 @@ Friend Class clsMap
                 If f_ScrollToTopic(o_TopicLst.Topic, False) Then
                     ' Removal happens only when the scan found all topics consistent and all
                     ' carrying the marker.
-                    If b_Scroll And b_Current Then
+                    If b_Consistent And b_Current Then
                         o_Marker.RemoveMarker(o_TopicLst, False)
                     Else
                         o_Marker.SetMarker(o_TopicLst, False)
@@ -2668,7 +2668,7 @@ Friend Class clsMap
                         Optional ByVal i_HotListIndex As Integer = -9999) As String
         '
         'Build the node key
-        Dim s_NoteKey As String = _
+        Dim s_NodeKey As String = _
                 f_Format("%2%%1%%3%%1%%4%%1%", _
                          ",", _
                          CStr(IIf(i_GroupIndex = -9999, _
@@ -2683,25 +2683,25 @@ Friend Class clsMap
         '
         If i_GroupIndex <> -9999 Then
             If i_GroupIndex >= 0 And i_GroupIndex < o__SessionMarkerSet.Count Then
-                s_NoteKey = s_NoteKey & o__SessionMarkerSet(i_GroupIndex).Signature
+                s_NodeKey = s_NodeKey & o__SessionMarkerSet(i_GroupIndex).Signature
                 '
                 If i_MarkerIndex <> -9999 Then
                     If i_MarkerIndex >= 0 And i_MarkerIndex < _
                         o__SessionMarkerSet(i_GroupIndex).Count Then
-                        s_NoteKey = s_NoteKey & _
+                        s_NodeKey = s_NodeKey & _
                                 o__SessionMarkerSet(i_GroupIndex).Marker(i_MarkerIndex).Signature(True)
                     Else
                         ' Out-of-range indices still produce a key, ending in "?", so callers get
                         ' a key that matches no normally built node rather than an exception.
-                        s_NoteKey &= "?"
+                        s_NodeKey &= "?"
                     End If
                 End If
             Else
-                s_NoteKey &= "?"
+                s_NodeKey &= "?"
             End If
         End If
         '
-        Return s_NoteKey
+        Return s_NodeKey
         '
     End Function
 
