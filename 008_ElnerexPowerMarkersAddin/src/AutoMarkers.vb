@@ -387,7 +387,6 @@ Friend Module AutoMarkers
 
       For i_Field = 0 To N_MaxAutoFields - 1
 
-         Dim i_Found As Integer = i_Field
          Dim ex As Exception
          s_Temp = v_Temp(i_Field).Trim
 
@@ -420,30 +419,30 @@ Friend Module AutoMarkers
          ' Mixed quotes, as in 'abc", are kept as typed and lowercased like any unquoted text.
          If s_Temp.StartsWith(T_AutoDelimiter1) And s_Temp.EndsWith(T_AutoDelimiter1) Then
             s_Temp = s_Temp.Substring(Len(T_AutoDelimiter1), s_Temp.Length - 2 * Len(T_AutoDelimiter1))
-            v_ConditionFields(i_Found).b_IsQuoted = True
+            v_ConditionFields(i_Field).b_IsQuoted = True
          ElseIf s_Temp.StartsWith(T_AutoDelimiter2) And s_Temp.EndsWith(T_AutoDelimiter2) Then
             s_Temp = s_Temp.Substring(Len(T_AutoDelimiter2), s_Temp.Length - 2 * Len(T_AutoDelimiter2))
-            v_ConditionFields(i_Found).b_IsQuoted = True
+            v_ConditionFields(i_Field).b_IsQuoted = True
          Else
             ' Unquoted text is lowercased here, so every unquoted comparison in
             ' f_GetAutoMarkerStatus must ignore case. Quoted text keeps its case and is
             ' compared case-sensitively where the rule supports quoting.
             s_Temp = s_Temp.ToLower
-            v_ConditionFields(i_Found).b_IsQuoted = False
+            v_ConditionFields(i_Field).b_IsQuoted = False
          End If
 
          ' Fields were split at ":" before quotes are examined, so a quoted value cannot
          ' contain ":". The separator always ends a field, even inside quotes.
-         v_ConditionFields(i_Found).s_StringValue = s_Temp
+         v_ConditionFields(i_Field).s_StringValue = s_Temp
          ' The keyword lookup runs on the text after quote removal, so quoting does not stop a
          ' word being read as a keyword. 'Today' still yields amk_Today, with b_IsQuoted set to
          ' True. Value tests elsewhere read s_StringValue, so a value that happens to be a
          ' keyword still works as text.
-         v_ConditionFields(i_Found).e_Keyword = f_TextToEnum(s_Temp)
+         v_ConditionFields(i_Field).e_Keyword = f_TextToEnum(s_Temp)
          ' Spaces are counted after trimming and quote removal, so only spaces inside the value
          ' count, including any kept inside quotes as in ' a'. In this module the flag is read
          ' only by f_DumpConditionFields.
-         v_ConditionFields(i_Found).b_ContainsSpaces = s_Temp.IndexOf(" ") >= 0
+         v_ConditionFields(i_Field).b_ContainsSpaces = s_Temp.IndexOf(" ") >= 0
 
       Next
 
@@ -2728,7 +2727,7 @@ Friend Module AutoMarkers
          s_Result &= f_Format("[Field %1% Text=<%2%> Enum=%3% IsQuoted=%4% ContainsSpaces=%5%] ",
                               i_Field.ToString,
                               v_ConditionFields(i_Field).s_StringValue,
-                              CType(v_ConditionFields(i_Field).e_Keyword, enumAutoMarkerKeyword).ToString,
+                              v_ConditionFields(i_Field).e_Keyword.ToString,
                               v_ConditionFields(i_Field).b_IsQuoted.ToString,
                               v_ConditionFields(i_Field).b_ContainsSpaces.ToString
                              )

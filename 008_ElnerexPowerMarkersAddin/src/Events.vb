@@ -631,12 +631,12 @@ Friend Module Events
 							Dim m_Relationship As Relationship = CType(pSource, Relationship)
 							b_Modified = True
 
-							If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
+							If (f_ObjectToDocumentObject(m_Relationship.ConnectedObject1).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 								i = i + 1
 								m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Interop.Topic)
 							End If
 
-							If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
+							If (f_ObjectToDocumentObject(m_Relationship.ConnectedObject2).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 								i = i + 1
 								m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Interop.Topic)
 							End If
@@ -774,12 +774,12 @@ Friend Module Events
 					Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectRelationship
 						Dim m_Relationship As Relationship = CType(pSource, Relationship)
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (f_ObjectToDocumentObject(m_Relationship.ConnectedObject1).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
 							m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Interop.Topic)
 						End If
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (f_ObjectToDocumentObject(m_Relationship.ConnectedObject2).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
 							m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Interop.Topic)
 						End If
@@ -855,12 +855,12 @@ Friend Module Events
 					Case MindManager.Interop.MmDocumentObjectType.mmDocumentObjectRelationship
 						Dim m_Relationship As Relationship = CType(pSource, Relationship)
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject1), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (f_ObjectToDocumentObject(m_Relationship.ConnectedObject1).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
 							m_Topic(i) = CType(m_Relationship.ConnectedObject1, MindManager.Interop.Topic)
 						End If
 
-						If (CType(f_ObjectToDocumentObject(m_Relationship.ConnectedObject2), DocumentObject).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
+						If (f_ObjectToDocumentObject(m_Relationship.ConnectedObject2).Type = MindManager.Interop.MmDocumentObjectType.mmDocumentObjectTopic) Then
 							i = i + 1
 							m_Topic(i) = CType(m_Relationship.ConnectedObject2, MindManager.Interop.Topic)
 						End If

@@ -1785,7 +1785,7 @@ Friend Class clsMap
                             ' reflects that extra work.
                             p_UnFilterTree(m_Topic, True)
                             'Increase the weight of this step.
-                            o__Stepper.DeltaBatchSize = 40
+                            o__Stepper.DeltaBatchSize = clsStepper.N_FastDeltaBatch
                         ElseIf f_IsTopicInScope(m_Topic) Then
                             'Otherwise add the topic to the Change Pool
                             o__ChangePool.Add(m_DocumentObject, Nothing, Nothing, Nothing)
