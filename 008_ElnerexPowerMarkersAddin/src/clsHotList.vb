@@ -143,9 +143,9 @@ Friend Class clsHotList
     ''' </summary>
     Friend Sub Orphan( _
             Optional ByVal _
-                i_GroupIndex As Integer = -9999, _
+                i_GroupIndex As Integer = N_NoIndex, _
             Optional ByVal i_MarkerIndex _
-                As Integer = -9999, _
+                As Integer = N_NoIndex, _
             Optional ByVal m_Topic As _
                 Topic = Nothing _
         )
@@ -194,9 +194,9 @@ Friend Class clsHotList
             ByVal b_IncludeOrphaned _
                 As Boolean, _
             Optional ByVal i_GroupIndex _
-                As Integer = -9999, _
+                As Integer = N_NoIndex, _
             Optional ByVal i_MarkerIndex _
-                As Integer = -9999, _
+                As Integer = N_NoIndex, _
             Optional ByVal m_Topic As _
                 Topic = Nothing _
         ) As Boolean
@@ -477,8 +477,8 @@ Friend Class clsHotListItem
     Private e__Status As enumHotListItemStatus = _
         enumHotListItemStatus.hli_Removed
 
-    Private i__GroupIndex As Integer = -9999
-    Private i__MarkerIndex As Integer = -9999
+    Private i__GroupIndex As Integer = N_NoIndex
+    Private i__MarkerIndex As Integer = N_NoIndex
     Private m__Topic As Topic = Nothing
     Private s__Text As String = ""
 
@@ -557,17 +557,17 @@ Friend Class clsHotListItem
     Friend Function Contains( _
             Optional ByVal _
                 i_GroupIndex As Integer = _
-                    -9999, _
+                    N_NoIndex, _
             Optional ByVal _
                 i_MarkerIndex As Integer = _
-                    -9999, _
+                    N_NoIndex, _
             Optional ByVal _
                 m_Topic As Topic = Nothing _
         ) As Boolean
         Contains = False
-        If (i_GroupIndex = -9999) Or _
+        If (i_GroupIndex = N_NoIndex) Or _
                 (i_GroupIndex = i__GroupIndex) Then
-            If (i_MarkerIndex = -9999) Or _
+            If (i_MarkerIndex = N_NoIndex) Or _
                     (i_MarkerIndex = _
                         i__MarkerIndex) Then
                 Contains = _

@@ -47,13 +47,13 @@ Friend Class clsIntList
       Get
          ' Out-of-range reads return the -9999 sentinel instead of throwing, and out-of-range
          ' writes are silently ignored.
-         If (i_Index <> -9999) And (i__Count > 0) And (i_Index >= 0) And (i_Index <= i__Count - 1) Then
+         If (i_Index <> N_NoIndex) And (i__Count > 0) And (i_Index >= 0) And (i_Index <= i__Count - 1) Then
             Return i__IndicesArray(i_Index)
          End If
-         Return -9999
+         Return N_NoIndex
       End Get
       Set(ByVal i_Value As Integer)
-         If (i_Index <> -9999) And (i__Count > 0) And (i_Index >= 0) And (i_Index <= i__Count - 1) Then
+         If (i_Index <> N_NoIndex) And (i__Count > 0) And (i_Index >= 0) And (i_Index <= i__Count - 1) Then
             i__IndicesArray(i_Index) = i_Value
          End If
       End Set
@@ -108,7 +108,7 @@ Friend Class clsIntList
 
    Friend Sub Add(ByVal i_Value As Integer)
       ' -9999 is the "no value" sentinel returned by Item, so it is never stored.
-      If i_Value <> -9999 Then
+      If i_Value <> N_NoIndex Then
          Select Case e__Behaviour
             Case Utilities.enumManagedBehaviour.mgb_HotListOnly, Utilities.enumManagedBehaviour.mgb_Combining
                If Contains(i_Value) Then Exit Sub
@@ -148,7 +148,7 @@ Friend Class clsIntList
    End Sub
 
    Friend Sub Remove(ByVal i_Value As Integer)
-      If i_Value <> -9999 Then
+      If i_Value <> N_NoIndex Then
          For i As Integer = 0 To i__Count - 1
             If i__IndicesArray(i) = i_Value Then
                ' Only the first matching occurrence is removed. This matters for averaging lists,
@@ -189,7 +189,7 @@ Friend Class clsIntList
          Case Else
             For i As Integer = 0 To i__Count - 1
                If s_List.Length > 0 Then s_List = s_List & ","
-               If i__IndicesArray(i) = -9999 Then
+               If i__IndicesArray(i) = N_NoIndex Then
                   s_List = s_List & "Nan"
                Else
                   s_List = s_List & i__IndicesArray(i).ToString
@@ -249,7 +249,7 @@ Friend Class clsIntLists
    End Property
    Default Friend ReadOnly Property Item(ByVal i_Index As Integer) As clsIntList
       Get
-         If (i_Index <> -9999) And (i_Index >= 0) And (i_Index <= i__Count - 1) Then
+         If (i_Index <> N_NoIndex) And (i_Index >= 0) And (i_Index <= i__Count - 1) Then
             Return o__IndexLists(i_Index)
          End If
          Return Nothing

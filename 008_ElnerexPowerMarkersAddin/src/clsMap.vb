@@ -1709,7 +1709,7 @@ Friend Class clsMap
                         o__ChangePool.Remove(m_DocumentObject)
                         'Clear any marker references to the topic
                         o__HotList.Orphan( _
-                                    -9999, -9999, _
+                                    N_NoIndex, N_NoIndex, _
                                     m_Topic)
                         'Check if this topic is a child in the parent pool and clear any reference
                         If o__ParentPool.ContainsPrimary(m_DocumentObject) Then
@@ -1828,7 +1828,7 @@ Friend Class clsMap
         If b__IsValidMap Then
             'When a topic is filtered, the tree must be culled to remove all its children
             o__ChangePool.Remove(m_Topic)
-            o__HotList.Orphan(-9999, -9999, m_Topic)
+            o__HotList.Orphan(N_NoIndex, N_NoIndex, m_Topic)
             '
             'If the root of the tree, add the parent to the change pool
             If b_IsTreeRoot Then _
@@ -1956,7 +1956,7 @@ Friend Class clsMap
                         '
                         Dim o_Item As clsHotListItem
                         '
-                        If i_MarkerIndex = -9999 Then
+                        If i_MarkerIndex = N_NoIndex Then
                             '
                             'Click of a Group node
                             Select Case e.Button
@@ -1973,7 +1973,7 @@ Friend Class clsMap
                                     o_HotListPane.Form.mnuGroupContext.Show(o__TreeView, m_Point)
                             End Select
                             '
-                        ElseIf i_ListIndex = -9999 Then
+                        ElseIf i_ListIndex = N_NoIndex Then
                             '
                             'Click of a marker node
                             Select Case e.Button
@@ -2062,7 +2062,7 @@ Friend Class clsMap
                 ' GetPhysicalMarker returns -9999 when the topic lacks the marker, so b_Delete
                 ' means "already has it".
                 b_Delete = Not o__SessionMarkerSet(i_GroupIndex).Marker(i_MarkerIndex). _
-                                GetPhysicalMarker(o_TopicLst, False) = -9999
+                                GetPhysicalMarker(o_TopicLst, False) = N_NoIndex
                 'Clear the root object
                 o_TopicLst.Destroy()
                 o_TopicLst = Nothing
@@ -2663,29 +2663,29 @@ Friend Class clsMap
     ''' longer found by ContainsKey.
     ''' </summary>
     Private Function f_BuildTreeViewNodeKey( _
-                        Optional ByVal i_GroupIndex As Integer = -9999, _
-                        Optional ByVal i_MarkerIndex As Integer = -9999, _
-                        Optional ByVal i_HotListIndex As Integer = -9999) As String
+                        Optional ByVal i_GroupIndex As Integer = N_NoIndex, _
+                        Optional ByVal i_MarkerIndex As Integer = N_NoIndex, _
+                        Optional ByVal i_HotListIndex As Integer = N_NoIndex) As String
         '
         'Build the node key
         Dim s_NodeKey As String = _
                 f_Format("%2%%1%%3%%1%%4%%1%", _
                          ",", _
-                         CStr(IIf(i_GroupIndex = -9999, _
+                         CStr(IIf(i_GroupIndex = N_NoIndex, _
                                   "", _
                                   i_GroupIndex.ToString)), _
-                         CStr(IIf(i_MarkerIndex = -9999, _
+                         CStr(IIf(i_MarkerIndex = N_NoIndex, _
                                   "", _
                                   i_MarkerIndex.ToString)), _
-                         CStr(IIf(i_HotListIndex = -9999, _
+                         CStr(IIf(i_HotListIndex = N_NoIndex, _
                                   "", _
                                   i_HotListIndex.ToString)))
         '
-        If i_GroupIndex <> -9999 Then
+        If i_GroupIndex <> N_NoIndex Then
             If i_GroupIndex >= 0 And i_GroupIndex < o__SessionMarkerSet.Count Then
                 s_NodeKey = s_NodeKey & o__SessionMarkerSet(i_GroupIndex).Signature
                 '
-                If i_MarkerIndex <> -9999 Then
+                If i_MarkerIndex <> N_NoIndex Then
                     If i_MarkerIndex >= 0 And i_MarkerIndex < _
                         o__SessionMarkerSet(i_GroupIndex).Count Then
                         s_NodeKey = s_NodeKey & _
@@ -2719,9 +2719,9 @@ Friend Class clsMap
         Dim a_Params() As String
         Dim b_Success As Boolean = False
         '
-        i_GroupIndex = -9999
-        i_MarkerIndex = -9999
-        i_HotListIndex = -9999
+        i_GroupIndex = N_NoIndex
+        i_MarkerIndex = N_NoIndex
+        i_HotListIndex = N_NoIndex
         '
         Try
             '

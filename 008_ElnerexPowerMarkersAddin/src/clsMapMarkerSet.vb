@@ -1495,7 +1495,7 @@ Friend Class clsMapMarkerSet
     ByRef o_Exherited As clsIntLists)
         ' Called with -9999 for both indexes before this topic's entries are added again. Local
         ' list entries equal to -9999 are skipped below.
-        o_HotList.Orphan(-9999, -9999, o_Topic.Topic)
+        o_HotList.Orphan(N_NoIndex, N_NoIndex, o_Topic.Topic)
 
         For Iz As Integer = 0 To Me.i__Groups - 1
             If Not Me.Groups(Iz).IsDeleted Then
@@ -1515,7 +1515,7 @@ Friend Class clsMapMarkerSet
                                 ' Mutex group: if there are non-filtered local markers,
                                 ' only one is hot.
                                 Dim i_Marker As Integer = o_Local.Item(Iz).Item(0)
-                                If i_Marker <> -9999 Then
+                                If i_Marker <> N_NoIndex Then
                                     With Me.Groups(Iz).Marker(i_Marker)
                                         If f_CanShowTopic(Iz, i_Marker, o_Topic, o_SigList) Then
                                             If .AutoMarkerType <> clsMarker.enumAutoMarkerType.amt_None Then
@@ -1540,7 +1540,7 @@ Friend Class clsMapMarkerSet
                         Else
                             For Iy As Integer = 0 To o_Local.Item(Iz).Count - 1
                                 Dim i_Marker As Integer = o_Local.Item(Iz).Item(Iy)
-                                If i_Marker <> -9999 Then
+                                If i_Marker <> N_NoIndex Then
                                     With Me.Groups(Iz).Marker(i_Marker)
                                         If f_CanShowTopic(Iz, i_Marker, o_Topic, o_SigList) Then
                                             If .AutoMarkerType <> clsMarker.enumAutoMarkerType.amt_None Then
@@ -1568,7 +1568,7 @@ Friend Class clsMapMarkerSet
                         For Iy As Integer = 0 To o_Local.Item(Iz).Count - 1
                             Dim i_Marker As Integer = o_Local.Item(Iz).Item(Iy)
 
-                            If (i_Marker <> -9999) Then
+                            If (i_Marker <> N_NoIndex) Then
                                 If f_CanShowTopic(Iz, i_Marker, o_Topic, o_SigList) Then
                                     o_HotList.Add(Iz, i_Marker, o_Topic.Topic)
                                 End If

@@ -127,7 +127,7 @@ Friend Class clsMaps
         Dim i_Index As Integer = f_IndexOfDocument(m_Document)
         ' A document with no record, or a Nothing document, is ignored, and the count is left
         ' unchanged.
-        If (Not i_Index = -9999) AndAlso (Not (o__Maps(i_Index) Is Nothing)) Then
+        If (Not i_Index = N_NoIndex) AndAlso (Not (o__Maps(i_Index) Is Nothing)) Then
 
             o__Maps(i_Index).Destroy()
             o__Maps(i_Index) = Nothing
@@ -296,7 +296,7 @@ Friend Class clsMaps
         Dim i_Index As Integer = f_IndexOfDocument(m_Document)
         ' -9999 is the "not found" sentinel used by every lookup in this class. Any caller that
         ' compares against it must use the same value.
-        If i_Index = -9999 Then
+        If i_Index = N_NoIndex Then
             ' For the given Map, either increment the Count or append
             i_Index = f_FirstFree(m_Document)
         End If
@@ -348,14 +348,14 @@ Friend Class clsMaps
     ''' </summary>
     Friend Function ContainsMap(ByVal o_Map As clsMap) As Boolean
 
-        Return Not f_IndexOfMap(o_Map) = -9999
+        Return Not f_IndexOfMap(o_Map) = N_NoIndex
 
     End Function
 
     ' Does the Map collection contain the given Document? {T, F}
     Friend Function ContainsDocument(ByVal m_Document As MindManager.Interop.Document) As Boolean
 
-        Return Not f_IndexOfDocument(m_Document) = -9999
+        Return Not f_IndexOfDocument(m_Document) = N_NoIndex
 
     End Function
 
@@ -363,7 +363,7 @@ Friend Class clsMaps
     ' Return the index for the first Map that has  m_Document
     Private Function f_IndexOfDocument(ByVal m_Document As MindManager.Interop.Document) As Integer
 
-        Dim i_Result As Integer = -9999  ' If arg = Nothing, return immediately
+        Dim i_Result As Integer = N_NoIndex  ' If arg = Nothing, return immediately
         ' Initialize the result
         If Not m_Document Is Nothing Then
             Dim n As Integer
@@ -383,7 +383,7 @@ Friend Class clsMaps
     ' Return the index of a given Map object
     Private Function f_IndexOfMap(ByVal o_Map As clsMap) As Integer
 
-        Dim i_Result As Integer = -9999
+        Dim i_Result As Integer = N_NoIndex
         If Not o_Map Is Nothing Then
             Dim n As Integer
 

@@ -723,7 +723,7 @@ Friend Class clsMarker
         ' Returns i__Index when the topic carries this marker, otherwise -9999. Any exception
         ' also yields -9999. Legend topics never produce a match, but custom icons are still
         ' refreshed for them.
-        GetPhysicalMarker = -9999
+        GetPhysicalMarker = N_NoIndex
         Dim o_TopicWrapper As clsTopicWrapper = o_Topic
 
         Try
@@ -849,7 +849,7 @@ Friend Class clsMarker
             End If
 
         Catch ex As Exception
-            GetPhysicalMarker = -9999
+            GetPhysicalMarker = N_NoIndex
         End Try
 
         o_TopicWrapper = Nothing
@@ -866,7 +866,7 @@ Friend Class clsMarker
     ''' -9999.
     ''' </summary>
     Friend Function GetAutoMarker(ByVal o_Topic As clsTopicWrapper) As Integer
-        GetAutoMarker = -9999
+        GetAutoMarker = N_NoIndex
         If Not (Me.AutoMarkerType() = enumAutoMarkerType.amt_None) Then
             If f_GetAutoMarkerStatus(Me.v__ConditionFields, o_Topic, o__MarkerGroup.Type) Then
                 GetAutoMarker = i__Index

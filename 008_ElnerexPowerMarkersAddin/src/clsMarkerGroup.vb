@@ -415,7 +415,7 @@ Friend Class clsMarkerGroup
         Dim j As Integer
         Dim o_MarkerSet As clsMarkerGroup
 
-        CreateMarker = -9999
+        CreateMarker = N_NoIndex
 
         ' Dynamic user markers are refused with -9999 while the notification queue is busy.
         ' Other statuses are always accepted.
@@ -734,7 +734,7 @@ Friend Class clsMarkerGroup
         Get
             Contains = False
             ' -9999 is the failure value returned by CreateMarker.
-            If i_Index <> -9999 Then
+            If i_Index <> N_NoIndex Then
                 Contains = i_Index >= 0 And i_Index <= i__Count - 1
             End If
         End Get
@@ -797,7 +797,7 @@ Friend Class clsMarkerGroup
 
                                 For Each s_Value In s_LabelArray
                                     If s_Value.Length > 0 Then
-                                        j = -9999
+                                        j = N_NoIndex
                                         For i = 0 To i__Count - 1
                                             If Not o__Markers(i).IsDeleted Then
                                                 If s_Value.ToUpper = o__Markers(i).RawName.ToUpper Then
@@ -806,10 +806,10 @@ Friend Class clsMarkerGroup
                                                 End If
                                             End If
                                         Next i
-                                        If j = -9999 Then
+                                        If j = N_NoIndex Then
                                             j = CreateMarker(Nothing, clsMarker.enumMarkerDynamicStatus.mds_DynamicUser, Nothing, s_Value, -9999, -1)
                                         End If
-                                        If j <> -9999 Then o_PhysicalLists.Item(i__Index).Add(j)
+                                        If j <> N_NoIndex Then o_PhysicalLists.Item(i__Index).Add(j)
                                     End If
                                 Next s_Value
 
@@ -821,7 +821,7 @@ Friend Class clsMarkerGroup
                         b = True
                         If Not b_IsLegend Then
                             If o_Topic.HasFillColor Then
-                                j = -9999
+                                j = N_NoIndex
                                 ' Colours are matched by value. A new colour gets the generic
                                 ' unknown name and carries that colour value.
                                 For i = 0 To i__Count - 1
@@ -832,10 +832,10 @@ Friend Class clsMarkerGroup
                                         End If
                                     End If
                                 Next i
-                                If j = -9999 Then
+                                If j = N_NoIndex Then
                                     j = CreateMarker(Nothing, clsMarker.enumMarkerDynamicStatus.mds_DynamicUser, Nothing, Utilities.f_Format(My.Resources.MmPowerMarkersAddin.T_MarkerType_Unknown, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%"), o_Topic.FillColorValue)
                                 End If
-                                If j <> -9999 Then o_PhysicalLists.Item(i__Index).Add(j)
+                                If j <> N_NoIndex Then o_PhysicalLists.Item(i__Index).Add(j)
                             End If
                         End If
 
@@ -844,7 +844,7 @@ Friend Class clsMarkerGroup
                         b = True
                         If Not b_IsLegend Then
                             If o_Topic.HasTextColor Then
-                                j = -9999
+                                j = N_NoIndex
                                 For i = 0 To i__Count - 1
                                     If Not o__Markers(i).IsDeleted Then
                                         If o__Markers(i).HasColor(o_Topic.TextColorValue) Then
@@ -853,10 +853,10 @@ Friend Class clsMarkerGroup
                                         End If
                                     End If
                                 Next i
-                                If j = -9999 Then
+                                If j = N_NoIndex Then
                                     j = CreateMarker(Nothing, clsMarker.enumMarkerDynamicStatus.mds_DynamicUser, Nothing, Utilities.f_Format(My.Resources.MmPowerMarkersAddin.T_MarkerType_Unknown, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%"), o_Topic.TextColorValue)
                                 End If
-                                If j <> -9999 Then o_PhysicalLists.Item(i__Index).Add(j)
+                                If j <> N_NoIndex Then o_PhysicalLists.Item(i__Index).Add(j)
                             End If
                         End If
 
@@ -906,7 +906,7 @@ Friend Class clsMarkerGroup
                 For i = 0 To i__Count - 1
                     If Not o__Markers(i).IsDeleted Then
                         j = o__Markers(i).GetPhysicalMarker(o_Topic, b_IsLegend)
-                        If j <> -9999 Then
+                        If j <> N_NoIndex Then
                             ' Unmanaged groups record nothing. Mutex groups record at most one
                             ' index, the first hit in array order.
                             If e__Behaviour <> enumManagedBehaviour.mgb_Unmanaged Then
@@ -955,7 +955,7 @@ Friend Class clsMarkerGroup
                     If Not o__Markers(i).IsDeleted Then
                         If o__Markers(i).AutoMarkerType <> clsMarker.enumAutoMarkerType.amt_None Then
                             j = o__Markers(i).GetAutoMarker(o_Topic)
-                            If j <> -9999 Then
+                            If j <> N_NoIndex Then
                                 o_AutoLists.Item(i__Index).Add(j)
                                 If b__IsMutex Then Exit For
                             End If
@@ -1144,7 +1144,7 @@ Friend Class clsMarkerGroup
             End If
             ' The -9999 sentinel is written into the current list only while processing is not
             ' cancelled.
-            If e_Continue <> enumExtendedBoolean.exb_False Then o_Current.Item(i__Index).Item(i_MarkerIndex) = -9999
+            If e_Continue <> enumExtendedBoolean.exb_False Then o_Current.Item(i__Index).Item(i_MarkerIndex) = N_NoIndex
         End If
 
         ' The result is overwritten here. It reports only whether processing was cancelled. A

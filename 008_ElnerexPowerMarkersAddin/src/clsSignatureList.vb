@@ -134,7 +134,7 @@ Friend Class clsSignatureList
         i_Index = Me.f_ContainsMarker(s_Signature)
 
         ContainsMarker = False
-        If i_Index = -9999 Then Exit Function
+        If i_Index = N_NoIndex Then Exit Function
 
         ' With b_ObserveAutoMarker the entry must also match in its auto-marker flag, so a text
         ' match with the other flag gives False.
@@ -155,7 +155,7 @@ Friend Class clsSignatureList
 
         i_Index = Me.f_ContainsMarker(s_Signature)
         ContainsSavedMarker = False
-        If i_Index = -9999 Then Exit Function
+        If i_Index = N_NoIndex Then Exit Function
 
         ' Right after Reload every entry is abandoned, so this stays False until Add or Update
         ' revives the entry.
@@ -171,7 +171,7 @@ Friend Class clsSignatureList
 
         ' -9999 means "not found" and callers test for this exact value; the first exact text
         ' match wins.
-        f_ContainsMarker = -9999
+        f_ContainsMarker = N_NoIndex
         For i_Index = 0 To Me.i__Count - 1
             If Me.o__Signatures(i_Index).Text = s_Signature Then
                 f_ContainsMarker = i_Index
@@ -191,7 +191,7 @@ Friend Class clsSignatureList
         ' b_IsAutoMarker applies only to a new entry.
         i_Index = Me.f_ContainsMarker(s_NewSignature)
 
-        If i_Index = -9999 Then
+        If i_Index = N_NoIndex Then
             '---
             'New entry
             '---
