@@ -228,7 +228,7 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsADate(ByVal d_Date As Date) As Boolean       ' Test whether a value is a date
         Get
-            IsADate = CBool(d_Date <> NullDate)
+            IsADate = d_Date <> NullDate
         End Get
     End Property
 
@@ -238,13 +238,13 @@ Friend Class clsCalendar
     ''' </summary>
     Friend ReadOnly Property IsPastDay(ByVal d_Date As Date) As Boolean
         Get
-            IsPastDay = CBool(d_Date < Yesterday)
+            IsPastDay = d_Date < Yesterday
         End Get
     End Property
 
     Friend ReadOnly Property IsPast(ByVal d_Date As Date) As Boolean
         Get
-            IsPast = CBool(d_Date < Today)
+            IsPast = d_Date < Today
         End Get
     End Property
 
@@ -261,7 +261,7 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsYesterday(ByVal d_Date As Date) As Boolean
         Get
-            IsYesterday = CBool(d_Date = Yesterday)
+            IsYesterday = d_Date = Yesterday
         End Get
     End Property
 
@@ -285,7 +285,7 @@ Friend Class clsCalendar
     ''' </summary>
     Friend ReadOnly Property IsToday(ByVal d_Date As Date) As Boolean
         Get
-            IsToday = CBool(d_Date = Today)
+            IsToday = d_Date = Today
         End Get
     End Property
 
@@ -298,13 +298,13 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsTomorrow(ByVal d_Date As Date) As Boolean
         Get
-            IsTomorrow = CBool(d_Date = Tomorrow)
+            IsTomorrow = d_Date = Tomorrow
         End Get
     End Property
 
     Friend ReadOnly Property IsFuture(ByVal d_Date As Date) As Boolean
         Get
-            IsFuture = CBool(d_Date > Today)
+            IsFuture = d_Date > Today
         End Get
     End Property
 
@@ -313,7 +313,7 @@ Friend Class clsCalendar
     ''' </summary>
     Friend ReadOnly Property IsFutureDay(ByVal d_Date As Date) As Boolean
         Get
-            IsFutureDay = CBool(d_Date > Tomorrow)
+            IsFutureDay = d_Date > Tomorrow
         End Get
     End Property
 
@@ -339,9 +339,9 @@ Friend Class clsCalendar
             ' mi_Span equals i_Span after the update above, so both branches test the same value.
             ' A span of zero matches today only.
             If mi_Span > 0 Then
-                IsInXDays = CBool(d_Date >= Today And d_Date <= md_Span)
+                IsInXDays = d_Date >= Today And d_Date <= md_Span
             ElseIf i_Span < 0 Then
-                IsInXDays = CBool(d_Date <= Today And d_Date >= md_Span)
+                IsInXDays = d_Date <= Today And d_Date >= md_Span
             Else
                 IsInXDays = IsToday(d_Date)
             End If
@@ -390,31 +390,31 @@ Friend Class clsCalendar
     ''' </summary>
     Friend ReadOnly Property IsPastWeek(ByVal d_Date As Date) As Boolean
         Get
-            IsPastWeek = CBool(d_Date < WeekL1Start)
+            IsPastWeek = d_Date < WeekL1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsLastWeek(ByVal d_Date As Date) As Boolean
         Get
-            IsLastWeek = CBool(d_Date >= WeekL1Start AndAlso d_Date < WeekStart)
+            IsLastWeek = d_Date >= WeekL1Start AndAlso d_Date < WeekStart
         End Get
     End Property
 
     Friend ReadOnly Property IsThisWeek(ByVal d_Date As Date) As Boolean
         Get
-            IsThisWeek = CBool(d_Date >= WeekStart AndAlso d_Date < WeekN1Start)
+            IsThisWeek = d_Date >= WeekStart AndAlso d_Date < WeekN1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsNextWeek(ByVal d_Date As Date) As Boolean
         Get
-            IsNextWeek = CBool(d_Date >= WeekN1Start AndAlso d_Date < WeekN2Start)
+            IsNextWeek = d_Date >= WeekN1Start AndAlso d_Date < WeekN2Start
         End Get
     End Property
 
     Friend ReadOnly Property IsFutureWeek(ByVal d_Date As Date) As Boolean
         Get
-            IsFutureWeek = CBool(d_Date >= WeekN2Start)
+            IsFutureWeek = d_Date >= WeekN2Start
         End Get
     End Property
 
@@ -453,31 +453,31 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsPastMonth(ByVal d_Date As Date) As Boolean
         Get
-            IsPastMonth = CBool(d_Date < MonthL1Start)
+            IsPastMonth = d_Date < MonthL1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsLastMonth(ByVal d_Date As Date) As Boolean
         Get
-            IsLastMonth = CBool(d_Date >= MonthL1Start AndAlso d_Date < MonthStart)
+            IsLastMonth = d_Date >= MonthL1Start AndAlso d_Date < MonthStart
         End Get
     End Property
 
     Friend ReadOnly Property IsThisMonth(ByVal d_Date As Date) As Boolean
         Get
-            IsThisMonth = CBool(d_Date >= MonthStart AndAlso d_Date < MonthN1Start)
+            IsThisMonth = d_Date >= MonthStart AndAlso d_Date < MonthN1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsNextMonth(ByVal d_Date As Date) As Boolean
         Get
-            IsNextMonth = CBool(d_Date >= MonthN1Start AndAlso d_Date < MonthN2Start)
+            IsNextMonth = d_Date >= MonthN1Start AndAlso d_Date < MonthN2Start
         End Get
     End Property
 
     Friend ReadOnly Property IsFutureMonth(ByVal d_Date As Date) As Boolean
         Get
-            IsFutureMonth = CBool(d_Date >= MonthN2Start)
+            IsFutureMonth = d_Date >= MonthN2Start
         End Get
     End Property
 
@@ -499,9 +499,9 @@ Friend Class clsCalendar
             End If
 
             If mi_Span > 0 Then
-                IsInXMonths = CBool(d_Date >= Today And d_Date <= md_Span)
+                IsInXMonths = d_Date >= Today And d_Date <= md_Span
             ElseIf i_Span < 0 Then
-                IsInXMonths = CBool(d_Date <= Today And d_Date >= md_Span)
+                IsInXMonths = d_Date <= Today And d_Date >= md_Span
             Else
                 IsInXMonths = IsToday(d_Date)
             End If
@@ -545,31 +545,31 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsPastQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsPastQuarter = CBool(d_Date < QuarterL1Start)
+            IsPastQuarter = d_Date < QuarterL1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsLastQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsLastQuarter = CBool(d_Date >= QuarterL1Start AndAlso d_Date < QuarterStart)
+            IsLastQuarter = d_Date >= QuarterL1Start AndAlso d_Date < QuarterStart
         End Get
     End Property
 
     Friend ReadOnly Property IsThisQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsThisQuarter = CBool(d_Date >= QuarterStart AndAlso d_Date < QuarterN1Start)
+            IsThisQuarter = d_Date >= QuarterStart AndAlso d_Date < QuarterN1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsNextQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsNextQuarter = CBool(d_Date >= QuarterN1Start AndAlso d_Date < QuarterN2Start)
+            IsNextQuarter = d_Date >= QuarterN1Start AndAlso d_Date < QuarterN2Start
         End Get
     End Property
 
     Friend ReadOnly Property IsFutureQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsFutureQuarter = CBool(d_Date >= QuarterN2Start)
+            IsFutureQuarter = d_Date >= QuarterN2Start
         End Get
     End Property
 
@@ -609,31 +609,31 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsPastYear(ByVal d_Date As Date) As Boolean
         Get
-            IsPastYear = CBool(d_Date < YearL1Start)
+            IsPastYear = d_Date < YearL1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsLastYear(ByVal d_Date As Date) As Boolean
         Get
-            IsLastYear = CBool(d_Date >= YearL1Start AndAlso d_Date < YearStart)
+            IsLastYear = d_Date >= YearL1Start AndAlso d_Date < YearStart
         End Get
     End Property
 
     Friend ReadOnly Property IsThisYear(ByVal d_Date As Date) As Boolean
         Get
-            IsThisYear = CBool(d_Date >= YearStart AndAlso d_Date < YearN1Start)
+            IsThisYear = d_Date >= YearStart AndAlso d_Date < YearN1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsNextYear(ByVal d_Date As Date) As Boolean
         Get
-            IsNextYear = CBool(d_Date >= YearN1Start AndAlso d_Date < YearN2Start)
+            IsNextYear = d_Date >= YearN1Start AndAlso d_Date < YearN2Start
         End Get
     End Property
 
     Friend ReadOnly Property IsFutureYear(ByVal d_Date As Date) As Boolean
         Get
-            IsFutureYear = CBool(d_Date >= YearN2Start)
+            IsFutureYear = d_Date >= YearN2Start
         End Get
     End Property
 
@@ -654,9 +654,9 @@ Friend Class clsCalendar
             End If
 
             If mi_Span > 0 Then
-                IsInXYears = CBool(d_Date >= Today And d_Date <= md_Span)
+                IsInXYears = d_Date >= Today And d_Date <= md_Span
             ElseIf i_Span < 0 Then
-                IsInXYears = CBool(d_Date <= Today And d_Date >= md_Span)
+                IsInXYears = d_Date <= Today And d_Date >= md_Span
             Else
                 IsInXYears = IsToday(d_Date)
             End If
@@ -718,31 +718,31 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsPastFYear(ByVal d_Date As Date) As Boolean
         Get
-            IsPastFYear = CBool(d_Date < FYearL1Start)
+            IsPastFYear = d_Date < FYearL1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsLastFYear(ByVal d_Date As Date) As Boolean
         Get
-            IsLastFYear = CBool(d_Date >= FYearL1Start AndAlso d_Date < FYearStart)
+            IsLastFYear = d_Date >= FYearL1Start AndAlso d_Date < FYearStart
         End Get
     End Property
 
     Friend ReadOnly Property IsThisFYear(ByVal d_Date As Date) As Boolean
         Get
-            IsThisFYear = CBool(d_Date >= FYearStart AndAlso d_Date < FYearN1Start)
+            IsThisFYear = d_Date >= FYearStart AndAlso d_Date < FYearN1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsNextFYear(ByVal d_Date As Date) As Boolean
         Get
-            IsNextFYear = CBool(d_Date >= FYearN1Start AndAlso d_Date < FYearN2Start)
+            IsNextFYear = d_Date >= FYearN1Start AndAlso d_Date < FYearN2Start
         End Get
     End Property
 
     Friend ReadOnly Property IsFutureFYear(ByVal d_Date As Date) As Boolean
         Get
-            IsFutureFYear = CBool(d_Date >= FYearN2Start)
+            IsFutureFYear = d_Date >= FYearN2Start
         End Get
     End Property
 
@@ -804,31 +804,31 @@ Friend Class clsCalendar
 
     Friend ReadOnly Property IsPastFQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsPastFQuarter = CBool(d_Date < FQuarterL1Start)
+            IsPastFQuarter = d_Date < FQuarterL1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsLastFQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsLastFQuarter = CBool(d_Date >= FQuarterL1Start AndAlso d_Date < FQuarterStart)
+            IsLastFQuarter = d_Date >= FQuarterL1Start AndAlso d_Date < FQuarterStart
         End Get
     End Property
 
     Friend ReadOnly Property IsThisFQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsThisFQuarter = CBool(d_Date >= FQuarterStart AndAlso d_Date < FQuarterN1Start)
+            IsThisFQuarter = d_Date >= FQuarterStart AndAlso d_Date < FQuarterN1Start
         End Get
     End Property
 
     Friend ReadOnly Property IsNextFQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsNextFQuarter = CBool(d_Date >= FQuarterN1Start AndAlso d_Date < FQuarterN2Start)
+            IsNextFQuarter = d_Date >= FQuarterN1Start AndAlso d_Date < FQuarterN2Start
         End Get
     End Property
 
     Friend ReadOnly Property IsFutureFQuarter(ByVal d_Date As Date) As Boolean
         Get
-            IsFutureFQuarter = CBool(d_Date >= FQuarterN2Start)
+            IsFutureFQuarter = d_Date >= FQuarterN2Start
         End Get
     End Property
 

@@ -256,7 +256,7 @@ Friend Function Dump( _
   Dump = ""
   For i_Cycle As Integer = 0 To i__Count - 1
     Dump &= f_Format("%n%Group type %1%, Name <%2%>, Behaviour = %3%", _
-      CType(e__Types(i_Cycle),mm.MmMapMarkerGroupType).toString, _
+      e__Types(i_Cycle).toString, _
       s__Names(i_Cycle), f_BehaviourToString(e__Behaviours(i_Cycle)), _
             "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
   Next

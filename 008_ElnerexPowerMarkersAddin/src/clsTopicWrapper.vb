@@ -1542,9 +1542,7 @@ Friend Class clsTopicWrapper
     ''' </summary>
     Friend ReadOnly Property PriorityIsRW() As Boolean
         Get
-            Dim b__PriorityIsRW As Boolean = Utilities.f_TaskPriorityIsRW(m__Task)
-
-            Return b__PriorityIsRW
+            Return Utilities.f_TaskPriorityIsRW(m__Task)
         End Get
     End Property
 

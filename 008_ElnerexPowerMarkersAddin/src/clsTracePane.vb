@@ -554,9 +554,7 @@ Friend Class clsTracePane
         m_Topic = Nothing
     End Sub
     Private Function f_ReportRegistry() As String
-        Dim s_Report As String = "Registry keys report"
-
-        Return s_Report
+        Return "Registry keys report"
 
     End Function
     Private Function f_ReportRegistryKey(ByVal e_Hive As RegistryHive, ByVal s_Key As String, ByVal s_Value As String) As String
