@@ -343,16 +343,16 @@ Friend Class clsImportMarkers
         Dim l_Continue As enumImportMarkerPermission = enumImportMarkerPermission.imp_None
         Dim x As Integer
         Dim y As Integer
-        Dim o_ImportMarker As MmMapMarkerGroupType
+        Dim e_GroupType As MmMapMarkerGroupType
         Dim o_ExistingGroup As MapMarkerGroup = Nothing
 
         Dim o_ExistingMarker As MapMarker = Nothing
         Dim o_Group As MapMarkerGroup = Nothing
 
         'Loop through list of markers to be imported and get permission from user to import each one
-        For Each o_ImportMarker In e_GroupTypeOrder
+        For Each e_GroupType In e_GroupTypeOrder
             For x = 0 To i__ImportList - 1
-                If o__ImportList(x).e__GroupType = o_ImportMarker Then
+                If o__ImportList(x).e__GroupType = e_GroupType Then
                     Select Case o__ImportList(x).e__GroupType
                         Case MmMapMarkerGroupType.mmMapMarkerGroupTypePercentComplete, MmMapMarkerGroupType.mmMapMarkerGroupTypePriority
                             If o__ImportList(x).e__GroupType = MmMapMarkerGroupType.mmMapMarkerGroupTypePriority Then
@@ -490,7 +490,7 @@ s05:
                                     ' only the x loop, so the next group type is still
                                     ' processed.
                                     For y = 0 To i__ImportList - 1
-                                        If o__ImportList(y).e__GroupType = o_ImportMarker Then
+                                        If o__ImportList(y).e__GroupType = e_GroupType Then
                                             If o__ImportList(y).e__Permission = enumImportMarkerPermission.imp_Import Then i__ImportedMarkers -= 1
                                             o__ImportList(y).e__Permission = enumImportMarkerPermission.imp_SkipGroup
                                         End If
@@ -507,7 +507,7 @@ s05:
                 End If
             Next x
             If l_Continue = enumImportMarkerPermission.imp_Cancel Then Exit For
-        Next o_ImportMarker
+        Next e_GroupType
 
         'Release objects
         If o_ExistingGroup IsNot Nothing Then o_ExistingGroup = Nothing
@@ -529,7 +529,7 @@ s05:
     Private Sub p_ImportMarkers(ByVal m_Document As MindManager.Interop.Document)
         Dim x As Integer
         Dim ARGB As Color = New ColorClass
-        Dim o_ImportMarker As MmMapMarkerGroupType
+        Dim e_GroupType As MmMapMarkerGroupType
         Dim o_Group As MapMarkerGroup
         Dim o_TempGroup As MapMarkerGroup
         Dim o_Exception1 As Exception
@@ -537,8 +537,8 @@ s05:
         Dim l_GroupDelegated As Boolean
 
         'Import markers (process groups in order of markers)
-        For Each o_ImportMarker In e_GroupTypeOrder
-            Select Case o_ImportMarker
+        For Each e_GroupType In e_GroupTypeOrder
+            Select Case e_GroupType
 
                 Case MmMapMarkerGroupType.mmMapMarkerGroupTypePriority
                     o_Group = Nothing
@@ -597,7 +597,7 @@ s05:
                     o_Group = Nothing
                     For x = 0 To i__ImportList - 1
                         If o__ImportList(x).e__Permission = enumImportMarkerPermission.imp_Import _
-                        And o__ImportList(x).e__GroupType = o_ImportMarker Then
+                        And o__ImportList(x).e__GroupType = e_GroupType Then
                             If o_Group Is Nothing Then
 
                                 'First, see if a user-delegated text label group already exists
@@ -697,7 +697,7 @@ s05:
                     Next x
                 Case Else 'Transparency markers not supported yet
             End Select
-        Next o_ImportMarker
+        Next e_GroupType
 
         'Release object references
         If o_Group IsNot Nothing Then o_Group = Nothing

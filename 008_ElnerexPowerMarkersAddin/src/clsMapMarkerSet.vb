@@ -612,20 +612,20 @@ Friend Class clsMapMarkerSet
         Dim b_Exists As Boolean
         Dim o_Found As MM.MapMarkerGroup
 
-        Dim i_Groups1 As Integer = 0
-        Dim i_Groups2 As Integer = 0
+        Dim i_DocGroups As Integer = 0
+        Dim i_TrackedGroups As Integer = 0
 
-        Dim o_Groups1() As MM.MapMarkerGroup = Nothing
-        Dim o_Groups2() As clsMarkerGroup = Nothing
+        Dim o_DocGroups() As MM.MapMarkerGroup = Nothing
+        Dim o_TrackedGroups() As clsMarkerGroup = Nothing
 
         ' Get marker groups of type e_Type in physical doc
         With o__Map.Document
             ' MapMarkerGroups is indexed from 1 to Count here.
             For Iz As Integer = 1 To .MapMarkerGroups.Count
                 If .MapMarkerGroups.Item(Iz).Type = e_Type Then
-                    ReDim Preserve o_Groups1(i_Groups1)
-                    o_Groups1(i_Groups1) = .MapMarkerGroups.Item(Iz)
-                    i_Groups1 = i_Groups1 + 1
+                    ReDim Preserve o_DocGroups(i_DocGroups)
+                    o_DocGroups(i_DocGroups) = .MapMarkerGroups.Item(Iz)
+                    i_DocGroups = i_DocGroups + 1
                 End If
             Next
         End With
@@ -636,45 +636,45 @@ Friend Class clsMapMarkerSet
         For Iz As Integer = 0 To Me.i__Groups - 1
             If Not (Me.Groups(Iz).IsDeleted) Then
                 If Me.Groups(Iz).Type = e_Type Then
-                    ReDim Preserve o_Groups2(i_Groups2)
-                    o_Groups2(i_Groups2) = Me.Groups(Iz)
-                    i_Groups2 = i_Groups2 + 1
+                    ReDim Preserve o_TrackedGroups(i_TrackedGroups)
+                    o_TrackedGroups(i_TrackedGroups) = Me.Groups(Iz)
+                    i_TrackedGroups = i_TrackedGroups + 1
                 End If
             End If
         Next
 
-        ' Look for groups in Groups1 that don't exist in Groups2
-        If i_Groups1 > i_Groups2 Then
+        ' Look for document groups that are not tracked
+        If i_DocGroups > i_TrackedGroups Then
             ' The search only runs when the document holds more groups of the type than are
             ' tracked. For example, 3 document label groups against 2 tracked ones triggers a
             ' search; 2 against 2 returns Nothing even if a name differs. Renames are caught in
             ' CheckExisting instead.
-            For Iz As Integer = 0 To i_Groups1 - 1
+            For Iz As Integer = 0 To i_DocGroups - 1
                 b_Exists = False
-                For Iy As Integer = 0 To i_Groups2 - 1
-                    If String.Compare(DirectCast(o_Groups1(Iz), MM.IMapMarkerGroup).Name, _
-                    o_Groups2(Iy).RawName(False)) = 0 Then
+                For Iy As Integer = 0 To i_TrackedGroups - 1
+                    If String.Compare(DirectCast(o_DocGroups(Iz), MM.IMapMarkerGroup).Name, _
+                    o_TrackedGroups(Iy).RawName(False)) = 0 Then
                         b_Exists = True
                         Exit For
                     End If
                 Next
                 If Not (b_Exists) Then
-                    o_Found = o_Groups1(Iz)
+                    o_Found = o_DocGroups(Iz)
                     Exit For
                 End If
             Next
         End If
 
         ' Clean up temp collections
-        For Iz As Integer = 0 To i_Groups1 - 1
-            o_Groups1(Iz) = Nothing
+        For Iz As Integer = 0 To i_DocGroups - 1
+            o_DocGroups(Iz) = Nothing
         Next
-        o_Groups1 = Nothing
+        o_DocGroups = Nothing
 
-        For Iz As Integer = 0 To i_Groups2 - 1
-            o_Groups2(Iz) = Nothing
+        For Iz As Integer = 0 To i_TrackedGroups - 1
+            o_TrackedGroups(Iz) = Nothing
         Next
-        o_Groups2 = Nothing
+        o_TrackedGroups = Nothing
 
         Return o_Found
     End Function
@@ -1132,14 +1132,14 @@ Friend Class clsMapMarkerSet
     ''' path; the direct fallback below runs with them unchanged.
     ''' </summary>
     Friend Sub InsertGroupLegends()
-        Dim b_Suspend As Boolean
+        Dim b_EventsState As Boolean
 
         Me.m_GroupLegendsTransaction = o__Map.Document.NewTransaction("MmPowerMarkersAddin.TO.3")
 
         If Not (Me.m_GroupLegendsTransaction Is Nothing) Then
             Me.m_GroupLegendsTransaction.IsUndoable = False
 
-            Events.p_SuspendTopicEvents(b_Suspend)
+            Events.p_SuspendTopicEvents(b_EventsState)
 
             Me.m_GroupLegendsTransaction.Start()
             ' Blocks the calling thread, polling every 5 ms, until the transaction stops
@@ -1149,7 +1149,7 @@ Friend Class clsMapMarkerSet
                 System.Threading.Thread.Sleep(5)
             Loop
 
-            Events.p_RestoreTopicEvents(b_Suspend)
+            Events.p_RestoreTopicEvents(b_EventsState)
         Else
             p_GroupLegendsTransaction(o__Map.Document)
         End If
@@ -1351,7 +1351,7 @@ Friend Class clsMapMarkerSet
     ByVal o_PhysicalLists As clsIntLists, _
     ByVal o_AutoLists As clsIntLists)
         Dim b_FilterMarker As Boolean = False
-        Dim i_FoundAutoMarkers As Integer = -1
+        Dim i_ShowLegend As Integer = -1
 
         ' Get all marker indexes into respective clsIntLists structures...
 
@@ -1367,14 +1367,14 @@ Friend Class clsMapMarkerSet
                             b_FilterMarker = o_Topic.IsMarkerLegendByType(Me.Groups(Iz).Type)
 
                             If b_FilterMarker Then
-                                If i_FoundAutoMarkers < 0 Then
+                                If i_ShowLegend < 0 Then
                                     ' The "#" test is made once per call and reused for every
                                     ' group. For example, a legend topic "#Priority" gives 1, so
                                     ' its markers are not filtered.
-                                    i_FoundAutoMarkers = CInt(IIf(o_Topic.Text(True).StartsWith("#"), 1, 0))
+                                    i_ShowLegend = CInt(IIf(o_Topic.Text(True).StartsWith("#"), 1, 0))
                                 End If
 
-                                b_FilterMarker = (i_FoundAutoMarkers = 0)
+                                b_FilterMarker = (i_ShowLegend = 0)
                             End If
                         End If
 

@@ -883,7 +883,7 @@ Friend Class clsMarker
         '  by using the internal marker indexes it allows latent getting away from the current marker use of names
 
         ' ensure that the configuration phase of marker has been completed and it is marker is allowed to be set on the topic
-        Dim b_SetResults As Boolean
+        Dim b_EventsState As Boolean
         ' Deleted markers and System markers are never written to a topic.
         If Not Me.IsDeleted Then
             If Not (Me.DynamicStatus = enumMarkerDynamicStatus.mds_System) Then
@@ -898,7 +898,7 @@ Friend Class clsMarker
                     ' suppressed then custom icons are not set or modified on the topic
                     ' this also ensures that naked visual basic or OLE automation
                     ' won't break the application
-                    Call p_SuspendTopicEvents(b_SetResults)
+                    Call p_SuspendTopicEvents(b_EventsState)
                 End If
 
                 ' type specific properties
@@ -948,7 +948,7 @@ Friend Class clsMarker
                 End Try
 
                 If b_SuspendEvents Then
-                    Call p_RestoreTopicEvents(b_SetResults)
+                    Call p_RestoreTopicEvents(b_EventsState)
                 End If
             End If
         End If
@@ -965,7 +965,7 @@ Friend Class clsMarker
         ' ensure that the configuration phase of marker has been completed )
         ' and it is allowed to remove this marker off the topic
         If Not (Me.DynamicStatus = enumMarkerDynamicStatus.mds_System) Then
-            Dim b_SetResults As Boolean
+            Dim b_EventsState As Boolean
 
             '-- if event firing is disabled, don't set icon markers by default 
             '   users are given the option to do this
@@ -975,7 +975,7 @@ Friend Class clsMarker
                 ' event gets raised in this function inside this function otherwise it wouldnt be necessary
                 ' this also ensures that naked Visual Basic or OLE Automation
                 ' won't break the application
-                Call p_SuspendTopicEvents(b_SetResults)
+                Call p_SuspendTopicEvents(b_EventsState)
             End If
 
 
@@ -1030,7 +1030,7 @@ Friend Class clsMarker
             End Try
 
             If b_SuspendEvents Then
-                Call p_RestoreTopicEvents(b_SetResults)
+                Call p_RestoreTopicEvents(b_EventsState)
             End If
         End If
     End Sub

@@ -95,7 +95,7 @@ Friend Class clsMarkerGroup
     Friend Sub LoadMarkers()
 
         Dim o_Marker As MapMarker
-        Dim e_IsReadOnly As clsMarker.enumMarkerDynamicStatus
+        Dim e_DynamicStatus As clsMarker.enumMarkerDynamicStatus
         Dim i As Integer
         Dim j As Integer
 
@@ -110,15 +110,15 @@ Friend Class clsMarkerGroup
                     j = 1
                     Do While i <= UBound(e_PriorityEnums)
                         o_Marker = Nothing
-                        e_IsReadOnly = clsMarker.enumMarkerDynamicStatus.mds_DynamicSystem
+                        e_DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_DynamicSystem
                         If j <= m__Group.Count Then
                             If m__Group(j).Icon.Name = f_IndexToPriorityName(i) Then
                                 o_Marker = m__Group(j)
-                                e_IsReadOnly = clsMarker.enumMarkerDynamicStatus.mds_StaticUser
+                                e_DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_StaticUser
                                 j = j + 1
                             End If
                         End If
-                        Call CreateMarker(o_Marker, e_IsReadOnly)
+                        Call CreateMarker(o_Marker, e_DynamicStatus)
                         i = i + 1
                     Loop
 
@@ -129,15 +129,15 @@ Friend Class clsMarkerGroup
                     j = 1
                     Do While i <= UBound(i_PercentCompleteValues)
                         o_Marker = Nothing
-                        e_IsReadOnly = clsMarker.enumMarkerDynamicStatus.mds_DynamicSystem
+                        e_DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_DynamicSystem
                         If j <= m__Group.Count Then
                             If m__Group(j).Icon.Name = f_IndexToPercentCompleteName(i) Then
                                 o_Marker = m__Group(j)
                                 j = j + 1
-                                e_IsReadOnly = clsMarker.enumMarkerDynamicStatus.mds_StaticUser
+                                e_DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_StaticUser
                             End If
                         End If
-                        Call CreateMarker(o_Marker, e_IsReadOnly)
+                        Call CreateMarker(o_Marker, e_DynamicStatus)
                         i = i + 1
                     Loop
 
@@ -411,9 +411,9 @@ Friend Class clsMarkerGroup
     Friend Function CreateMarker(ByVal m_Marker As MapMarker, ByVal e_DynamicStatus As clsMarker.enumMarkerDynamicStatus, Optional ByVal m_Icon As Icon = Nothing, Optional ByVal s_Name As String = "", Optional ByVal i_ColorValue As Integer = -9999, Optional ByVal i_ReinstateAt As Integer = -1) As Integer
         Dim b As Boolean
         Dim i As Integer
-        Dim o_MarkerGroup As MmMapMarkerGroupType
+        Dim e_PairedType As MmMapMarkerGroupType
         Dim j As Integer
-        Dim o_MarkerSet As clsMarkerGroup
+        Dim o_PairedGroup As clsMarkerGroup
 
         CreateMarker = N_NoIndex
 
@@ -463,21 +463,21 @@ Friend Class clsMarkerGroup
                     ' Step 2: is this group paired with another group type?
                     Select Case e__Type
                         Case MmMapMarkerGroupType.mmMarkerGroupTypeIcon
-                            o_MarkerGroup = MmMapMarkerGroupType.mmMarkerGroupTypeSingleIcon
+                            e_PairedType = MmMapMarkerGroupType.mmMarkerGroupTypeSingleIcon
                         Case MmMapMarkerGroupType.mmMarkerGroupTypeTextLabel
-                            o_MarkerGroup = MmMapMarkerGroupType.mmMarkerGroupTypeSingleTextLabel
+                            e_PairedType = MmMapMarkerGroupType.mmMarkerGroupTypeSingleTextLabel
                         Case Else
                             b = True
                     End Select
 
                     If Not b Then
                         For i = 0 To o__MapMarkerSet.Count - 1
-                            o_MarkerSet = o__MapMarkerSet(i)
-                            If o_MarkerSet.Type = o_MarkerGroup Then
-                                For j = 0 To o_MarkerSet.Count - 1
-                                    If o_MarkerSet.Marker(j).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_DynamicUser Then
-                                        If o_MarkerSet.Marker(j).IsMarker(m_Marker) Then
-                                            o_MarkerSet.Marker(j).IsDeleted = True
+                            o_PairedGroup = o__MapMarkerSet(i)
+                            If o_PairedGroup.Type = e_PairedType Then
+                                For j = 0 To o_PairedGroup.Count - 1
+                                    If o_PairedGroup.Marker(j).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_DynamicUser Then
+                                        If o_PairedGroup.Marker(j).IsMarker(m_Marker) Then
+                                            o_PairedGroup.Marker(j).IsDeleted = True
                                             b = True
                                             Exit For
                                         End If
@@ -485,7 +485,7 @@ Friend Class clsMarkerGroup
                                 Next j
                                 If b Then Exit For
                             End If
-                            o_MarkerSet = Nothing
+                            o_PairedGroup = Nothing
                         Next i
                     End If
                 End If
@@ -1235,7 +1235,7 @@ Friend Class clsMarkerGroup
 
                     End If
                 End If
-            Catch x1 As Exception
+            Catch x As Exception
                 FindMarkerByGUID = Nothing
             End Try
 

@@ -113,10 +113,10 @@ Friend Function Dump( _
       & " .Counter2=%3% .SubLists=%4% %5%"
     Dim s_Set As String = "%n%%1%%2%%n%%1%%3%%n%%1%%4%"
     Dim s_Topic As String
-    Dim s_Counter1 As String
+    Dim s_SubLists As String
     Dim s_Counter2 As String
     s_Topic = ""
-    s_Counter1 = ""
+    s_SubLists = ""
     s_Counter2 = ""
     ' A missing topic is shown as "Nothing" rather than reading Text from Nothing.
     If m__Topic Is Nothing Then
@@ -124,13 +124,13 @@ Friend Function Dump( _
     Else
       s_Topic = f_Quote(m__Topic.Text,"")
     End If
-    ' s_Counter1 carries whether SubLists is set and fills %4%. s_Counter2 stays empty and fills
+    ' s_SubLists carries whether SubLists is set and fills %4%. s_Counter2 stays empty and fills
     ' %5%.
-    s_Counter1 = CStr(IIf(o__SubLists Is Nothing, "Nothing", "Object"))
+    s_SubLists = CStr(IIf(o__SubLists Is Nothing, "Nothing", "Object"))
     Dump = s_Prefix _
       & f_Format(s_Template0, s_Topic, i__Counter1.ToString, _
         i__Counter2.ToString, _
-        s_Counter1, s_Counter2, "%6%", "%7%", "%8%", "%9%")
+        s_SubLists, s_Counter2, "%6%", "%7%", "%8%", "%9%")
       
 End Function
 

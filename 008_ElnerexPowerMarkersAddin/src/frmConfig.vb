@@ -980,14 +980,14 @@ Friend Class frmConfig
         ''' </summary>
         Friend Sub UnloadToDocument()
 
-            Dim b__IsExclusiveOverride As Boolean = False
+            Dim b__WasReadOnly As Boolean = False
 
             ' Read-only user icon groups are unlocked while they are written
             If Me.m__Group.Type() = MmMapMarkerGroupType.mmMapUserIconMarkers Then
                 ' Only a group that was read-only is unlocked here, and only that group is locked
                 ' again afterwards.
-                b__IsExclusiveOverride = Me.m__Group.ReadOnly
-                If b__IsExclusiveOverride Then
+                b__WasReadOnly = Me.m__Group.ReadOnly
+                If b__WasReadOnly Then
 
                     Me.m__Group.ReadOnly = False
                 End If
@@ -1006,7 +1006,7 @@ Friend Class frmConfig
             Me.e__BehaviourRef = Me.e__Behaviour
 
             ' Restore the read-only state
-            If b__IsExclusiveOverride Then
+            If b__WasReadOnly Then
                 Me.m__Group.ReadOnly() = True
             End If
 

@@ -169,8 +169,8 @@ Friend Class frmHotList
 
         ' These are Static, so they are formatted on the first call for this form and keep that
         ' text on every later call.
-        Static s_Empty As String = f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_StaleText, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
-        Static s_EmptyLink As String = f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_StaleLink, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
+        Static s_Stale As String = f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_StaleText, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
+        Static s_StaleLink As String = f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_StaleLink, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
         Static s_Off As String = f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_OffText, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
         Static s_OffLink As String = f_Format(My.Resources.MmPowerMarkersAddin.T_frmHotList_OffLink, "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
 
@@ -233,8 +233,8 @@ Friend Class frmHotList
                 ' A stale configuration shows different text and a different link from tracking
                 ' that is simply off.
                 If o__Map.ConfigIsStale Then
-                    lblListStatus.Text = s_Empty
-                    linkListStatus.Text = s_EmptyLink
+                    lblListStatus.Text = s_Stale
+                    linkListStatus.Text = s_StaleLink
                 Else
                     lblListStatus.Text = s_Off
                     linkListStatus.Text = s_OffLink
