@@ -324,7 +324,7 @@ Friend Class clsOptions
       ' grp_Uninitialised marks a value not yet read. The stored integer is cast straight to the
       ' enum, so the 0 to 2 range passed here must line up with the enum's numeric values.
       If Me.e__GroupRemovalPermission = clsActiveLegends.enumGroupRemovalPermission.grp_Uninitialised Then
-        Me.e__GroupRemovalPermission = CType(f_ReadIntegerOption(T_GroupRemovalPermission, 0, 2, 1), _
+        Me.e__GroupRemovalPermission = CType(f_ReadIntegerOption(T_GroupRemovalPermission, 0, 2, CInt(E_DefGroupRemovalPermission)), _
                                            clsActiveLegends.enumGroupRemovalPermission)
       End If
       Return Me.e__GroupRemovalPermission
@@ -352,9 +352,9 @@ Friend Class clsOptions
     End Get
     Set(value As Integer)
       If value <> FYearIndex Then
-        ' An index outside the calendar's range is replaced by 1 rather than rejected, so the
-        ' value stored can differ from the value assigned.
-        If value < 0 Or value > AutoMarkers.f_GetCalendar(True).FYearHighestIndex Then value = 1
+        ' An index outside the calendar's range is replaced by the default rather than rejected,
+        ' so the value stored can differ from the value assigned.
+        If value < 0 Or value > AutoMarkers.f_GetCalendar(True).FYearHighestIndex Then value = N_DefFYearIndex
         Me.i__FYearIndex = value
         p_WriteIntegerOption(T_FYearIndex, Me.i__FYearIndex)
       End If

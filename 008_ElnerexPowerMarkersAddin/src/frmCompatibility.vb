@@ -38,7 +38,7 @@ Friend Class frmCompatibility
    End Sub
 
    Private Sub p_ConsumeF1Key(ByRef o_KeyEventArgs As KeyEventArgs)
-      If o_KeyEventArgs.KeyValue = 112 Then ' F1
+      If o_KeyEventArgs.KeyValue = Keys.F1 Then
          m_MindManager.ShowHelp(0)
          o_KeyEventArgs.Handled = True
       End If
@@ -124,8 +124,8 @@ Friend Class frmCompatibility
 
          ' Place the command buttons.
          With .btnContinue
-            .Height = 24
-            .Width = 85
+            .Height = K_ButtonHeight
+            .Width = K_ButtonWidth
             .Top = i_Top
             .Left = i_Right - 6 - .Width
             i_Top += 30

@@ -183,7 +183,7 @@ Friend Class frmConfig
             ' tells whether they take part (Visible reads False until the form is shown).
             If .btnImport.Enabled Then
                 ' Ensure the button height before measuring
-                .btnImport.Height = 24
+                .btnImport.Height = K_ButtonHeight
                 N_Text = Utilities.f_HigherOf(N_Text, .btnImport.Width)
                 N_HeightInit = N_HeightInit + 12 + .btnImport.Height
                 N_Text = Utilities.f_HigherOf(N_Text, .lblImport.Width)
@@ -202,20 +202,20 @@ Friend Class frmConfig
 
             ' Buttons get fixed sizes. N_OKbuttons sums their widths with 6 px gaps: 85 + 6 + 85 =
             ' 176 for Save and Cancel, and 176 + 6 + 128 + 6 + 85 = 401 with Default and Clear.
-            .btnCancel.Width = 85
+            .btnCancel.Width = K_ButtonWidth
             N_OKbuttons = .btnCancel.Width
-            .btnCancel.Height = 24
-            .btnOK.Width = 85
+            .btnCancel.Height = K_ButtonHeight
+            .btnOK.Width = K_ButtonWidth
             N_OKbuttons = N_OKbuttons + 6 + .btnOK.Width
-            .btnOK.Height = 24
+            .btnOK.Height = K_ButtonHeight
             If .btnDefcon.Enabled Then
                 .btnDefcon.Width = 128
-                .btnDefcon.Height = 24
+                .btnDefcon.Height = K_ButtonHeight
                 N_OKbuttons = N_OKbuttons + 6 + .btnDefcon.Width
             End If
             If .btnClear.Enabled Then
-                .btnClear.Width = 85
-                .btnClear.Height = 24
+                .btnClear.Width = K_ButtonWidth
+                .btnClear.Height = K_ButtonHeight
                 N_OKbuttons = N_OKbuttons + 6 + .btnClear.Width
             End If
 

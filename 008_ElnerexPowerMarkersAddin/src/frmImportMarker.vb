@@ -63,26 +63,26 @@ Friend Class frmImportMarker
                                  "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%"))
 
             ' position the cancel button and then the others, avoid screen resolution effect
-            .btnCancel.Width = 85
-            .btnCancel.Height = 24
+            .btnCancel.Width = K_ButtonWidth
+            .btnCancel.Height = K_ButtonHeight
             ' With the designer client size of 590 by 101, Cancel lands at Left 499 and Top 71.
             .btnCancel.Left = .ClientRectangle.Width - 6 - .btnCancel.Width
             .btnCancel.Top = .ClientRectangle.Height - 6 - .btnCancel.Height
 
-            .btnImport.Width = 85
-            .btnImport.Height = 24
+            .btnImport.Width = K_ButtonWidth
+            .btnImport.Height = K_ButtonHeight
             ' With Cancel at 499, Import lands at 499 - 6 - 85 = 408.
             .btnImport.Left = .btnCancel.Left - 6 - .btnImport.Width
             .btnImport.Top = .btnCancel.Top
 
             .btnSkipMarker.Left = 6
-            .btnSkipMarker.Height = 24
+            .btnSkipMarker.Height = K_ButtonHeight
             .btnSkipMarker.Top = .btnCancel.Top
 
             ' btnSkipMarker is AutoSize, so its width follows the text set above. The captions
             ' must be set before this line runs.
             .btnSkipGroup.Left = .btnSkipMarker.Left + btnSkipMarker.Width + 6
-            .btnSkipGroup.Height = 24
+            .btnSkipGroup.Height = K_ButtonHeight
             .btnSkipGroup.Top = .btnCancel.Top
         End With
 
@@ -102,7 +102,7 @@ Friend Class frmImportMarker
         ' dialog (like this one) then we should consume this message here
 
         ' compare by value (which is surprisingly not an enum despite my best efforts)
-        If (o_KeyEventArgs.KeyValue = &H70) Then  ' F1 key is 112 (0x70)
+        If (o_KeyEventArgs.KeyValue = Keys.F1) Then
             ' initiate a HELP INFO window. The responsibility for handling the request lies 
             'with the MM help information system
             Utilities.m_MindManager.ShowHelp(0)
@@ -195,8 +195,8 @@ Friend Class frmImportMarker
             ' force limit to 40 here; provided under backstop, but in this way, importing
             ' a marker with longer than 40 name will be TRUNCATED and the mm engine will not
             ' throw an error.
-            If MarkerName.Length > 40 Then
-                MarkerName = MarkerName.Substring(0, 40)
+            If MarkerName.Length > clsActiveLegends.N_MaxMarkerNameLength Then
+                MarkerName = MarkerName.Substring(0, clsActiveLegends.N_MaxMarkerNameLength)
             End If
 
         End Get
