@@ -72,8 +72,8 @@ Friend NotInheritable Class AddInHost
 
     ''' <summary>The host's event for a map that gains focus, before and after.</summary>
     Friend Sub Activate()
-        App.Events.FireDocumentEvent(128, MM.MmEventTime.mmEventTimeBefore, Map)
-        App.Events.FireDocumentEvent(128, MM.MmEventTime.mmEventTimeAfter, Map)
+        App.Events.FireDocumentEvent(MM.MmEventType.mmEventWindowActivate_, MM.MmEventTime.mmEventTimeBefore, Map)
+        App.Events.FireDocumentEvent(MM.MmEventType.mmEventWindowActivate_, MM.MmEventTime.mmEventTimeAfter, Map)
     End Sub
 
     ''' <summary>Answers the next input box with the text, or cancels it for Nothing.</summary>

@@ -99,17 +99,17 @@ Public Class ConnectTests
             Assert.False(o_Focus.Enabled)
 
             ' The host reports the opened map, then the selection of a topic in it.
-            o_Host.App.Events.FireDocumentEvent(64, MM.MmEventTime.mmEventTimeAfter, o_Host.Map)
+            o_Host.App.Events.FireDocumentEvent(MM.MmEventType.mmEventDocumentOpen, MM.MmEventTime.mmEventTimeAfter, o_Host.Map)
             Dim m_Topic As MM.Topic = o_Host.Map.CentralTopic.AddSubTopic("Grow")
             m_Topic.SelectOnly()
-            o_Host.App.Events.FireDocumentEvent(2048, MM.MmEventTime.mmEventTimeAfter, m_Topic)
+            o_Host.App.Events.FireDocumentEvent(MM.MmEventType.mmEventBrowserSelection, MM.MmEventTime.mmEventTimeAfter, m_Topic)
             Assert.True(o_Focus.Enabled)
             BrainstormHost.Click(o_Form, "btnFocusOnSelectedChallenge")
             Assert.Equal(New MM.MmStockIcon() {MM.MmStockIcon.mmStockIconTarget}, Icons(m_Topic))
 
             ' A map that cannot be edited disables the button again.
             o_Host.Map.IsEditable = False
-            o_Host.App.Events.FireDocumentEvent(64, MM.MmEventTime.mmEventTimeAfter, o_Host.Map)
+            o_Host.App.Events.FireDocumentEvent(MM.MmEventType.mmEventDocumentOpen, MM.MmEventTime.mmEventTimeAfter, o_Host.Map)
             Assert.False(o_Focus.Enabled)
         End Using
     End Sub

@@ -64,8 +64,7 @@ Public Class ConnectTests
                 Assert.False(o_Host.App.Commands(i).PerformClick())
             Next
             ' The hot list's own buttons follow the same check.
-            Dim o_Form As Form = o_Host.PaneForm("Power Markers")
-            Dim o_Strip As ToolStrip = AddInHost.Find(Of ToolStrip)(o_Form, "tsHotList")
+            Dim o_Strip As ToolStrip = AddInHost.Find(Of ToolStrip)(o_Host.PaneForm("Power Markers"), "tsHotList")
             Assert.False(o_Strip.Items("tsbtnAuto").Enabled)
             Assert.False(o_Strip.Items("tsbtnConfigure").Enabled)
         End Using

@@ -122,7 +122,7 @@ Public Class IndexingTests
             Assert.True(o_Host.App.Commands(1).PerformClick())
             o_Host.Idle(3)
             Assert.Contains("Signals/Goal/Tests", o_Host.HotList())
-            CType(o_Host.Map.MapMarkerGroups(2)(2), MM.MapMarker).Label = "Aim"
+            o_Host.Map.MapMarkerGroups(2)(2).Label = "Aim"
             o_Host.Idle(12)
             ' The hot list gives way to the note that the groups have changed.
             Assert.Empty(o_Host.HotList())
