@@ -195,6 +195,7 @@ Imports System.Windows.Forms
         Const EVENT_MASK As Integer = MmEventType.mmEventDocumentOpen _
                                     + MmEventType.mmEventWindowActivate_ _
                                     + MmEventType.mmEventBrowserSelection _
+                                    + MmEventType.mmEventSelectionChanged _
                                     + MmEventType.mmEventScreenPointerMove _
                                     + MmEventType.mmEventWindowsDisplayedItemsChanged _
                                     + MmEventType.mmEventTopicOpenHyperlink
@@ -1030,8 +1031,8 @@ Imports System.Windows.Forms
         ViewCommand5.VisibleInDynamicMenu = (5 < viewscount)
         ViewCommand6.VisibleInDynamicMenu = (6 < viewscount)
         ViewCommand7.VisibleInDynamicMenu = (7 < viewscount)
-        ViewCommand8.VisibleInDynamicMenu = (8 < views.Count())
-        ViewCommand9.VisibleInDynamicMenu = (9 < views.Count())
+        ViewCommand8.VisibleInDynamicMenu = (8 < viewscount)
+        ViewCommand9.VisibleInDynamicMenu = (9 < viewscount)
         ViewCommand10.VisibleInDynamicMenu = (10 < viewscount)
         ViewCommand11.VisibleInDynamicMenu = (11 < viewscount)
         ViewCommand12.VisibleInDynamicMenu = (12 < viewscount)
@@ -1114,8 +1115,8 @@ Imports System.Windows.Forms
         AddCommand5.VisibleInDynamicMenu = (5 < viewscount)
         AddCommand6.VisibleInDynamicMenu = (6 < viewscount)
         AddCommand7.VisibleInDynamicMenu = (7 < viewscount)
-        AddCommand8.VisibleInDynamicMenu = (8 < views.Count())
-        AddCommand9.VisibleInDynamicMenu = (9 < views.Count())
+        AddCommand8.VisibleInDynamicMenu = (8 < viewscount)
+        AddCommand9.VisibleInDynamicMenu = (9 < viewscount)
         AddCommand10.VisibleInDynamicMenu = (10 < viewscount)
         AddCommand11.VisibleInDynamicMenu = (11 < viewscount)
         AddCommand12.VisibleInDynamicMenu = (12 < viewscount)

@@ -54,11 +54,12 @@ Public Class AnalyticViewsTests
             Assert.False(o_Host.Topic("Gamma").HasAttributesNamespace(AddInHost.TopicData & "0"))
             Assert.Equal("Analytic Views - Risk", AddInHost.ViewForm().Text)
 
-            ' The menus follow when the map gains focus; Add needs a selected topic, and a
-            ' read-only map allows neither New nor Add.
-            o_Host.Activate()
+            ' The menus follow when the selection changes or the map gains focus; Add needs a
+            ' selected topic, and a read-only map allows neither New nor Add.
+            o_Host.App.Events.FireDocumentEvent(MM.MmEventType.mmEventSelectionChanged, MM.MmEventTime.mmEventTimeAfter, o_Host.Map)
             Assert.Equal("Risk", o_Host.App.Commands(6).Caption)
             Assert.True(o_Host.App.Commands(6).VisibleInDynamicMenu)
+            o_Host.Activate()
             Assert.Equal({True, True, True}, {o_Host.IsEnabled(1), o_Host.IsEnabled(2), o_Host.IsEnabled(3)})
             o_Host.Map.Selection.RemoveAll()
             Assert.False(o_Host.IsEnabled(2))
