@@ -480,7 +480,7 @@ Module mdlMapAPI
             ' value1 must be exactly 11 characters in the form "rrr ggg bbb", each part padded to
             ' three digits: "255 000 128" gives red 255, green 0, blue 128. Characters 4 and 8 are
             ' not read, and a part above 255 makes CByte throw. On a wrong length the message is
-            ' shown, and the zero defaults (black) are still applied below.
+            ' shown and the colour is left as it is.
             If Not Len(value1) = 11 Then
                 MsgBox("Error:MaSetAttr:Invalid Color Size")
             Else
@@ -488,8 +488,8 @@ Module mdlMapAPI
                 green = CByte(Mid(value1, 5, 3))
                 blue = CByte(Mid(value1, 9, 3))
 
+                topic.topic.TextColor.SetARGB(255, red, green, blue)
             End If
-            topic.topic.TextColor.SetARGB(255, red, green, blue)
         ElseIf attr = "ShapeColor" Then
             Dim red As Byte
             Dim green As Byte
@@ -502,8 +502,8 @@ Module mdlMapAPI
                 green = CByte(Mid(value1, 5, 3))
                 blue = CByte(Mid(value1, 9, 3))
 
+                topic.topic.FillColor.SetARGB(255, red, green, blue)
             End If
-            topic.topic.FillColor.SetARGB(255, red, green, blue)
         ElseIf attr = "Custom" Then
             ' we assume a to big freedom here, validation should be done on the topic level
             Dim customattributes As CustomAttributes = topic.topic.Attributes("http://schemas.realize.se/therealizer/therealizeraddin/1.0")
@@ -696,6 +696,7 @@ Module mdlMapAPI
         If Not attributevalue = "" Then
             ReDim Preserve viewtopics(viewtopicscount + 1)
             viewtopics(viewtopicscount).topic = topic
+            viewtopicscount = viewtopicscount + 1
         End If
 
         For Each newtopic In topic.SubTopics(False)
