@@ -73,7 +73,7 @@ Friend Class mdlViewData
                 currentindex = ViewCreate(v)
             End If
             i = i + 1
-            v = ViewLoad(MAGetCurrentMap, i)
+            v = ViewLoad(map, i)
             viewname = v.analyticsview
         Loop
         Return i
@@ -88,7 +88,7 @@ Friend Class mdlViewData
         Dim v As AView = ViewLoad(map, viewindex)
         Do While v.analyticsview = "@@notused@@"
             viewindex = viewindex + 1
-            v = ViewLoad(MAGetCurrentMap, viewindex)
+            v = ViewLoad(map, viewindex)
             If v.analyticsview = "@@notfound@@" Then
                 Return False
             ElseIf v.analyticsview <> "@@notused@@" Then
@@ -148,7 +148,7 @@ Friend Class mdlViewData
         ' Values are stored with spaces turned into underscores, and underline2space reverses this
         ' on reading.
         result.analyticsview = underline2space(attrs.GetAttributeValue("analyticsname"))
-        If result.analyticsview = "@@notfound@@" Then
+        If result.analyticsview = "@@notfound@@" OrElse result.analyticsview = "@@notused@@" Then
             Return result
         End If
         result.analyticstype = underline2space(attrs.GetAttributeValue("analyticstype"))
@@ -172,10 +172,10 @@ Friend Class mdlViewData
         result.analyticsyhighisgood = CBool(res(3))
         result.analyticsarea = underline2space(attrs.GetAttributeValue("analyticsarea"))
         result.analyticscustom = underline2space(attrs.GetAttributeValue("analyticscustom"))
-        result.analyticsglg = attrs.GetAttributeValue("analyticsglg")
-        result.analyticsicon = attrs.GetAttributeValue("analyticsicon")
-        result.analyticsfocus = attrs.GetAttributeValue("analyticsfocus")
-        result.analyticslevel = attrs.GetAttributeValue("analyticslevel")
+        result.analyticsglg = underline2space(attrs.GetAttributeValue("analyticsglg"))
+        result.analyticsicon = underline2space(attrs.GetAttributeValue("analyticsicon"))
+        result.analyticsfocus = underline2space(attrs.GetAttributeValue("analyticsfocus"))
+        result.analyticslevel = underline2space(attrs.GetAttributeValue("analyticslevel"))
         Return result
     End Function
 
@@ -224,8 +224,9 @@ Friend Class mdlViewData
             ' The slot index is saved along with the view.
             attrs.SetAttributeValue("analyticsid", saveindex.ToString)
             attrs.SetAttributeValue("analyticstype", space2underline(allviews.Item(saveindex).analyticstype))
-            ' Optional fields are written only when they have a value.
-            If space2underline(allviews.Item(saveindex).analyticssettings) <> "" Then attrs.SetAttributeValue("analyticssettings", space2underline(allviews.Item(saveindex).analyticssettings))
+            ' Optional fields are written only when they have a value; an empty one drops what an
+            ' earlier view left in this slot.
+            If space2underline(allviews.Item(saveindex).analyticssettings) <> "" Then attrs.SetAttributeValue("analyticssettings", space2underline(allviews.Item(saveindex).analyticssettings)) Else attrs.DeleteAttribute("analyticssettings")
             attrs.SetAttributeValue("analyticsx", _
                                     space2underline(allviews.Item(saveindex).analyticsxname) & "," & _
                                     space2underline(allviews.Item(saveindex).analyticsxhigh) & "," & _
@@ -236,12 +237,12 @@ Friend Class mdlViewData
                        space2underline(allviews.Item(saveindex).analyticsyhigh) & "," & _
                        space2underline(allviews.Item(saveindex).analyticsylow) & "," & _
                        space2underline(allviews.Item(saveindex).analyticsyhighisgood.ToString))
-            If space2underline(allviews.Item(saveindex).analyticsarea) <> "" Then attrs.SetAttributeValue("analyticsarea", space2underline(allviews.Item(saveindex).analyticsarea))
-            If space2underline(allviews.Item(saveindex).analyticscustom) <> "" Then attrs.SetAttributeValue("analyticscustom", space2underline(allviews.Item(saveindex).analyticscustom))
-            If space2underline(allviews.Item(saveindex).analyticsglg) <> "" Then attrs.SetAttributeValue("analyticsglg", space2underline(allviews.Item(saveindex).analyticsglg))
-            If space2underline(allviews.Item(saveindex).analyticsicon) <> "" Then attrs.SetAttributeValue("analyticsicon", space2underline(allviews.Item(saveindex).analyticsicon))
-            If space2underline(allviews.Item(saveindex).analyticsfocus) <> "" Then attrs.SetAttributeValue("analyticsfocus", space2underline(allviews.Item(saveindex).analyticsfocus))
-            If space2underline(allviews.Item(saveindex).analyticslevel) <> "" Then attrs.SetAttributeValue("analyticslevel", space2underline(allviews.Item(saveindex).analyticslevel))
+            If space2underline(allviews.Item(saveindex).analyticsarea) <> "" Then attrs.SetAttributeValue("analyticsarea", space2underline(allviews.Item(saveindex).analyticsarea)) Else attrs.DeleteAttribute("analyticsarea")
+            If space2underline(allviews.Item(saveindex).analyticscustom) <> "" Then attrs.SetAttributeValue("analyticscustom", space2underline(allviews.Item(saveindex).analyticscustom)) Else attrs.DeleteAttribute("analyticscustom")
+            If space2underline(allviews.Item(saveindex).analyticsglg) <> "" Then attrs.SetAttributeValue("analyticsglg", space2underline(allviews.Item(saveindex).analyticsglg)) Else attrs.DeleteAttribute("analyticsglg")
+            If space2underline(allviews.Item(saveindex).analyticsicon) <> "" Then attrs.SetAttributeValue("analyticsicon", space2underline(allviews.Item(saveindex).analyticsicon)) Else attrs.DeleteAttribute("analyticsicon")
+            If space2underline(allviews.Item(saveindex).analyticsfocus) <> "" Then attrs.SetAttributeValue("analyticsfocus", space2underline(allviews.Item(saveindex).analyticsfocus)) Else attrs.DeleteAttribute("analyticsfocus")
+            If space2underline(allviews.Item(saveindex).analyticslevel) <> "" Then attrs.SetAttributeValue("analyticslevel", space2underline(allviews.Item(saveindex).analyticslevel)) Else attrs.DeleteAttribute("analyticslevel")
 
         End If
 
@@ -342,81 +343,84 @@ Friend Class mdlViewData
         Dim v As AView
         Dim s As String
         Dim xmlr As New XmlTextReader(filename)
-        ' With no resolver, external DTDs and entities are not fetched while the file is read.
-        xmlr.XmlResolver = Nothing
-        xmlr.MoveToContent()
-        v = New AView
-        currentTagName = ""
-        s = "start"
+        Try
+            ' With no resolver, external DTDs and entities are not fetched while the file is read.
+            xmlr.XmlResolver = Nothing
+            xmlr.MoveToContent()
+            v = New AView
+            currentTagName = ""
+            s = "start"
 
-        ViewInit(v)
-        allviews.Clear()
-        Do While xmlr.Read() = True
-            Select Case xmlr.NodeType
-                Case XmlNodeType.Element
-                    '-- got element node,
-                    '-- keep its name so we know what its name is when the value is found
-                    currentTagName = xmlr.Name
-                    '-- check if there are any attributes
-                    If xmlr.HasAttributes Then
-                        '-- yes, walk thru each attribute
-                        Do While xmlr.MoveToNextAttribute()
+            ViewInit(v)
+            allviews.Clear()
+            Do While xmlr.Read() = True
+                Select Case xmlr.NodeType
+                    Case XmlNodeType.Element
+                        '-- got element node,
+                        '-- keep its name so we know what its name is when the value is found
+                        currentTagName = xmlr.Name
+                        '-- check if there are any attributes
+                        If xmlr.HasAttributes Then
+                            '-- yes, walk thru each attribute
+                            Do While xmlr.MoveToNextAttribute()
 
-                        Loop
-                    End If
+                            Loop
+                        End If
 
-                Case XmlNodeType.Text
-                    '-- found a text node
-                    s = s & "::" & xmlr.Value
-                    If currentTagName = "analyticsview" Then
-                        v.analyticsview = xmlr.Value
-                    ElseIf currentTagName = "analyticstype" Then
-                        v.analyticstype = xmlr.Value
-                    ElseIf currentTagName = "analyticssettings" Then
-                        v.analyticssettings = xmlr.Value
-                    ElseIf currentTagName = "analyticsxname" Then
-                        v.analyticsxname = xmlr.Value
-                    ElseIf currentTagName = "analyticsxhighisgood" Then
-                        ' The text must be a Boolean string such as "True" or "False", which CStr
-                        ' writes on export. Any other text makes CBool throw.
-                        v.analyticsxhighisgood = CBool(xmlr.Value)
-                    ElseIf currentTagName = "analyticsxlow" Then
-                        v.analyticsxlow = xmlr.Value
-                    ElseIf currentTagName = "analyticsxhigh" Then
-                        v.analyticsxhigh = xmlr.Value
-                    ElseIf currentTagName = "analyticsyname" Then
-                        v.analyticsyname = xmlr.Value
-                    ElseIf currentTagName = "analyticsyhighisgood" Then
-                        v.analyticsyhighisgood = CBool(xmlr.Value)
-                    ElseIf currentTagName = "analyticsylow" Then
-                        v.analyticsylow = xmlr.Value
-                    ElseIf currentTagName = "analyticsyhigh" Then
-                        v.analyticsyhigh = xmlr.Value
-                    ElseIf currentTagName = "analyticsarea" Then
-                        v.analyticsarea = xmlr.Value
-                    ElseIf currentTagName = "analyticsfocus" Then
-                        v.analyticsfocus = xmlr.Value
-                    ElseIf currentTagName = "analyticslevel" Then
-                        v.analyticslevel = xmlr.Value
-                    ElseIf currentTagName = "analyticsicon" Then
-                        v.analyticsicon = xmlr.Value
-                    ElseIf currentTagName = "analyticsglg" Then
-                        v.analyticsglg = xmlr.Value
-                    ElseIf currentTagName = "analyticscustom" Then
-                        v.analyticscustom = xmlr.Value
-                    End If
+                    Case XmlNodeType.Text
+                        '-- found a text node
+                        s = s & "::" & xmlr.Value
+                        If currentTagName = "analyticsview" Then
+                            v.analyticsview = xmlr.Value
+                        ElseIf currentTagName = "analyticstype" Then
+                            v.analyticstype = xmlr.Value
+                        ElseIf currentTagName = "analyticssettings" Then
+                            v.analyticssettings = xmlr.Value
+                        ElseIf currentTagName = "analyticsxname" Then
+                            v.analyticsxname = xmlr.Value
+                        ElseIf currentTagName = "analyticsxhighisgood" Then
+                            ' The text must be a Boolean string such as "True" or "False", which CStr
+                            ' writes on export. Any other text makes CBool throw.
+                            v.analyticsxhighisgood = CBool(xmlr.Value)
+                        ElseIf currentTagName = "analyticsxlow" Then
+                            v.analyticsxlow = xmlr.Value
+                        ElseIf currentTagName = "analyticsxhigh" Then
+                            v.analyticsxhigh = xmlr.Value
+                        ElseIf currentTagName = "analyticsyname" Then
+                            v.analyticsyname = xmlr.Value
+                        ElseIf currentTagName = "analyticsyhighisgood" Then
+                            v.analyticsyhighisgood = CBool(xmlr.Value)
+                        ElseIf currentTagName = "analyticsylow" Then
+                            v.analyticsylow = xmlr.Value
+                        ElseIf currentTagName = "analyticsyhigh" Then
+                            v.analyticsyhigh = xmlr.Value
+                        ElseIf currentTagName = "analyticsarea" Then
+                            v.analyticsarea = xmlr.Value
+                        ElseIf currentTagName = "analyticsfocus" Then
+                            v.analyticsfocus = xmlr.Value
+                        ElseIf currentTagName = "analyticslevel" Then
+                            v.analyticslevel = xmlr.Value
+                        ElseIf currentTagName = "analyticsicon" Then
+                            v.analyticsicon = xmlr.Value
+                        ElseIf currentTagName = "analyticsglg" Then
+                            v.analyticsglg = xmlr.Value
+                        ElseIf currentTagName = "analyticscustom" Then
+                            v.analyticscustom = xmlr.Value
+                        End If
 
-                Case XmlNodeType.EndElement
-                    ' A view is committed only when its view element closes. The fields are then
-                    ' reset for the next one.
-                    If xmlr.Name = "view" Then
-                        allviews.Add(v)
-                        ViewInit(v)
-                    End If
+                    Case XmlNodeType.EndElement
+                        ' A view is committed only when its view element closes. The fields are then
+                        ' reset for the next one.
+                        If xmlr.Name = "view" Then
+                            allviews.Add(v)
+                            ViewInit(v)
+                        End If
 
-            End Select
-        Loop
-        xmlr.Close()
+                End Select
+            Loop
+        Finally
+            xmlr.Close()
+        End Try
     End Sub
 
     ''' <summary>
