@@ -99,6 +99,8 @@ Public Class Connect
         ' Delete runs before the field is cleared, because the pane cannot be reached afterwards.
         m_applicationtaskpane.Delete()
         m_applicationtaskpane = Nothing
+        mform.Dispose()
+        mform = Nothing
         ' ReleaseComObject lowers the wrapper's count but leaves the fields set. None of these
         ' commands or eventHandler may be used after this point.
         System.Runtime.InteropServices.Marshal.ReleaseComObject( _
