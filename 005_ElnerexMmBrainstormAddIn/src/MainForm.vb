@@ -16,6 +16,8 @@ Public Class MainForm
     Dim dlgEditBranches As New frmEditBranches
 
     Dim currentcard As Card = Nothing
+    Dim cardbuttonimagesloaded As Boolean = False
+    Dim editimagesloaded As Boolean = False
     Dim defaultcardtype As String = "Image"
 
     ''' <summary>
@@ -389,6 +391,7 @@ Public Class MainForm
             Else
                 MsgBox("card not visible")
             End If
+            bmpcard.Dispose()
         ElseIf UtilGetCommand() = "addcard" Then
             bmplk = New Bitmap(pnlCardVisual.Width, pnlCardVisual.Height)
             If pnlCardVisual.Visible Then
@@ -397,6 +400,7 @@ Public Class MainForm
             Else
                 MsgBox("card not visible")
             End If
+            bmplk.Dispose()
         ElseIf UtilGetCommand() = "loadexcel" Then
             Dim fStream As System.IO.Stream = Nothing
             fdlgLoadCards.Filter = My.Resources.MmBrainstormAddIn.fdlgSaveCardsFilter
@@ -1067,6 +1071,8 @@ Public Class MainForm
             prevcard = CardGetPrevious(False)
             doFlip(pnlCardVisual)
             txtBacktext.Hide()
+            infovisible = False
+            dlgCard.txtBacktext.Hide()
             Card2Gui(prevcard)
             deckchanged = True
         End If
@@ -1280,6 +1286,7 @@ Public Class MainForm
             If currentcardmode <> "Ideas" Then
                 currentcardtype = "Regular"
                 currentcardmode = "Ideas"
+                cboCardType.SelectedIndex = 0
             End If
             ttipMainForm.SetToolTip(Me.btnDetach, My.Resources.MmBrainstormAddIn.ttbtnDetach)
             CardSelect(currentcardtype, currentcardmode)
@@ -1399,11 +1406,13 @@ Public Class MainForm
         ' The hover image only replaces the background while a face is shown, so the card back is
         ' never overwritten.
         If Not backvisible Then
+            Dim oldimg As System.Drawing.Image = pnlCardVisual.BackgroundImage
             If show Then
                 pnlCardVisual.BackgroundImage = System.Drawing.Image.FromFile(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHoverS))
             Else
                 pnlCardVisual.BackgroundImage = System.Drawing.Image.FromFile(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardLookS))
             End If
+            If oldimg IsNot Nothing Then oldimg.Dispose()
         End If
 
     End Sub
@@ -1415,6 +1424,8 @@ Public Class MainForm
     Private Sub pnlCard_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlCard.Paint
 
         Dim fpath As String
+
+        If cardbuttonimagesloaded Then Exit Sub
 
         fpath = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageRight)
         btnNext.BackgroundImage = System.Drawing.Image.FromFile(fpath)
@@ -1430,6 +1441,7 @@ Public Class MainForm
 
         fpath = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageDetach)
         btnDetach.BackgroundImage = System.Drawing.Image.FromFile(fpath)
+        cardbuttonimagesloaded = True
 
     End Sub
 
@@ -1437,9 +1449,12 @@ Public Class MainForm
 
         Dim fpath As String
 
+        If editimagesloaded Then Exit Sub
+
         fpath = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageEdit)
         btnEditCategorization.BackgroundImage = System.Drawing.Image.FromFile(fpath)
         btnEditRefinement.BackgroundImage = System.Drawing.Image.FromFile(fpath)
+        editimagesloaded = True
 
     End Sub
 
