@@ -4,6 +4,7 @@
 ''' </summary>
 Public Class frmCard
     Private mform As MainForm
+    Private buttonimagesloaded As Boolean = False
 
     Public Sub New(ByVal mf As MainForm)
         MyBase.New()
@@ -310,7 +311,7 @@ Public Class frmCard
                     tmpS2 = "m"
                     tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHover_M)
                 End If
-                Me.pnlCardVisual.BackgroundImage = Image.FromFile(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHoverS))
+                SetCardVisualImage(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHoverS))
             Else
                 If Me.Width > 400 Then
                     tmpS2 = "l"
@@ -319,9 +320,9 @@ Public Class frmCard
                     tmpS2 = "m"
                     tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.ImageCardLookM)
                 End If
-                Me.pnlCardVisual.BackgroundImage = Image.FromFile(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardLookS))
+                SetCardVisualImage(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardLookS))
             End If
-            Me.pnlCardVisual.BackgroundImage = Image.FromFile(tmpS)
+            SetCardVisualImage(tmpS)
         End If
     End Sub
 
@@ -346,15 +347,24 @@ Public Class frmCard
                 tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardBackM)
             End If
         End If
-        Me.pnlCardVisual.BackgroundImage = Image.FromFile(tmpS)
+        SetCardVisualImage(tmpS)
+    End Sub
+
+    Private Sub SetCardVisualImage(ByVal path As String)
+        Dim oldImage As Image = Me.pnlCardVisual.BackgroundImage
+        Me.pnlCardVisual.BackgroundImage = Image.FromFile(path)
+        If oldImage IsNot Nothing Then
+            oldImage.Dispose()
+        End If
     End Sub
 
     ''' <summary>
-    ''' This handler runs on every repaint, so each paint reads all five button image files again.
+    ''' The five button images are read from file on the first paint only.
     ''' </summary>
     Private Sub frmCard_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
         Dim tmpS As String
+        If buttonimagesloaded Then Exit Sub
         tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageRight)
         Me.btnNext.BackgroundImage = Image.FromFile(tmpS)
         tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageRightFav)
@@ -365,6 +375,7 @@ Public Class frmCard
         Me.btnPreviousFavorite.BackgroundImage = Image.FromFile(tmpS)
         tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageInfo)
         Me.btnInfo.BackgroundImage = Image.FromFile(tmpS)
+        buttonimagesloaded = True
 
     End Sub
 
