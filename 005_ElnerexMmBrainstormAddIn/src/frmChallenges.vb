@@ -264,7 +264,10 @@ Public Class frmChallenges
         If (System.Windows.Forms.Keys.Return = e.KeyCode) Then
             ' Enter key pressed. Add a new topic.
             If MAIsEditable() Then
-                AddTopicToMap()
+                If "" <> Me.txtChallenge.Text Then
+                    AddTopicToMap()
+                End If
+                e.SuppressKeyPress = True
             Else
                 ' Suppressing the key press stops Enter from adding a line break to the multiline
                 ' box when the map cannot be edited.
@@ -288,11 +291,17 @@ Public Class frmChallenges
 
     Private Sub txtNotes_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtNotes.KeyDown
         If (e.Control And (System.Windows.Forms.Keys.Return = e.KeyCode)) Then
-            Me.txtNotes.Text.Insert(Me.txtNotes.SelectionStart, vbCrLf)
+            Dim pos As Integer = Me.txtNotes.SelectionStart
+            Me.txtNotes.Text = Me.txtNotes.Text.Insert(pos, vbCrLf)
+            Me.txtNotes.SelectionStart = pos + vbCrLf.Length
+            e.SuppressKeyPress = True
         ElseIf (System.Windows.Forms.Keys.Return = e.KeyCode) Then
             ' Enter key pressed. Add a new topic.
             If MAIsEditable() Then
-                AddTopicToMap()
+                If "" <> Me.txtChallenge.Text Then
+                    AddTopicToMap()
+                End If
+                e.SuppressKeyPress = True
             Else
                 e.SuppressKeyPress = True
             End If
@@ -319,7 +328,7 @@ Public Class frmChallenges
             ' This uses SelectedItem, so when several items are selected, a double-click adds only
             ' the first.
             If 0 < Me.lstChallenges.SelectedItems.Count AndAlso "" <> Me.lstChallenges.SelectedItem.ToString Then
-                If MAHasSelection() Then
+                If MAHasSelection() And MAIsTopic(MAGetSelectedTopic()) Then
                     msubtopic = MAAddSubTopic(MAGetSelectedTopic(), Me.lstChallenges.SelectedItem.ToString, "")
                 Else
                     msubtopic = MAAddSubTopic(MAGetCentralTopic(), Me.lstChallenges.SelectedItem.ToString, "")

@@ -51,6 +51,12 @@ Public Class ConnectTests
             Assert.Equal(New String() {"Add to map"}, o_Host.Map.UndoCaptions.ToArray())
             ' The box is emptied for the next challenge, which leaves OK disabled.
             Assert.False(BrainstormHost.Find(Of Button)(o_Dialog, "OK_Button").Enabled)
+            ' Enter in the empty box adds no topic, and is kept out of the box.
+            Dim o_Enter As New KeyEventArgs(Keys.Return)
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(BrainstormHost.Find(Of TextBox)(o_Dialog, "txtChallenge"), New Object() {o_Enter})
+            Assert.Equal(1, o_Host.Map.CentralTopic.SubTopics().Count)
+            Assert.True(o_Enter.SuppressKeyPress)
         End Using
     End Sub
 
