@@ -51,14 +51,18 @@ Public Class frmEditBranches
     End Sub
 
     ''' <summary>
-    ''' The instance is kept for reuse, so closing only hides it. mform is cleared so the next
-    ''' SetMainForm call takes the new main form.
+    ''' The instance is kept for reuse, so closing only hides it, through Cancel's prompt and reset
+    ''' while a main form is set. mform is cleared so the next SetMainForm call takes the new main
+    ''' form.
     ''' </summary>
     Private Sub frmEditBranches_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         e.Cancel = True
-        Me.Hide()
-        mform = Nothing
+        If Not IsNothing(mform) Then
+            Me.CancelEditing()
+        Else
+            Me.Hide()
+        End If
 
     End Sub
 
@@ -86,6 +90,8 @@ Public Class frmEditBranches
         ' OK_Button.Enabled doubles as the unsaved-changes flag throughout this form.
         If Me.OK_Button.Enabled = True Then
             If MsgBox(My.Resources.MmBrainstormAddIn.dlgConfirm1, MsgBoxStyle.YesNo, My.Resources.MmBrainstormAddIn.dlgConfirm1Title) = MsgBoxResult.Yes Then
+                Call BranchesUpdate(Me.currentbranchtype, Me.currentbranchsetindex, Me.txtBranches.Text)
+                Call BranchesSave(MAGetLocalDataPath(My.Resources.MmBrainstormAddIn.fileBranchesTemp))
                 Me.SaveChanges()
             Else
                 ' Declining reloads the personal file, or the shipped default if there is none, so
