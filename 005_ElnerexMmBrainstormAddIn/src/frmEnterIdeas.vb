@@ -54,7 +54,10 @@ Public Class frmEnterIdeas
 
         If e.KeyCode = Keys.Enter Then 'Press Enter to insert topic
             If MAIsEditable() Then
-                p_AddTopicToMap()
+                If txtIdea.Text <> "" Then
+                    p_AddTopicToMap()
+                End If
+                e.SuppressKeyPress = True
             Else
                 ' Suppressing the key keeps Enter from adding a line to the field when the map
                 ' cannot be edited.
@@ -85,11 +88,15 @@ Public Class frmEnterIdeas
     Private Sub txtNotes_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtNotes.KeyDown
 
         If e.Control And e.KeyCode = Keys.Enter Then 'Press Ctrl+Enter to insert a carriage return
-            txtNotes.Text.Insert(txtNotes.SelectionStart, vbCrLf)
+            txtNotes.SelectedText = vbCrLf
+            e.SuppressKeyPress = True
 
         ElseIf e.KeyCode = Keys.Enter Then 'Press Enter to insert topic
             If MAIsEditable() Then
-                p_AddTopicToMap()
+                If txtIdea.Text <> "" Then
+                    p_AddTopicToMap()
+                End If
+                e.SuppressKeyPress = True
             Else
                 e.SuppressKeyPress = True
             End If
