@@ -328,8 +328,8 @@ Module mdlMapAPI
                 r = CByte(Mid(value1, 1, 3))
                 g = CByte(Mid(value1, 5, 3))
                 b = CByte(Mid(value1, 9, 3))
+                topic.topic.TextColor.SetARGB(255, r, g, b)
             End If
-            topic.topic.TextColor.SetARGB(255, r, g, b)
         ElseIf (attr = "ShapeColor") Then
             If (Len(value1) <> 11) Then
                 MsgBox("Error:MaSetAttr:Invalid Color Size")
@@ -337,8 +337,8 @@ Module mdlMapAPI
                 r = CByte(Mid(value1, 1, 3))
                 g = CByte(Mid(value1, 5, 3))
                 b = CByte(Mid(value1, 9, 3))
+                topic.topic.FillColor.SetARGB(255, r, g, b)
             End If
-            topic.topic.FillColor.SetARGB(255, r, g, b)
         ElseIf (attr = "Custom") Then
             ' MAGetAttr reads from the same namespace string, so both must change together.
             Dim attributes As CustomAttributes = topic.topic.Attributes("http://schemas.realize.se/therealizer/therealizeraddin/1.0")
