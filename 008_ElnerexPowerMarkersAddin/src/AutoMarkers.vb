@@ -417,10 +417,10 @@ Friend Module AutoMarkers
 
          ' Quotes are stripped only when the same quote character opens and closes the field.
          ' Mixed quotes, as in 'abc", are kept as typed and lowercased like any unquoted text.
-         If s_Temp.StartsWith(T_AutoDelimiter1) And s_Temp.EndsWith(T_AutoDelimiter1) Then
+         If s_Temp.Length >= 2 * Len(T_AutoDelimiter1) And s_Temp.StartsWith(T_AutoDelimiter1) And s_Temp.EndsWith(T_AutoDelimiter1) Then
             s_Temp = s_Temp.Substring(Len(T_AutoDelimiter1), s_Temp.Length - 2 * Len(T_AutoDelimiter1))
             v_ConditionFields(i_Field).b_IsQuoted = True
-         ElseIf s_Temp.StartsWith(T_AutoDelimiter2) And s_Temp.EndsWith(T_AutoDelimiter2) Then
+         ElseIf s_Temp.Length >= 2 * Len(T_AutoDelimiter2) And s_Temp.StartsWith(T_AutoDelimiter2) And s_Temp.EndsWith(T_AutoDelimiter2) Then
             s_Temp = s_Temp.Substring(Len(T_AutoDelimiter2), s_Temp.Length - 2 * Len(T_AutoDelimiter2))
             v_ConditionFields(i_Field).b_IsQuoted = True
          Else
