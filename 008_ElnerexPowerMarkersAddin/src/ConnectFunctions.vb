@@ -41,7 +41,7 @@ Friend Module ConnectFunctions
 			o_Options = New clsOptions(s_Log)
 
 			s_Msg = "Power Markers Options initialised " & f_ElapsedTicks()
-			s_Log &= ControlChars.CrLf & s_Msg
+			p_Trace(clsTracePane.enumTraceLevel.trl_Debug, s_Msg, False)
 
 			' These environment lines use trl_Normal, while the progress lines below use
 			' trl_Debug.
