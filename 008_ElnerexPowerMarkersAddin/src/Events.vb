@@ -588,7 +588,7 @@ Friend Module Events
 			i_UIItemsCount = i_ItemsCount
 			j_UIItemsTimer = j_CurrentTime
 
-		ElseIf (j_CurrentTime >= j_UIItemsTimer + 20000000) Then
+		ElseIf ((i_ItemsCount > 0) And (j_CurrentTime >= j_UIItemsTimer + 20000000)) Then
 			f_UIReady = True
 
 		End If
