@@ -115,11 +115,12 @@ Module TaskPane
             ' A reused pane is handed back its saved window instead of being deleted. Only a pane
             ' this add-in added is hidden and deleted.
             If b_Existed Then
-                f_SetTaskPaneHWnd(m_TaskPane, i_SavedHWnd)
+                f_DestroyTaskPane = f_SetTaskPaneHWnd(m_TaskPane, i_SavedHWnd)
 
             Else
                 m_TaskPane.Visible = False
                 m_TaskPane.Delete()
+                f_DestroyTaskPane = True
 
             End If
             ' Clearing the reference makes the next create search the panes again.
