@@ -552,7 +552,11 @@ Friend Module Ribbon
     ' Without a valid map, the button is disabled and unchecked whatever the options say.
     If o_Maps.HasValidMap Then
       b_Enabled = (o_Options.IsLicensed And o_Maps.HasConfiguration And o_Maps.TransitionComplete)
-      b_Checked = o_Maps.ActiveMode
+      If o_Options.AutomaticRefresh Then
+        b_Checked = o_Maps.AutoMode
+      Else
+        b_Checked = o_Maps.ActiveMode
+      End If
     Else
       b_Enabled = False
       b_Checked = False
