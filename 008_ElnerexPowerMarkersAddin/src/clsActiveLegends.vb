@@ -1543,7 +1543,7 @@ Friend Class clsActiveLegends
                 e_Behaviour = f_ReadBehaviourFromGroup(m_Document, m_MapMarkerGroup, True, enumManagedBehaviour.mgb_Unmanaged)
                 ' Duplicates are not allowed here, so two map groups of the same type whose names
                 ' match ignoring case record an error.
-                If Not f_CreateGroupEntry(Nothing, False, i__OldGroups, v__OldGroups, i_Group, e_GroupType, f_RemoveBehaviourFromString(s_GroupName), b_GroupMutex, e_Behaviour, m_MapMarkerGroup) Then
+                If Not f_CreateGroupEntry(Nothing, False, i__OldGroups, v__OldGroups, i_Group, e_GroupType, f_RemoveBehaviourFromString(s_GroupName), b_GroupMutex, e_Behaviour, m_MapMarkerGroup) AndAlso f_HasErrors() Then
                     b_Status = False
                 Else
 
@@ -1868,6 +1868,7 @@ Friend Class clsActiveLegends
 
             Catch exError As System.Exception
                 p_HandleError("f_CreateNewMarkerSet(), creating new group", "GroupIndex = " & i_Indexer.ToString, exError)
+                Continue For
             End Try
 
             'Now create Markers for the group:
