@@ -58,7 +58,7 @@ Friend Class clsCalendar
 #Region "Dump() Addin debugging function"
 
     Friend Function Dump(ByVal s_Caption As String) As String
-        Dump = Format$("clsCalendar() %1%", s_Caption)
+        Dump = Utilities.f_Format("clsCalendar() %1%", s_Caption, "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
 
         ' Reading each boundary here sets its cached value, fiscal ones included. A dump taken
         ' before options are loaded therefore fixes the fiscal start at 1 January.
