@@ -241,6 +241,11 @@ Friend Class clsCustomIcon
                                 IO.Path. _
                                     DirectorySeparatorChar, _
                                     "" _
+                                    ). _
+                            Replace( _
+                                IO.Path. _
+                                    AltDirectorySeparatorChar, _
+                                    "" _
                                     )
                 End Try
             End If
