@@ -52,7 +52,7 @@ Friend Class clsHotList
         For i_HotListItem As Integer = 0 To _
                 i__Count - 1
             With o__HotListItems(i_HotListItem)
-                If .IsEmpty Then .Orphan()
+                If Not .IsEmpty Then .Orphan()
             End With
         Next
     End Sub
