@@ -81,7 +81,7 @@ Friend Class clsHotListPane
                         Then
                         b_Activate = True
                         Try
-                            f_CreateHotListPane( _
+                            b_Activate = f_CreateHotListPane( _
                                     CInt(o__frmHotList. _
                                         Handle), _
                                     Ribbon. _
@@ -153,10 +153,12 @@ Friend Class clsHotListPane
                 End If
             Else
                 ' Hiding leaves the pane's tab visible.
-                m__HotListPane.Visible = _
-                    False
-                m__HotListPane.TabVisible = _
-                    True
+                If b__Activated Then
+                    m__HotListPane.Visible = _
+                        False
+                    m__HotListPane.TabVisible = _
+                        True
+                End If
             End If
         End Set
     End Property
