@@ -372,8 +372,8 @@ Friend Class clsMap
             o__ContextNode = Nothing
             '
             Try
-                ' The control is taken off its parent form before being disposed.
-                o__TreeView.Parent.Controls.Remove(o__TreeView)
+                ' The control is taken off its parent form, if it has one, before being disposed.
+                If Not o__TreeView.Parent Is Nothing Then o__TreeView.Parent.Controls.Remove(o__TreeView)
                 'Out with the old
                 o__TreeView.ImageList.Dispose()
                 o__TreeView.Dispose()
@@ -388,7 +388,7 @@ Friend Class clsMap
             '
             Try
                 '
-                o__ProgressBar.Parent.Controls.Remove(o__ProgressBar)
+                If Not o__ProgressBar.Parent Is Nothing Then o__ProgressBar.Parent.Controls.Remove(o__ProgressBar)
                 o__ProgressBar.Dispose()
                 '
             Catch ex As Exception
@@ -471,63 +471,65 @@ Friend Class clsMap
                 '
                 Dim b_TopicEventState As Boolean
                 ' Topic events are suspended for the rewrite and the saved state is restored after
-                ' the loop. An exception inside the loop that escapes the per-topic Try skips the
-                ' restore.
+                ' the loop, also when an exception escapes the per-topic Try.
                 Events.p_SuspendTopicEvents(b_TopicEventState)
                 '
-                For Each o_Topic In m_Document.Range(MmRange.mmRangeAllTopics, True)
-                    ' Offsets use whole days: StartDate minus baseline is a TimeSpan whose Days
-                    ' part truncates, so 2.5 days becomes 2. A topic with only a start or only a
-                    ' due date gets only that date rewritten.
-                    o_TopicWrapper = New clsTopicWrapper(o_Topic, b__HideCompleted)
+                Try
+                    For Each o_Topic In m_Document.Range(MmRange.mmRangeAllTopics, True)
+                        ' Offsets use whole days: StartDate minus baseline is a TimeSpan whose Days
+                        ' part truncates, so 2.5 days becomes 2. A topic with only a start or only a
+                        ' due date gets only that date rewritten.
+                        o_TopicWrapper = New clsTopicWrapper(o_Topic, b__HideCompleted)
+                        '
+                        ' Both dates are read (Or, not OrElse) before they are cleared below.
+                        If o_TopicWrapper.HasStartDate Or o_TopicWrapper.HasDueDate Then
+                            '
+                            Try
+                                ' Duration and both dates are cleared first. The shifted dates are
+                                ' written after this block, even if clearing failed and was reported.
+                                With o_Topic
+                                    '
+                                    If .Task.DurationInHours > 0 Then f_WriteTaskDurationInHours(.Task, 0)
+                                    '
+                                    'Clear any date
+                                    f_WriteTaskDueDate(.Task, AutoMarkers.f_GetCalendar(False).NullDate)
+                                    f_WriteTaskStartDate(.Task, AutoMarkers.f_GetCalendar(False).NullDate)
+                                    '
+                                    f_WriteTaskDueDate(.Task, AutoMarkers.f_GetCalendar(False).NullDate)
+                                    '
+                                End With
+                            Catch ex As Exception
+                                ' A failure on one topic is reported and the loop continues with the
+                                ' next topic.
+                                p_HandleError("While setting topic date to " & _
+                                  AutoMarkers.f_GetCalendar(False).NullDate.ToString & " during template map load", _
+                                  ex.Message, ex)
+                            End Try
+                            '
+                            If o_TopicWrapper.HasStartDate Then _
+                                f_WriteTaskStartDate( _
+                                    o_Topic.Task, _
+                                    d_TargetDate.AddDays( _
+                                        o_TopicWrapper.StartDate.Subtract(d_BaselineDate).Days))
+                            '
+                            If o_TopicWrapper.HasDueDate Then _
+                                f_WriteTaskDueDate( _
+                                    o_Topic.Task, _
+                                    d_TargetDate.AddDays( _
+                                        o_TopicWrapper.DueDate.Subtract(d_BaselineDate).Days))
+                            '
+                        End If
+                        '
+                    Next
                     '
-                    ' Both dates are read (Or, not OrElse) before they are cleared below.
-                    If o_TopicWrapper.HasStartDate Or o_TopicWrapper.HasDueDate Then
-                        '
-                        Try
-                            ' Duration and both dates are cleared first. The shifted dates are
-                            ' written after this block, even if clearing failed and was reported.
-                            With o_Topic
-                                '
-                                If .Task.DurationInHours > 0 Then f_WriteTaskDurationInHours(.Task, 0)
-                                '
-                                'Clear any date
-                                f_WriteTaskDueDate(.Task, AutoMarkers.f_GetCalendar(False).NullDate)
-                                f_WriteTaskStartDate(.Task, AutoMarkers.f_GetCalendar(False).NullDate)
-                                '
-                                f_WriteTaskDueDate(.Task, AutoMarkers.f_GetCalendar(False).NullDate)
-                                '
-                            End With
-                        Catch ex As Exception
-                            ' A failure on one topic is reported and the loop continues with the
-                            ' next topic.
-                            p_HandleError("While setting topic date to " & _
-                              AutoMarkers.f_GetCalendar(False).NullDate.ToString & " during template map load", _
-                              ex.Message, ex)
-                        End Try
-                        '
-                        If o_TopicWrapper.HasStartDate Then _
-                            f_WriteTaskStartDate( _
-                                o_Topic.Task, _
-                                d_TargetDate.AddDays( _
-                                    o_TopicWrapper.StartDate.Subtract(d_BaselineDate).Days))
-                        '
-                        If o_TopicWrapper.HasDueDate Then _
-                            f_WriteTaskDueDate( _
-                                o_Topic.Task, _
-                                d_TargetDate.AddDays( _
-                                    o_TopicWrapper.DueDate.Subtract(d_BaselineDate).Days))
-                        '
-                    End If
+                    m_Document.CentralTopic.Attributes("PowerMarkers").DeleteAttribute(T_AttrBaselineDate)
+                    ' The attributes are removed only after every topic has been processed, which
+                    ' makes the migration run once per map.
+                    m_Document.CentralTopic.Attributes("PowerMarkers").DeleteAttribute(T_AttrBaselineFormat)
                     '
-                Next
-                '
-                m_Document.CentralTopic.Attributes("PowerMarkers").DeleteAttribute(T_AttrBaselineDate)
-                ' The attributes are removed only after every topic has been processed, which
-                ' makes the migration run once per map.
-                m_Document.CentralTopic.Attributes("PowerMarkers").DeleteAttribute(T_AttrBaselineFormat)
-                '
-                Events.p_RestoreTopicEvents(b_TopicEventState)
+                Finally
+                    Events.p_RestoreTopicEvents(b_TopicEventState)
+                End Try
                 '
                 If Not o_TopicWrapper Is Nothing Then _
                     o_TopicWrapper.Destroy()
@@ -2052,6 +2054,7 @@ Friend Class clsMap
         Dim b_Consistent As Boolean = True
         Dim i_Index As Integer
         Dim b_Delete As Boolean
+        Dim b_FirstTopic As Boolean = True
         '
         'Scan the selection: if all selected topics have the marker, it is removed, 
         'otherwise it is set
@@ -2067,8 +2070,9 @@ Friend Class clsMap
                 o_TopicLst.Destroy()
                 o_TopicLst = Nothing
                 '
-                If i_Index = 1 Then
+                If b_FirstTopic Then
                     b_Current = b_Delete
+                    b_FirstTopic = False
                 ElseIf b_Current <> b_Delete Then
                     'The selected topics are not consistent
                     b_Consistent = False
@@ -2443,8 +2447,9 @@ Friend Class clsMap
                         o__TreeView.ImageList.Images.Add(s_ImageKey, o_Bmp)
                         o_MarkerNode.ImageKey = s_ImageKey
                         o_MarkerNode.SelectedImageKey = s_ImageKey
+                    Else
+                        o_Bmp.Dispose()
                     End If
-                    o_Bmp.Dispose()
                     o_Bmp = Nothing
                 Case Else
                     o_MarkerNode.ImageKey = s_ImageKey
