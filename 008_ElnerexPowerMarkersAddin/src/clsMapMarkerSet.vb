@@ -1651,7 +1651,7 @@ Friend Class clsMapMarkerSet
                     ' duplicates in output.
                     For Ix As Integer = 0 To Me.i__Groups - 1
                         For Iw As Integer = 0 To Me.Groups(Ix).Count - 1
-                            If Not (Iy = Iw) And Not (Iz = Ix) Then
+                            If Not ((Iy = Iw) And (Iz = Ix)) Then
                                 If Not Me.Groups(Iz).Marker(Iy).IsDeleted Then
                                     If Me.Groups(Iz).Marker(Iy).Signature(True) = _
                                     Me.Groups(Ix).Marker(Iw).Signature(True) Then
