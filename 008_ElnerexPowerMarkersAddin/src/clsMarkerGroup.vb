@@ -1224,8 +1224,8 @@ Friend Class clsMarkerGroup
                                     If (b_StaticOnly And o__Markers(i).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_StaticUser) Then
                                         FindMarkerByGUID = o__Markers(i)
                                         Exit For
-                                    ElseIf o__Markers(i).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_StaticUser Or _
-                                            o__Markers(i).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_DynamicUser Then
+                                    ElseIf Not b_StaticOnly And (o__Markers(i).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_StaticUser Or _
+                                            o__Markers(i).DynamicStatus = clsMarker.enumMarkerDynamicStatus.mds_DynamicUser) Then
                                         FindMarkerByGUID = o__Markers(i)
                                         Exit For
                                     End If
