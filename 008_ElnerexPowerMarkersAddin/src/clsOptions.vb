@@ -100,7 +100,7 @@ Friend Class clsOptions
   ''' </summary>
   Friend Sub CreateOptionsPane()
     If m__OptionPane Is Nothing Then
-      o__frmOptions = New frmOptions
+      If o__frmOptions Is Nothing Then o__frmOptions = New frmOptions
       m__OptionPane = f_CreateOptionPane(My.Resources.MmPowerMarkersAddin.T_AddIn_DisplayNameShort, _
                                          CInt(o__frmOptions.Handle))
     End If
