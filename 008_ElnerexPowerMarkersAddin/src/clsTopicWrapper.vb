@@ -327,7 +327,7 @@ Friend Class clsTopicWrapper
                         If i_Pos >= 0 Then
                             Dim b_EventsState As Boolean
                             m__CleanText = m__CleanText.Substring(0, i_Pos) & _
-                                m__Text.Substring(i_Pos + s_StripText.Length).TrimStart
+                                m__CleanText.Substring(i_Pos + s_StripText.Length).TrimStart
 
                             m__Text = m__CleanText
                             Events.p_SuspendTopicEvents(b_EventsState)
@@ -369,7 +369,7 @@ Friend Class clsTopicWrapper
 
                         If m__CleanText.EndsWith(s_StripText, StringComparison.CurrentCultureIgnoreCase) = True Then
                             Dim b_EventsState As Boolean
-                            m__CleanText = m__CleanText.Substring(0, m__Text.Length - s_StripText.Length).TrimEnd
+                            m__CleanText = m__CleanText.Substring(0, m__CleanText.Length - s_StripText.Length).TrimEnd
                             m__Text = m__CleanText
                             Events.p_SuspendTopicEvents(b_EventsState)
                             m__Topic.Text = m__Text
@@ -2350,8 +2350,8 @@ Friend Class clsTopicWrapper
             "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
 
         s__Result += Utilities.f_Format( _
-            "clsTopicWrapper.DueDateIsRW = <%1%>%n%", _
-            DueDateIsRW.ToString, _
+            "clsTopicWrapper.DurationIsRW = <%1%>%n%", _
+            DurationIsRW.ToString, _
             "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
 
         s__Result += Utilities.f_Format( _

@@ -175,6 +175,28 @@ Public Class IndexingTests
     End Sub
 
     <Fact>
+    Public Sub TextAndKeyAutoMarkersMatchTheCleanedTopicText()
+        Using o_Host As New AddInHost(False, _
+                Sub(m_Map)
+                    With m_Map.MapMarkerGroups.AddTextLabelMarkerGroup("Flags")
+                        .AddTextLabelMarker("Quoted$text:contains:'")
+                        .AddTextLabelMarker("Urgent$key:contains:urgent")
+                    End With
+                    m_Map.CentralTopic.AddSubTopic("Bob's part")
+                    m_Map.CentralTopic.AddSubTopic("Fix  the urgent bug")
+                End Sub)
+            Assert.True(o_Host.App.Commands(1).PerformClick())
+            o_Host.Idle(3)
+            ' A lone quote is a value, not an empty quoted one.
+            Assert.True(o_Host.Topic("Bob's part").TextLabels().ContainsTextLabel("Quoted$text:contains:'"))
+            ' The key is cut from the cleaned text and the rest of that text is kept.
+            Dim m_Fix As MM.Topic = o_Host.Map.CentralTopic.SubTopics()(2)
+            Assert.Equal("Fix the bug", m_Fix.Text)
+            Assert.True(m_Fix.TextLabels().ContainsTextLabel("Urgent$key:contains:urgent"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ARollUpGroupSetsTheParentsMarkerFromItsSubtopics()
         Using o_Host As AddInHost = IndexedHost()
             ' Idea ranks above Goal, so Build takes Idea; the central topic takes nothing.
