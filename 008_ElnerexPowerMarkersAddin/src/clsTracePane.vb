@@ -99,6 +99,7 @@ Friend Class clsTracePane
                             f_Format(T_CmdDiagnostics_Name)) Then
                         'just give up
                         b_Value = False
+                        Exit Property
                     End If
                     'initialize the trace setting controls
                     If Not o__TracePage Is Nothing Then
@@ -321,7 +322,9 @@ Friend Class clsTracePane
         ' would be merged later into the emptied history.
         p_MergeLastMsg()
         sb__TraceText.Length = 0
-        f_AddLine(enumTraceLevel.trl_Normal, f_Format(T_265), False)
+        If b_Log Then
+            f_AddLine(enumTraceLevel.trl_Normal, f_Format(T_265), False)
+        End If
     End Sub
     Friend Sub Copy(ByVal b_Silent As Boolean)
         ' Merging puts the pending line and its repeat count into the copied text. A following
