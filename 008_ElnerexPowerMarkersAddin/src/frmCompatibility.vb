@@ -17,6 +17,7 @@ Friend Class frmCompatibility
       Me.InitializeComponent()
 
       With Me
+         .KeyPreview = True
          .Text = f_Format(My.Resources.MmPowerMarkersAddin.T_frmCompatibility_Caption)
          .lblHeader.Text = f_Format(My.Resources.MmPowerMarkersAddin.T_frmCompatibity_Heading)
          .chkCompatibilityWarnings.Text = f_Format(My.Resources.MmPowerMarkersAddin.T_frmOptions_Chk_Compatibility)
