@@ -547,13 +547,15 @@ Friend Class frmConfig
         ' Controls added without a cell fill the next free column and append a row when the
         ' columns are full. This is what places one group per row.
         tblMarkerSet.GrowStyle = TableLayoutPanelGrowStyle.AddRows
-        pnlMarkerSet.AutoSize = True
+        pnlMarkerSet.AutoSize = False
         tblMarkerSet.AutoSizeMode = AutoSizeMode.GrowOnly
 
         ' Each field is set before its check box, because the check box handler recomputes the
         ' edit state from these fields.
         b__RollupCT = o__Map.SessionMarkerSet.RollupCT(False)
         chkRollupCT.Checked = b__RollupCT
+
+        b__IncludeFiltered = o__Map.SessionMarkerSet.IncludeFiltered(False)
 
         b__HideCompleted = o__Map.SessionMarkerSet.HideCompleted(False)
         chkHideCompleted.Checked = b__HideCompleted
@@ -934,6 +936,7 @@ Friend Class frmConfig
 
             Catch o_Exception As Exception
                 Utilities.p_HandleError("While instantiating clsGroupSetting", "", o_Exception)
+                Throw
             End Try
 
         End Sub
