@@ -179,12 +179,13 @@ Friend Class frmHotList
         Dim b_TransitionComplete As Boolean
 
         ' o__Map is the map whose tree view this panel shows. When the active map changes, the old
-        ' map's tree view is hidden only if that map is still in o_Maps, and the new active map
-        ' becomes the shown one.
+        ' map's tree view and progress bar are hidden only if that map is still in o_Maps, and the
+        ' new active map becomes the shown one.
         If o__Map IsNot o_Maps.ActiveMap Then
             'The active document has changed
             If o_Maps.ContainsMap(o__Map) Then
                 o__Map.TreeView.Visible = False
+                o__Map.ProgressBar.Visible = False
             End If
             o__Map = o_Maps.ActiveMap
         End If
