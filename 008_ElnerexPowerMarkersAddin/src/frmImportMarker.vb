@@ -260,11 +260,13 @@ Friend Class frmImportMarker
                     lblIconCaption.Text = Utilities.f_Format(My.Resources.MmPowerMarkersAddin.T_frmImportMarker_Prompt_Icon, _
                                         "%1%", "%2%", "%3%", "%4%", "%5%", "%6%", "%7%", "%8%", "%9%")
 
-                    ' Only built-in icons get an image. Otherwise picIcon is left as it was.
+                    ' Only built-in icons get an image. Otherwise picIcon is hidden.
                     Select Case .e__IconType
                         Case MindManager.Interop.MmIconType.mmIconBuiltIn
                             ' mmIconUserDefined values cannot be rendered, so do not process
                             p_SetImage(.s__Value)
+                        Case Else
+                            p_SetImage("")
                     End Select
                 Case MindManager.Interop.MmMapMarkerGroupType.mmMarkerGroupTypeFillColor
                     lblIconCaption.Text = Utilities.f_Format(My.Resources.MmPowerMarkersAddin.T_frmImportMarker_Prompt_FillColor, _
@@ -330,6 +332,13 @@ Friend Class frmImportMarker
         ' 5. if source image is available to modify, then make a new copy of the mod image for display
 
         Try
+            ' release the previous swatch bitmap, if any
+            If o__IconBitMap IsNot Nothing Then
+                If picIcon.Image Is o__IconBitMap Then picIcon.Image = Nothing
+                o__IconBitMap.Dispose()
+                o__IconBitMap = Nothing
+            End If
+
             ' load the template image 
             o__IconBitMap = _
             New System.Drawing.Bitmap(CType( _
@@ -344,7 +353,7 @@ Friend Class frmImportMarker
             End If
 
             ' The icon is shown even when recolouring fails, in which case picIcon keeps its
-            ' previous image.
+            ' previous image unless that was an earlier swatch.
             picIcon.Visible = True
 
         Catch o_Exception As Exception
