@@ -1406,13 +1406,11 @@ Public Class MainForm
         ' The hover image only replaces the background while a face is shown, so the card back is
         ' never overwritten.
         If Not backvisible Then
-            Dim oldimg As System.Drawing.Image = pnlCardVisual.BackgroundImage
             If show Then
-                pnlCardVisual.BackgroundImage = System.Drawing.Image.FromFile(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHoverS))
+                p_SetBackgroundImage(pnlCardVisual, MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHoverS))
             Else
-                pnlCardVisual.BackgroundImage = System.Drawing.Image.FromFile(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardLookS))
+                p_SetBackgroundImage(pnlCardVisual, MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardLookS))
             End If
-            If oldimg IsNot Nothing Then oldimg.Dispose()
         End If
 
     End Sub

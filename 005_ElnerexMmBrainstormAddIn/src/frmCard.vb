@@ -311,7 +311,7 @@ Public Class frmCard
                     tmpS2 = "m"
                     tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHover_M)
                 End If
-                SetCardVisualImage(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHoverS))
+                p_SetBackgroundImage(Me.pnlCardVisual, MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardHoverS))
             Else
                 If Me.Width > 400 Then
                     tmpS2 = "l"
@@ -320,9 +320,9 @@ Public Class frmCard
                     tmpS2 = "m"
                     tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.ImageCardLookM)
                 End If
-                SetCardVisualImage(MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardLookS))
+                p_SetBackgroundImage(Me.pnlCardVisual, MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardLookS))
             End If
-            SetCardVisualImage(tmpS)
+            p_SetBackgroundImage(Me.pnlCardVisual, tmpS)
         End If
     End Sub
 
@@ -347,15 +347,7 @@ Public Class frmCard
                 tmpS = MAGetImagePath(My.Resources.MmBrainstormAddIn.imageCardBackM)
             End If
         End If
-        SetCardVisualImage(tmpS)
-    End Sub
-
-    Private Sub SetCardVisualImage(ByVal path As String)
-        Dim oldImage As Image = Me.pnlCardVisual.BackgroundImage
-        Me.pnlCardVisual.BackgroundImage = Image.FromFile(path)
-        If oldImage IsNot Nothing Then
-            oldImage.Dispose()
-        End If
+        p_SetBackgroundImage(Me.pnlCardVisual, tmpS)
     End Sub
 
     ''' <summary>

@@ -34,6 +34,16 @@ Module mdlUtil
     End Function
 
     ''' <summary>
+    ''' Shows the image file as the control's background, and disposes the image it replaces only
+    ''' once it is no longer shown.
+    ''' </summary>
+    Friend Sub p_SetBackgroundImage(ByVal o_Control As Control, ByVal s_Path As String)
+        Dim o_Old As Image = o_Control.BackgroundImage
+        o_Control.BackgroundImage = Image.FromFile(s_Path)
+        If o_Old IsNot Nothing Then o_Old.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' Centres the form on the primary screen's working area, never past its top-left corner.
     ''' </summary>
     Friend Sub p_CentreForm(ByVal m_Form As Form)
