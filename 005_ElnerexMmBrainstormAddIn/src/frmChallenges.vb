@@ -263,16 +263,12 @@ Public Class frmChallenges
     Private Sub txtChallenge_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtChallenge.KeyDown
         If (System.Windows.Forms.Keys.Return = e.KeyCode) Then
             ' Enter key pressed. Add a new topic.
-            If MAIsEditable() Then
-                If "" <> Me.txtChallenge.Text Then
-                    AddTopicToMap()
-                End If
-                e.SuppressKeyPress = True
-            Else
-                ' Suppressing the key press stops Enter from adding a line break to the multiline
-                ' box when the map cannot be edited.
-                e.SuppressKeyPress = True
+            If MAIsEditable() AndAlso "" <> Me.txtChallenge.Text Then
+                AddTopicToMap()
             End If
+            ' Suppressing the key press stops Enter from adding a line break to the multiline
+            ' box, whether or not a topic was added.
+            e.SuppressKeyPress = True
         ElseIf (System.Windows.Forms.Keys.Escape = e.KeyCode) Then
             ' Close the window
             Me.mform = Nothing
@@ -297,14 +293,10 @@ Public Class frmChallenges
             e.SuppressKeyPress = True
         ElseIf (System.Windows.Forms.Keys.Return = e.KeyCode) Then
             ' Enter key pressed. Add a new topic.
-            If MAIsEditable() Then
-                If "" <> Me.txtChallenge.Text Then
-                    AddTopicToMap()
-                End If
-                e.SuppressKeyPress = True
-            Else
-                e.SuppressKeyPress = True
+            If MAIsEditable() AndAlso "" <> Me.txtChallenge.Text Then
+                AddTopicToMap()
             End If
+            e.SuppressKeyPress = True
         ElseIf (System.Windows.Forms.Keys.Escape = e.KeyCode) Then
             ' Close the window
             Me.mform = Nothing

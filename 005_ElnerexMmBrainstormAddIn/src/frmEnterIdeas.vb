@@ -53,16 +53,12 @@ Public Class frmEnterIdeas
     Private Sub txtIdea_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtIdea.KeyDown
 
         If e.KeyCode = Keys.Enter Then 'Press Enter to insert topic
-            If MAIsEditable() Then
-                If txtIdea.Text <> "" Then
-                    p_AddTopicToMap()
-                End If
-                e.SuppressKeyPress = True
-            Else
-                ' Suppressing the key keeps Enter from adding a line to the field when the map
-                ' cannot be edited.
-                e.SuppressKeyPress = True
+            If MAIsEditable() AndAlso txtIdea.Text <> "" Then
+                p_AddTopicToMap()
             End If
+            ' Suppressing the key keeps Enter from adding a line to the field, whether or not a
+            ' topic was added.
+            e.SuppressKeyPress = True
 
         ElseIf e.KeyCode = Keys.Escape Then 'Press Escape to un-display
             mform = Nothing
@@ -92,14 +88,10 @@ Public Class frmEnterIdeas
             e.SuppressKeyPress = True
 
         ElseIf e.KeyCode = Keys.Enter Then 'Press Enter to insert topic
-            If MAIsEditable() Then
-                If txtIdea.Text <> "" Then
-                    p_AddTopicToMap()
-                End If
-                e.SuppressKeyPress = True
-            Else
-                e.SuppressKeyPress = True
+            If MAIsEditable() AndAlso txtIdea.Text <> "" Then
+                p_AddTopicToMap()
             End If
+            e.SuppressKeyPress = True
 
         ElseIf e.KeyCode = Keys.Escape Then 'Press Escape to un-display
             mform = Nothing
