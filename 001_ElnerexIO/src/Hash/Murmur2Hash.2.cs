@@ -164,7 +164,6 @@ namespace Elnerex.IO.Hash
             };
 
             scrambler = hashId;
-            scrambler *= m;
             scrambler ^= (scrambler >> 13);
             scrambler *= m;
             scrambler ^= (scrambler >> 15);

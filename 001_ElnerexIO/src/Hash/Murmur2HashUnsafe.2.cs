@@ -151,7 +151,7 @@ namespace Elnerex.IO.Hash
                     case 1: hashid ^= (uint)uptr_key1[0]; hashid *= m; break;
                 };
 
-                mh = hashid * m;
+                mh = hashid;
                 mh ^= mh >> 13;
                 mh *= m;
                 mh ^= mh >> 15;

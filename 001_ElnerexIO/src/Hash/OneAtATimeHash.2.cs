@@ -97,7 +97,7 @@ namespace Elnerex.IO.Hash
                 if (stream.Length - stream.Position > size)
                     tmp = Steps.NonFinal;
                 stream.Read(buf, 0, writesize);
-                One_At_A_Time(buf);
+                One_At_A_Time(buf, tmp != Steps.NonFinal);
             } while (tmp == Steps.NonFinal);
 
         }
@@ -107,7 +107,7 @@ namespace Elnerex.IO.Hash
             Size = 64,
         }
 
-        private void One_At_A_Time(byte[] x)
+        private void One_At_A_Time(byte[] x, bool final = true)
         {
             int len;
             int i;
@@ -130,13 +130,16 @@ namespace Elnerex.IO.Hash
             for (i = 0; i < len; ++i)
             {
                 _1AT += x[i];
-                pb += _1AT;
+                _1AT += _1AT << 10;
+                _1AT ^= _1AT >> 6;
             }
             _step = Steps.Final;
+            if (!final)
+                return;
 
-            pb += pb << 3;
-            _1AT = pb + _1AT + (_1AT >> 11);
-            _1AT = _1AT + (_1AT << 15);
+            _1AT += _1AT << 3;
+            _1AT ^= _1AT >> 11;
+            _1AT += _1AT << 15;
         }
 
         #region IDisposable Members
