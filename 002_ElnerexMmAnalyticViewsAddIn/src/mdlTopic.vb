@@ -173,9 +173,9 @@ Friend Class mdlTopic
             Exit Sub
         End If
 
-        ' One decimal place, e.g. 12.34 is saved as "12.3".
-        Dim x As String = Format(t.x, "##0.0")
-        Dim y As String = Format(t.y, "##0.0")
+        ' One decimal place with a point in every culture, e.g. 12.34 is saved as "12.3".
+        Dim x As String = t.x.ToString("##0.0", Globalization.CultureInfo.InvariantCulture)
+        Dim y As String = t.y.ToString("##0.0", Globalization.CultureInfo.InvariantCulture)
         xattributes.SetAttributeValue("analyticscoord", x & ";" & y)
         If t.status <> "" Then
             xattributes.SetAttributeValue("analyticsstatus", t.status)
@@ -224,8 +224,8 @@ Friend Class mdlTopic
                 tmptopic.status = "notused"
             Else
                 coord = Split(coordStr, ";")
-                tmptopic.x = Convert.ToDouble(coord(0))
-                tmptopic.y = Convert.ToDouble(coord(1))
+                tmptopic.x = Convert.ToDouble(coord(0), Globalization.CultureInfo.InvariantCulture)
+                tmptopic.y = Convert.ToDouble(coord(1), Globalization.CultureInfo.InvariantCulture)
 
                 tmptopic.status = xattributes.GetAttributeValue("analyticsstatus")
             End If

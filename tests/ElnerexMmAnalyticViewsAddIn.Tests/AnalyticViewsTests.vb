@@ -94,6 +94,22 @@ Public Class AnalyticViewsTests
     End Sub
 
     <Fact>
+    Public Sub PlacesAreStoredWithAPointInACultureThatWritesADecimalComma()
+        Dim o_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using o_Host As New AddInHost(MM.MmEdition.mm_Professional, AddressOf RiskAndCost)
+                o_Host.Place("Alpha", 1, "20.5;80.5")
+                o_Host.SelectTopics("Alpha")
+                Assert.True(o_Host.Click(27))
+                Assert.Equal("20.5;80.5", o_Host.Attr("Alpha", AddInHost.TopicData & "1", "analyticscoord"))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = o_Culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ViewReopensASavedViewAndSavesAMovedTopic()
         Using o_Host As New AddInHost(MM.MmEdition.mm_Professional, AddressOf RiskAndCost)
             Assert.True(o_Host.Click(7))
