@@ -81,7 +81,7 @@ Friend Module AutoMarkers
    Friend Const T_amk_Frame As String = "frame"
    Friend Const T_amk_Frame2 As String = "fr"
    Friend Const T_amk_Future As String = "future"
-   Friend Const T_amk_Future2 As String = "ft"
+   Friend Const T_amk_Future2 As String = "fu"
    Friend Const T_amk_FYear As String = "fyear"
    Friend Const T_amk_FYear2 As String = "fy"
    Friend Const T_amk_FQuarter As String = "fquarter"

@@ -175,15 +175,20 @@ Public Class IndexingTests
     End Sub
 
     <Fact>
-    Public Sub TextAndKeyAutoMarkersMatchTheCleanedTopicText()
+    Public Sub AutoMarkersMatchTheCleanedTopicTextAndShortKeywords()
         Using o_Host As New AddInHost(False, _
                 Sub(m_Map)
                     With m_Map.MapMarkerGroups.AddTextLabelMarkerGroup("Flags")
                         .AddTextLabelMarker("Quoted$text:contains:'")
                         .AddTextLabelMarker("Urgent$key:contains:urgent")
+                        .AddTextLabelMarker("Soon$task:duedate:fu")
                     End With
                     m_Map.CentralTopic.AddSubTopic("Bob's part")
                     m_Map.CentralTopic.AddSubTopic("Fix  the urgent bug")
+                    With m_Map.CentralTopic.AddSubTopic("Plan").Task
+                        .DueDate = Date.Today.AddDays(3)
+                        .Complete = 0
+                    End With
                 End Sub)
             Assert.True(o_Host.App.Commands(1).PerformClick())
             o_Host.Idle(3)
@@ -193,6 +198,8 @@ Public Class IndexingTests
             Dim m_Fix As MM.Topic = o_Host.Map.CentralTopic.SubTopics()(2)
             Assert.Equal("Fix the bug", m_Fix.Text)
             Assert.True(m_Fix.TextLabels().ContainsTextLabel("Urgent$key:contains:urgent"))
+            ' "fu" is the short form of "future"; "ft" stands for a floating topic.
+            Assert.True(o_Host.Topic("Plan").TextLabels().ContainsTextLabel("Soon$task:duedate:fu"))
         End Using
     End Sub
 
