@@ -1606,7 +1606,7 @@ Module Utilities
 
  
    Public Declare Function SetFocus Lib "user32" _
-     (ByVal hwnd As Long) As Long
+     (ByVal hwnd As IntPtr) As IntPtr
 
    Friend Sub p_ReselectActiveDocument()
 
@@ -1816,8 +1816,8 @@ Module Utilities
    '
    'Extract tooltip title and body.
    Friend Function f_ToolTipText(ByVal s_Tip As String, Optional ByVal b_GetTitle As Boolean = False) As String
-      'If b_GetTitle is set, the returns a single line title from a string consisting of a single line of title
-      'text, followed by an < lf > and then the tooltip string to be returned.
+      'The string holds the tooltip text, followed by an < lf > and then a single line of title text, as the
+      '_Tip resources are written. If b_GetTitle is set, the title line is returned, else the tooltip text.
       '
       Dim i_LineFeed As Integer
       '
