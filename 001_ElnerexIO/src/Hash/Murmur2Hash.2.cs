@@ -137,7 +137,6 @@ namespace Elnerex.IO.Hash
             const int r = Murmur2Consts.InitValR;
 
             uint length2 = (uint)length;
-            uint scrambler;
             hashId ^= length2;
 
             int index = 0;
@@ -163,11 +162,9 @@ namespace Elnerex.IO.Hash
                 case 1: hashId ^= key[index + 0]; hashId *= m; break;
             };
 
-            scrambler = hashId;
-            scrambler ^= (scrambler >> 13);
-            scrambler *= m;
-            scrambler ^= (scrambler >> 15);
-            hashId = scrambler;
+            hashId ^= (hashId >> 13);
+            hashId *= m;
+            hashId ^= (hashId >> 15);
 
             return hashId;
         }

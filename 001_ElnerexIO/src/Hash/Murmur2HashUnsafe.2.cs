@@ -124,7 +124,6 @@ namespace Elnerex.IO.Hash
             else
             {
                 uint length2 = (uint)length;
-                uint mh;
                 hashid = seed ^ length2;
 
                 uint* uptr_key = (uint*)key;
@@ -151,11 +150,9 @@ namespace Elnerex.IO.Hash
                     case 1: hashid ^= (uint)uptr_key1[0]; hashid *= m; break;
                 };
 
-                mh = hashid;
-                mh ^= mh >> 13;
-                mh *= m;
-                mh ^= mh >> 15;
-                hashid = mh;
+                hashid ^= hashid >> 13;
+                hashid *= m;
+                hashid ^= hashid >> 15;
             }
 
             return hashid;

@@ -111,21 +111,6 @@ namespace Elnerex.IO.Hash
         {
             int len;
             int i;
-            uint pb;
-            switch (_step)
-            {
-                case Steps.Init:
-                    pb = OneAtATimeConsts.InitValAB;
-                    break;
-                case Steps.NonFinal:
-                    pb = OneAtATimeConsts.InitValAB;
-                    break;
-                case Steps.Final:
-                    pb = OneAtATimeConsts.InitValAB;
-                    break;
-                default:
-                    throw new InvalidOperationException("Invalid Steps");
-            }
             len = x.Length;
             for (i = 0; i < len; ++i)
             {
